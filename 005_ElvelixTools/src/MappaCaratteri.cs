@@ -1,0 +1,42 @@
+using System;
+using System.Collections.Generic;
+
+namespace Elvelix.Tools
+{
+    public static class MappaCaratteri
+    {
+        private static List<String> mappaCaratteri;
+
+        /// <summary>
+        /// Built once on the first call and not locked, so two threads calling it for the first
+        /// time can both build the list.
+        /// </summary>
+        public static List<String> Get()
+        {
+            if (mappaCaratteri == null)
+            {
+                // Each loop counts to 25, so the letters run from A to Y. The third level starts
+                // from index 24, the last single letter, and stops after 650 prefixes: 25 + 625 +
+                // 16250 codes in total.
+                mappaCaratteri = new List<string>();
+
+                //primo livello
+                for (int i = 0; i < 25; i++)
+                    mappaCaratteri.Add(DoubleToCharACIIExtended.Get(i + 65));
+
+                //secondo livello
+                for (int i = 0; i < 25; i++)
+                    for (int ii = 0; ii < 25; ii++)
+                        mappaCaratteri.Add(mappaCaratteri[i] + DoubleToCharACIIExtended.Get(ii + 65));
+
+                //terzo livello
+                for (int i = 0; i < 650; i++)
+                    for (int ii = 0; ii < 25; ii++)
+                        mappaCaratteri.Add(mappaCaratteri[i + 24] + DoubleToCharACIIExtended.Get(ii + 65)); 
+            }
+
+            return mappaCaratteri;
+        }
+
+    }
+}
