@@ -2,7 +2,6 @@ namespace Elvelix.DataModel.CodeModel
 {
     using System;
     using Catel.Data;
-    using Catel.Runtime.Serialization;
     using System.Collections.Generic;
     using Elvelix.DataModel.DataBaseModel;
 

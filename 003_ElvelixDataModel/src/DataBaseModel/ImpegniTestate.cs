@@ -4,7 +4,6 @@ namespace Elvelix.DataModel.DataBaseModel
 	using System.Collections.Generic;
 	using System.Runtime.Serialization;
 	using Catel.Data;
-	using Catel.IoC;
 
 	/// <summary>
 	/// Header record of a commitment or order. It builds on Catel ModelBase for change

@@ -3,7 +3,6 @@ namespace Elvelix.DataModel.DataBaseModel
     using System;
     using System.Runtime.Serialization;
     using Catel.Data;
-    using Catel.Runtime.Serialization;
     /// <summary>
     /// Tax-rate record. Values are kept through Catel's registered PropertyData rather than backing
     /// fields, so SetValue raises change notification and serialization follows the registrations.

@@ -3,7 +3,6 @@ namespace Elvelix.DataModel.DataBaseModel
     using System;
     using System.Runtime.Serialization;
     using Catel.Data;
-    using Catel.Runtime.Serialization;
     /// <summary>
     /// Record for an external program to run: its parameters, plus folder and file names for its
     /// input and output. Values live in Catel's property bag, so each accessor must use the

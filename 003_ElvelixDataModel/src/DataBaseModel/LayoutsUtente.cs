@@ -3,7 +3,6 @@ namespace Elvelix.DataModel.DataBaseModel
     using System;
     using System.Runtime.Serialization;
     using Catel.Data;
-    using Catel.Runtime.Serialization;
     /// <summary>
     /// A saved layout tied to a Program name, with a description and a Predefinito value. The
     /// layout itself sits in Value as a single string, so its format is set by whoever writes and

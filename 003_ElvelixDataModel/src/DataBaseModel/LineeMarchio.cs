@@ -3,7 +3,6 @@ namespace Elvelix.DataModel.DataBaseModel
     using System;
     using System.Runtime.Serialization;
     using Catel.Data;
-    using Catel.Runtime.Serialization;
     /// <summary>
     /// A product line belonging to a brand. IDMarchio holds the brand's int key, but no reference
     /// to the brand record is kept here.

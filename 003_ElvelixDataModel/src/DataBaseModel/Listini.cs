@@ -3,7 +3,6 @@ namespace Elvelix.DataModel.DataBaseModel
     using System;
     using System.Runtime.Serialization;
     using Catel.Data;
-    using Catel.Runtime.Serialization;
     /// <summary>
     /// A price list with a code, a description, a company code and five discount fields, Sconto1 to
     /// Sconto5. This class only stores the discounts; it does not combine them into a net price.

@@ -3,7 +3,6 @@ namespace Elvelix.DataModel.DataBaseModel
     using System;
     using System.Runtime.Serialization;
     using Catel.Data;
-    using Catel.Runtime.Serialization;
     /// <summary>
     /// A product lot record: operation type, article code, document and date, customer-or-supplier
     /// code, warehouse, quantities, expiry and plant-health passport fields. None of the values are

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 
 using Catel.Data;
-using Catel.IoC;
 using System.ComponentModel.DataAnnotations;
 using System.Runtime.Serialization;
 

@@ -1,9 +1,7 @@
 using System;
 using System.Collections.Generic;
 using Catel.Data;
-using Catel.Runtime.Serialization;
 using System.Runtime.Serialization;
-using Catel.Linq;
 using Catel;
 
 namespace Elvelix.DataModel.DataBaseModel

@@ -6,7 +6,6 @@ namespace Elvelix.DataModel.DataBaseModel
     using System.Runtime.Serialization;
 
     using Catel.Data;
-    using Catel.IoC;
 
     /// <summary>
     /// Batch header entity backed by Catel's property bag. Each CLR property below only forwards to

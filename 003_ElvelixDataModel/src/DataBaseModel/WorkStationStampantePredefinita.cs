@@ -6,7 +6,6 @@ namespace Elvelix.DataModel.DataBaseModel
     using System.Runtime.Serialization;
 
     using Catel.Data;
-    using Catel.IoC;
 
     /// <summary>
     /// Links a workstation name and a report binding ID to a printer name. The registered names

@@ -2,7 +2,6 @@ namespace Elvelix.DataModel.StoreProcedureModel
 {
     using System;
     using Catel.Data;
-    using Catel.Runtime.Serialization;
     using System.Runtime.Serialization;
 
     /// <summary>

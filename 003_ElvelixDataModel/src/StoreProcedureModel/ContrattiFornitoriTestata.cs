@@ -2,7 +2,6 @@ namespace Elvelix.DataModel.StoreProcedureModel
 {
     using System;
     using Catel.Data;
-    using Catel.Runtime.Serialization;
     using System.Runtime.Serialization;
     using System.Collections.ObjectModel;
     using Elvelix.DataModel.DataBaseModel;

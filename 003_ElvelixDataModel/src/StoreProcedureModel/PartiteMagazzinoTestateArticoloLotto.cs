@@ -6,7 +6,6 @@ namespace Elvelix.DataModel.StoreProcedureModel
     using System.Runtime.Serialization;
     
     using Catel.Data;
-    using Catel.IoC;
 
     /// <summary>
     /// Groups a batch header, an item and a lot as three object references. Nothing here requires

@@ -6,7 +6,6 @@ namespace Elvelix.DataModel.StoreProcedureModel
     using System.Runtime.Serialization;
     
     using Catel.Data;
-    using Catel.IoC;
 
     /// <summary>
     /// Derives from SavableModelBase with itself as the type argument, so the inherited static load

@@ -6,7 +6,6 @@ namespace Elvelix.DataModel.StoreProcedureModel
     using System.Runtime.Serialization;
 
     using Catel.Data;
-    using Catel.IoC;
 
     /// <summary>
     /// Row shape for a picking sequence: stored values only, no computed members. Nothing here

@@ -6,7 +6,6 @@ namespace Elvelix.DataModel.StoreProcedureModel
     using System.Runtime.Serialization;
 
     using Catel.Data;
-    using Catel.IoC;
 
     /// <summary>
     /// One time band of sales figures. All amounts are stored as supplied; nothing in this class
