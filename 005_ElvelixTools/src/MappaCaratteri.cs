@@ -15,9 +15,8 @@ namespace Elvelix.Tools
         {
             if (mappaCaratteri == null)
             {
-                // Each loop counts to 25, so the letters run from A to Y. The third level starts
-                // from index 24, the last single letter, and stops after 650 prefixes: 25 + 625 +
-                // 16250 codes in total.
+                // Each loop counts to 25, so the letters run from A to Y. The third level extends
+                // the 650 codes after the single letters: 25 + 625 + 16250 codes in total.
                 mappaCaratteri = new List<string>();
 
                 //primo livello
@@ -32,7 +31,7 @@ namespace Elvelix.Tools
                 //terzo livello
                 for (int i = 0; i < 650; i++)
                     for (int ii = 0; ii < 25; ii++)
-                        mappaCaratteri.Add(mappaCaratteri[i + 24] + DoubleToCharACIIExtended.Get(ii + 65)); 
+                        mappaCaratteri.Add(mappaCaratteri[i + 25] + DoubleToCharACIIExtended.Get(ii + 65)); 
             }
 
             return mappaCaratteri;

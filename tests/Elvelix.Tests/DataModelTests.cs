@@ -1,0 +1,22 @@
+using Elvelix.DataModel.CodeModel;
+using Xunit;
+
+namespace Elvelix.Tests
+{
+    public class DataModelTests
+    {
+        [Fact]
+        public void KeyParameters_RebuildsConnectionString()
+        {
+            var k = new KeyParameters { Host = "srv01" };
+            Assert.Equal("Data Source=srv01;Initial Catalog=;User ID=;", k.ConnectionString);
+            k.DatabaseName = "Magazzino";
+            k.UserName = "app";
+            k.Password = "x";
+            Assert.Equal("Data Source=srv01;Initial Catalog=Magazzino;User ID=app;Password=x;", k.ConnectionString);
+            k.ConnectionString = "altro";
+            k.Password = "";
+            Assert.Equal("Data Source=srv01;Initial Catalog=Magazzino;User ID=app;", k.ConnectionString);
+        }
+    }
+}
