@@ -338,7 +338,7 @@ ErrGen:
     ''' Splits S into Dm fields of L characters each. For example, "001020" with L = 2 gives 0, 10
     ''' and 20.
     ''' </summary>
-    Public Sub CvStrMat(ByVal S, ByRef Dm As Short, ByRef L As Short, ByRef matrix)
+    Public Sub CvStrMat(ByVal S As Object, ByRef Dm As Short, ByRef L As Short, ByRef matrix As Object)
         Dim I
         For I = 0 To Dm - 1
             matrix(I) = Val(Mid(S, (I * L) + 1, L))
@@ -348,7 +348,7 @@ ErrGen:
     ''' Each value is zero-padded to L, with a minus sign taking one place of the width, so -5 with
     ''' L = 3 gives "-05".
     ''' </summary>
-    Public Sub CvMatStr(ByRef S, ByRef Dm As Short, ByRef L As Short, ByRef matrix)
+    Public Sub CvMatStr(ByRef S As Object, ByRef Dm As Short, ByRef L As Short, ByRef matrix As Object)
         Dim I, SegnoNeg
         S = ""
         For I = 0 To Dm - 1
@@ -387,7 +387,7 @@ ErrGen:
         CompattaData = a
     End Function
 
-    Public Function CvMtSt(ByRef Dm As Short, ByRef L As Short, ByRef matrix) As String
+    Public Function CvMtSt(ByRef Dm As Short, ByRef L As Short, ByRef matrix As Object) As String
         Dim I
         Dim SV As String
         SV = ""
@@ -442,7 +442,7 @@ ErrGen:
             Compr = Chr(15)
         End If
     End Sub
-    Public Sub InizioFoglio(ByRef Stampante As String, ByVal Modulo, ByRef Carattere As String)
+    Public Sub InizioFoglio(ByRef Stampante As String, ByVal Modulo As Object, ByRef Carattere As String)
 
 
     End Sub
@@ -535,7 +535,7 @@ ErrGen:
     ''' separator stays at the end of d1, and with none found the split falls at pf. For example,
     ''' "ABC DEF" with pp 1 and pf 5 gives "ABC " and "DEF".
     ''' </summary>
-    Public Sub DividiScritta(ByRef D As String, ByRef pp, ByRef pf, ByRef d1 As String, ByRef d2 As String)
+    Public Sub DividiScritta(ByRef D As String, ByRef pp As Object, ByRef pf As Object, ByRef d1 As String, ByRef d2 As String)
         Dim segno
         Dim I
         For I = 1 To 10
