@@ -8,7 +8,6 @@ using Elvelix.Tools;
 
 using Elvelix.DataModel.DataBaseModel;
 using Elvelix.DataModel.StoreProcedureModel;
-using System.Windows.Controls;
 using System.Data;
 using System.Reflection;
 

@@ -4,8 +4,6 @@ using System.Data;
 using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.DataModel.DataBaseModel;
-using Elvelix.DataServices.Interfaces;
-using Elvelix.DataModel.StoricoModel;
 using System.Linq.Expressions;
 using System.Reflection;
 using Elvelix.Tools;

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Data.SqlClient;
 using Elvelix.DataModel;
+using StoreProcedureModel = Elvelix.DataModel.StoreProcedureModel;
 using Elvelix.Tools;
 using System.Reflection;
 

@@ -8,20 +8,8 @@ using Elvelix.DataModel.DataBaseModel;
 
 namespace Elvelix.DataServices
 {
-    public class SqlServerService
+    public partial class SqlServerService
     {
-        public string ConnectionString
-        {
-            get;
-            set;
-        }
-
-        public string CodiceAzienda
-        {
-            get;
-            set;
-        }
-
         /// <summary>
         /// Inserts a header with the next yearly number. On success it writes the new identity back
         /// into CodiceOrdine. Any failure is only logged, so callers cannot tell a failed insert

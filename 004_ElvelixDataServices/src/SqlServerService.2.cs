@@ -503,5 +503,54 @@ namespace Elvelix.DataServices
             }
             return null;
         }
+
+        /// <summary>
+        /// The ANACLIFOR row of the bare codana, e.g. "000123", without the '1' or '2' prefix.
+        /// Null when none matches or, after logging, when an error occurs.
+        /// </summary>
+        public Anagrafica GetAnagrafica(string codice)
+        {
+            try
+            {
+                using (SqlConnection con = new SqlConnection(ConnectionString))
+                {
+                    con.Open();
+                    string sql = @"select ANACLIFOR.codana, ANACLIFOR.partitaiva, ANACLIFOR.ragsoc,ANACLIFOR.indirizzo,ANACLIFOR.cap, 
+                                    ANACLIFOR.comune,ANACLIFOR.provincia,ANACLIFOR.telefono,ANACLIFOR.fax,ANACLIFOR.email,ANACLIFOR.Sito 
+                                    from ANACLIFOR where ANACLIFOR.codana=@Codice";
+                    using (SqlCommand cmd = new SqlCommand(sql, con))
+                    {
+                        cmd.Parameters.AddWithValue("@Codice", codice ?? string.Empty);
+                        using (SqlDataReader reader = cmd.ExecuteReader())
+                        {
+                            if (reader.Read())
+                            {
+                                return new Anagrafica
+                                {
+                                    Codice = reader[0] as string,
+                                    PartitaIva = reader[1] as string,
+                                    RagioneSociale = reader[2] as string,
+                                    Indirizzo = reader[3] as string,
+                                    Cap = reader[4] as string,
+                                    Comune = reader[5] as string,
+                                    Provincia = reader[6] as string,
+                                    Telefono = reader[7] as string,
+                                    Fax = reader[8] as string,
+                                    Email = reader[9] as string,
+                                    Sito = reader[10] as string
+                                };
+                            }
+
+                            return null;
+                        }
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                Logs.LogFile(ex, true, Assembly.GetExecutingAssembly(), LogType.Error);
+            }
+            return null;
+        }
     }
 }

@@ -6,20 +6,13 @@ using System.Reflection;
 using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.Tools;
-using Elvelix.DataModel.DataAccess;
-using Elvelix.DataModel.HelperType;
 using Elvelix.DataModel.DataBaseModel;
 using Elvelix.DataModel.StoreProcedureModel;
 
 namespace Elvelix.DataServices
 {
-    public class SqlServerService
+    public partial class SqlServerService
     {
-        #region "Proprietà"
-        public string ConnectionString { get; set; }
-        public string CodiceAzienda { get; set; }
-        #endregion
-
         #region "Metodi"
 
         /// <summary>

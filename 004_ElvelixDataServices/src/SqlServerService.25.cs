@@ -3,24 +3,18 @@ using System.Data.SqlClient;
 using System.Data;
 using System.Windows;
 using System.Reflection;
-using System.Windows.Documents;
 using System.Net.Sockets;
-using Catel.Collections;
 using Microsoft.SqlServer.Management.Smo;
 using Microsoft.SqlServer.Management.Common;
 using System.Collections.Generic;
 using Elvelix.DataModel.DataBaseModel;
 using Elvelix.Tools;
 using Elvelix.DataModel.CodeModel;
-using Elvelix.Modules.Data.DataModel;
 
 namespace Elvelix.DataServices
 {
-    public class SqlServerService
+    public partial class SqlServerService
     {
-        public string ConnectionString { get; set; }
-        public string CodiceAzienda { get; set; }
-        public string WorkstationUtente { get; set; }
 
         #region Cancellazioni
                

@@ -13,20 +13,8 @@ namespace Elvelix.DataServices
     /// <summary>
     /// Classe per gestione del database Sql Server.
     /// </summary>
-    public class SqlServerService
+    public partial class SqlServerService
     {
-        /// <summary>
-        /// Ottiene o imposta la Connection String.
-        /// </summary>
-        /// <value>The connection string.</value>
-        public string ConnectionString { get; set; }
-
-        /// <summary>
-        /// Ottiene o imposta il Codice Azienda.
-        /// </summary>
-        /// <value>The codice azienda.</value>
-        public string CodiceAzienda { get; set; }
-
 
         /// <summary>
         /// Gets the azienda.

@@ -5,7 +5,6 @@ using System.Collections.Generic;
 using System.Data.SqlClient;
 using System.Linq;
 using System.Reflection;
-using Elvelix.DataModel.CommonApp;
 using System.Windows;
 using System.Data;
 using Elvelix.DataModel.DataBaseModel;

@@ -10,6 +10,7 @@ using Elvelix.DataModel.DataBaseModel;
 using Elvelix.DataModel;
 using Microsoft.SqlServer.Management.Smo;
 using Microsoft.SqlServer.Management.Common;
+using Magazzino = Elvelix.DataModel.CodeModel.Magazzino;
 
 namespace Elvelix.DataServices
 {
@@ -17,7 +18,7 @@ namespace Elvelix.DataServices
     /// Each method opens its own connection from ConnectionString and closes it before returning,
     /// so no connection is held between calls.
     /// </summary>
-    public class SqlServerService
+    public partial class SqlServerService
     {
         #region Costructor
         /// <summary>

@@ -10,7 +10,13 @@ namespace Elvelix.Tools
     public enum LogType
     {
         Errore,
-        Messaggio
+        Messaggio,
+        TXT,
+        LogSpecificNetwork,
+        CANC_File,
+        None,
+        Error = Errore, ERROR = Errore, Exception = Errore, ApplicationError = Errore,
+        INFORMATION = Messaggio, File = TXT
     }
 
     public static class Logs
@@ -100,7 +106,7 @@ namespace Elvelix.Tools
         /// The message box comes before logging and blocks until it is dismissed. It must therefore
         /// run on a thread that can show WPF UI.
         /// </summary>
-        public static void LogFile(Exception exception, bool showMessageBox, Assembly assembly, LogType logType = LogType.Errore)
+        public static void LogFile(this Exception exception, bool showMessageBox, Assembly assembly, LogType logType = LogType.Errore)
         {
             if (showMessageBox) 
             {
