@@ -48,7 +48,7 @@ Public Class frminizionew
             ' The working folder is valid only if its path contains "evnorel" and it holds a
             ' spactkey file; otherwise drive letters are scanned from the current one.
             If InStr(DirectoryLavoro, "evnorel") = 0 Or Dir((DirectoryLavoro & "\spactkey")) = "" Then
-                Directory = Left(DirectoryLavoro, 1)
+                Directory = Strings.Left(DirectoryLavoro, 1)
                 ' Dir raises an error on drive letters that are absent or not ready, so errors are
                 ' ignored during the scan.
                 On Error Resume Next

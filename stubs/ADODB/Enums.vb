@@ -17,7 +17,9 @@ End Enum
 Public Enum DataTypeEnum
     adEmpty = 0
     adInteger = 3
+    adDouble = 5
     adDate = 7
+    adVarChar = 200
 End Enum
 
 Public Enum ParameterDirectionEnum

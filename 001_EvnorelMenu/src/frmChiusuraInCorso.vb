@@ -1,0 +1,3 @@
+Public Class frmChiusuraInCorso
+
+End Class
