@@ -15,6 +15,8 @@ namespace Elvelix.Tools
         LogSpecificNetwork,
         CANC_File,
         None,
+        // Names used by SqlServerService, joined to the value that means the same. TXT, File,
+        // LogSpecificNetwork, CANC_File and None write the file without extension.
         Error = Errore, ERROR = Errore, Exception = Errore, ApplicationError = Errore,
         INFORMATION = Messaggio, File = TXT
     }

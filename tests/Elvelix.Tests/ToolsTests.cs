@@ -14,7 +14,7 @@ namespace Elvelix.Tests
             string name = asm.GetName().Name;
             string file = DefaultPaths.LogsPath() + "\\" + name + "\\" + name + DateTime.Now.ToString("dd");
             Logs.LogFile("primo messaggio", false, asm, LogType.Messaggio);
-            Logs.LogFile(new InvalidOperationException("errore prova"), false, asm);
+            new InvalidOperationException("errore prova").LogFile(false, asm, LogType.Error);
             Logs.LogFile("secondo messaggio", false, asm, LogType.Messaggio);
 
             string log = File.ReadAllText(file + ".log");
