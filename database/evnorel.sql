@@ -17,7 +17,7 @@ CREATE TABLE dbo.RPT_LEGAMI_REPORT (
     DEFAULT_2 varchar(255) NULL,
     DEFAULT_3 varchar(255) NULL,
     DEFAULT_4 varchar(255) NULL,
-    STATO_VALIDITA varchar(1) NULL,
+    STATO_VALIDITA varchar(10) NULL,
     DATA_MODIFICA datetime NULL,
     WORKSTATION varchar(255) NULL,
     destinationPath varchar(255) NULL,
@@ -211,7 +211,7 @@ GO
 -- idtipodoc int: joined to tabtipodoc.id and read as int (S.4); S.3 reads ordinal 4 as the supplier code.
 CREATE TABLE dbo.forlinee (
     id int IDENTITY(1,1) NOT NULL,
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     idlinea int NULL,
     idmarchio int NULL,
     idtipodoc int NULL,
@@ -283,7 +283,7 @@ CREATE TABLE dbo.contropartite (
 GO
 
 CREATE TABLE dbo.Zona (
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
     WorkstationUtente varchar(255) NULL,
     IDZona int IDENTITY(1,1) NOT NULL,
@@ -296,7 +296,7 @@ CREATE TABLE dbo.Zona (
 GO
 
 CREATE TABLE dbo.ClasseDimensionale (
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
     WorkstationUtente varchar(255) NULL,
     IDClasseDimensionale int IDENTITY(1,1) NOT NULL,
@@ -413,7 +413,7 @@ CREATE TABLE dbo.MANUCASSE (
 GO
 
 CREATE TABLE dbo.Magazzino (
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
     WorkstationUtente varchar(255) NULL,
     IDMagazzino int IDENTITY(1,1) NOT NULL,
@@ -444,7 +444,7 @@ GO
 
 -- Read with SELECT * by position (0..20): keep this column order. PuntoStop int (8 readers; S.13 reads it as bool).
 CREATE TABLE dbo.MappaMagazzino (
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
     WorkstationUtente varchar(255) NULL,
     IDMappa int IDENTITY(1,1) NOT NULL,
@@ -525,7 +525,7 @@ GO
 
 -- ColliXPallet int: five readers take it as int (S.9, S.10), two as double (S.9:358, S.15:76).
 CREATE TABLE dbo.PartiteMagazzinoTestate (
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
     WorkstationUtente varchar(255) NULL,
     IDPartiteMagazzinoTestate bigint IDENTITY(1,1) NOT NULL,
@@ -553,7 +553,7 @@ CREATE TABLE dbo.PartiteMagazzinoTestate (
 GO
 
 CREATE TABLE dbo.PartiteMagazzinoDettaglio (
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
     WorkstationUtente varchar(255) NULL,
     IDPartiteMagazzinoDettaglio bigint IDENTITY(1,1) NOT NULL,
@@ -584,7 +584,7 @@ CREATE TABLE dbo.PartiteMagazzinoDettaglio (
 GO
 
 CREATE TABLE dbo.PausePartiteDettaglio (
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
     WorkstationUtente varchar(255) NULL,
     IDPausePartiteDettaglio bigint IDENTITY(1,1) NOT NULL,
@@ -601,7 +601,7 @@ GO
 -- Read with SELECT TOP 1 * by position: column 0 is the serial (UltimaMatricola).
 CREATE TABLE dbo.Matricola (
     UltimaMatricola varchar(20) NULL,
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
     WorkstationUtente varchar(255) NULL
 )
@@ -669,7 +669,7 @@ CREATE TABLE dbo.TmpPartiteSospesi (
     IDOperatore int NULL,
     Operatore varchar(255) NULL,
     DataModifica datetime NULL,
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     IDMappaOrigine int NULL,
     RiferimentoMappaOrigine varchar(50) NULL,
     CodiceMappaOrigine varchar(50) NULL,
@@ -1027,7 +1027,7 @@ CREATE TABLE dbo.ORDINIMOVIM (
 GO
 
 CREATE TABLE dbo.OrdineMultiploTestate (
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
     WorkstationUtente varchar(255) NULL,
     IDOrdineMultiploTestate bigint IDENTITY(1,1) NOT NULL,
@@ -1078,7 +1078,7 @@ CREATE TABLE dbo.OrdineMultiploTestate (
 GO
 
 CREATE TABLE dbo.OrdineMultiploMovimenti (
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
     WorkstationUtente varchar(255) NULL,
     IDOrdineMultiploMovimenti bigint IDENTITY(1,1) NOT NULL,
@@ -1213,7 +1213,7 @@ CREATE TABLE dbo.Lock (
 GO
 
 CREATE TABLE dbo.Launcher (
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
     WorkstationUtente varchar(255) NULL,
     IDLauncher int IDENTITY(1,1) NOT NULL,
@@ -1247,7 +1247,7 @@ CREATE TABLE dbo.EmailExporter (
 GO
 
 CREATE TABLE dbo.LayoutsUtente (
-    StatoRecord varchar(1) NULL,
+    StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
     WorkstationUtente varchar(255) NULL,
     IDLayoutsUtente int IDENTITY(1,1) NOT NULL,
@@ -1271,8 +1271,8 @@ CREATE PROCEDURE dbo.Usp_ListinoArticolo
     @codiceInternoArticolo nvarchar(50),
     @listino nvarchar(50),
     @data datetime,
-    @codiceCliente nvarchar(50) = NULL,
-    @promo int = -1
+    @codiceCliente nvarchar(50),
+    @promo int
 AS
 BEGIN
     SET NOCOUNT ON;
@@ -1448,13 +1448,14 @@ END
 GO
 
 -- Sales statistics over the warehouse movements (MOVMAG) of the company in the period
--- (S.29 GetStatisticaVendita). @inizio/@fine come as 'yyyyMMdd'. @magazzini is '***' (every
--- warehouse) or warehouse codes joined by '#'. @codiceFornitore, when not empty, keeps the
--- articles the supplier delivers (artforn). Prezzo is the sold value (qttotale * prezzonetto),
--- Costo the quantity at the article's purchase price (artforn), Utile their difference and
--- UtilePercentuale its share of Prezzo; a movement falls in a promotion when its date lies in an
--- ARTLIST row with dal and al. One SELECT per @groupCase, in the column order its reader takes;
--- @tipologiaStatistica is taken and not used by this plain form.
+-- (S.29 GetStatisticaVendita). @inizio/@fine come as 'yyyyMMdd', both days included. @magazzini
+-- is '***' (every warehouse) or the warehouse names joined by '#'. @codiceFornitore, when not
+-- empty, keeps the articles the supplier delivers (artforn). Prezzo is the sold value
+-- (qttotale * prezzonetto), Costo the quantity at the purchase price of the article's supplier
+-- row updated last (artforn), Utile their difference and UtilePercentuale its share of Prezzo;
+-- a movement is in a promotion when its date lies in an ARTLIST row with dal and al. One SELECT
+-- per @groupCase, in the column order its reader takes; @tipologiaStatistica is taken and not
+-- used by this plain form.
 CREATE PROCEDURE dbo.Usp_StatisticheVendita
     @inizio nvarchar(8),
     @fine nvarchar(8),
@@ -1472,18 +1473,18 @@ BEGIN
         SELECT ARTANAG.codice, ARTANAG.descrizione, CAST(ARTANAG.codreparto AS varchar(10)), ARTANAG.famiglia,
                CAST(SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) AS float),
                CAST(SUM(MOVMAG.qttotale) AS float),
-               CAST(SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0)) AS float),
-               CAST(SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0)) AS float),
+               CAST(SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0)) AS float),
+               CAST(SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0)) AS float),
                CAST(CASE WHEN SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) = 0 THEN 0
-                    ELSE (SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0))) * 100 / SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) END AS float),
+                    ELSE (SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0))) * 100 / SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) END AS float),
                CAST(SUM(CASE WHEN PROMO.progressivo IS NULL THEN 0 ELSE MOVMAG.qttotale END) AS float),
                CAST(SUM(CASE WHEN PROMO.progressivo IS NULL THEN 0 ELSE MOVMAG.qttotale * MOVMAG.prezzonetto END) AS float),
                CAST(CASE WHEN SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) = 0 THEN 0
                     ELSE SUM(CASE WHEN PROMO.progressivo IS NULL THEN 0 ELSE MOVMAG.qttotale * MOVMAG.prezzonetto END) * 100 / SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) END AS float)
         FROM MOVMAG
         INNER JOIN ARTANAG ON ARTANAG.codiceint = MOVMAG.codiceintart
-        LEFT JOIN (SELECT artforn.codiceintart, MAX(artforn.prezzoeuro) AS costo FROM artforn GROUP BY artforn.codiceintart) COSTI
-               ON COSTI.codiceintart = MOVMAG.codiceintart
+        LEFT JOIN artforn COSTO ON COSTO.codiceintart = MOVMAG.codiceintart
+               AND COSTO.codiceforn = (SELECT TOP 1 artforn.codiceforn FROM artforn WHERE artforn.codiceintart = MOVMAG.codiceintart ORDER BY artforn.dtultagg DESC)
         LEFT JOIN ARTLIST PROMO ON PROMO.codiceintart = MOVMAG.codiceintart AND PROMO.dal <= MOVMAG.data AND PROMO.al >= MOVMAG.data
         WHERE CONVERT(varchar(10), MOVMAG.data, 112) BETWEEN @inizio AND @fine AND MOVMAG.codazienda = @codiceAzienda
           AND (@magazzini = '***' OR '#' + @magazzini + '#' LIKE '%#' + MOVMAG.magazzino + '#%')
@@ -1497,18 +1498,18 @@ BEGIN
         SELECT CASE WHEN @groupCase = 'Famiglia' THEN ARTANAG.famiglia ELSE CAST(ARTANAG.codreparto AS varchar(10)) END,
                CAST(SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) AS float),
                CAST(SUM(MOVMAG.qttotale) AS float),
-               CAST(SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0)) AS float),
-               CAST(SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0)) AS float),
+               CAST(SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0)) AS float),
+               CAST(SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0)) AS float),
                CAST(CASE WHEN SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) = 0 THEN 0
-                    ELSE (SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0))) * 100 / SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) END AS float),
+                    ELSE (SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0))) * 100 / SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) END AS float),
                CAST(SUM(CASE WHEN PROMO.progressivo IS NULL THEN 0 ELSE MOVMAG.qttotale END) AS float),
                CAST(SUM(CASE WHEN PROMO.progressivo IS NULL THEN 0 ELSE MOVMAG.qttotale * MOVMAG.prezzonetto END) AS float),
                CAST(CASE WHEN SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) = 0 THEN 0
                     ELSE SUM(CASE WHEN PROMO.progressivo IS NULL THEN 0 ELSE MOVMAG.qttotale * MOVMAG.prezzonetto END) * 100 / SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) END AS float)
         FROM MOVMAG
         INNER JOIN ARTANAG ON ARTANAG.codiceint = MOVMAG.codiceintart
-        LEFT JOIN (SELECT artforn.codiceintart, MAX(artforn.prezzoeuro) AS costo FROM artforn GROUP BY artforn.codiceintart) COSTI
-               ON COSTI.codiceintart = MOVMAG.codiceintart
+        LEFT JOIN artforn COSTO ON COSTO.codiceintart = MOVMAG.codiceintart
+               AND COSTO.codiceforn = (SELECT TOP 1 artforn.codiceforn FROM artforn WHERE artforn.codiceintart = MOVMAG.codiceintart ORDER BY artforn.dtultagg DESC)
         LEFT JOIN ARTLIST PROMO ON PROMO.codiceintart = MOVMAG.codiceintart AND PROMO.dal <= MOVMAG.data AND PROMO.al >= MOVMAG.data
         WHERE CONVERT(varchar(10), MOVMAG.data, 112) BETWEEN @inizio AND @fine AND MOVMAG.codazienda = @codiceAzienda
           AND (@magazzini = '***' OR '#' + @magazzini + '#' LIKE '%#' + MOVMAG.magazzino + '#%')
@@ -1525,10 +1526,10 @@ BEGIN
                MOVMAG.codclifor,
                CAST(SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) AS float),
                CAST(SUM(MOVMAG.qttotale) AS float),
-               CAST(SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0)) AS float),
-               CAST(SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0)) AS float),
+               CAST(SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0)) AS float),
+               CAST(SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0)) AS float),
                CAST(CASE WHEN SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) = 0 THEN 0
-                    ELSE (SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0))) * 100 / SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) END AS float),
+                    ELSE (SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0))) * 100 / SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) END AS float),
                CASE WHEN @groupCase = 'ClienteDestinazioni' THEN CAST(NOTETESTATE.coddes AS varchar(10)) ELSE NULL END,
                CAST(SUM(CASE WHEN PROMO.progressivo IS NULL THEN 0 ELSE MOVMAG.qttotale END) AS float),
                CAST(SUM(CASE WHEN PROMO.progressivo IS NULL THEN 0 ELSE MOVMAG.qttotale * MOVMAG.prezzonetto END) AS float),
@@ -1537,8 +1538,8 @@ BEGIN
         FROM MOVMAG
         INNER JOIN ARTANAG ON ARTANAG.codiceint = MOVMAG.codiceintart
         LEFT JOIN NOTETESTATE ON NOTETESTATE.codiceordine = MOVMAG.codintord
-        LEFT JOIN (SELECT artforn.codiceintart, MAX(artforn.prezzoeuro) AS costo FROM artforn GROUP BY artforn.codiceintart) COSTI
-               ON COSTI.codiceintart = MOVMAG.codiceintart
+        LEFT JOIN artforn COSTO ON COSTO.codiceintart = MOVMAG.codiceintart
+               AND COSTO.codiceforn = (SELECT TOP 1 artforn.codiceforn FROM artforn WHERE artforn.codiceintart = MOVMAG.codiceintart ORDER BY artforn.dtultagg DESC)
         LEFT JOIN ARTLIST PROMO ON PROMO.codiceintart = MOVMAG.codiceintart AND PROMO.dal <= MOVMAG.data AND PROMO.al >= MOVMAG.data
         WHERE CONVERT(varchar(10), MOVMAG.data, 112) BETWEEN @inizio AND @fine AND MOVMAG.codazienda = @codiceAzienda
           AND (@magazzini = '***' OR '#' + @magazzini + '#' LIKE '%#' + MOVMAG.magazzino + '#%')
@@ -1581,17 +1582,17 @@ BEGIN
                MOVMAG.qttotale, CAST(MOVMAG.qttotale * MOVMAG.prezzonetto AS float),
                ARTANAG.famiglia, MOVMAG.codclifor, MOVMAG.magazzino, MOVMAG.codiceintart,
                CAST(ARTANAG.codreparto AS varchar(10)), CAST(ARTANAG.codreparto AS varchar(10)),
-               CAST(MOVMAG.qttotale * ISNULL(COSTI.costo, 0) AS float),
-               CAST(MOVMAG.qttotale * MOVMAG.prezzonetto - MOVMAG.qttotale * ISNULL(COSTI.costo, 0) AS float),
+               CAST(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0) AS float),
+               CAST(MOVMAG.qttotale * MOVMAG.prezzonetto - MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0) AS float),
                CAST(CASE WHEN MOVMAG.qttotale * MOVMAG.prezzonetto = 0 THEN 0
-                    ELSE (MOVMAG.qttotale * MOVMAG.prezzonetto - MOVMAG.qttotale * ISNULL(COSTI.costo, 0)) * 100 / (MOVMAG.qttotale * MOVMAG.prezzonetto) END AS float),
+                    ELSE (MOVMAG.qttotale * MOVMAG.prezzonetto - MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0)) * 100 / (MOVMAG.qttotale * MOVMAG.prezzonetto) END AS float),
                CAST(CASE WHEN PROMO.progressivo IS NULL THEN 0 ELSE MOVMAG.qttotale END AS float),
                CAST(CASE WHEN PROMO.progressivo IS NULL THEN 0 ELSE MOVMAG.qttotale * MOVMAG.prezzonetto END AS float),
                CAST(CASE WHEN PROMO.progressivo IS NULL THEN 0 ELSE 100 END AS float)
         FROM MOVMAG
         INNER JOIN ARTANAG ON ARTANAG.codiceint = MOVMAG.codiceintart
-        LEFT JOIN (SELECT artforn.codiceintart, MAX(artforn.prezzoeuro) AS costo FROM artforn GROUP BY artforn.codiceintart) COSTI
-               ON COSTI.codiceintart = MOVMAG.codiceintart
+        LEFT JOIN artforn COSTO ON COSTO.codiceintart = MOVMAG.codiceintart
+               AND COSTO.codiceforn = (SELECT TOP 1 artforn.codiceforn FROM artforn WHERE artforn.codiceintart = MOVMAG.codiceintart ORDER BY artforn.dtultagg DESC)
         LEFT JOIN ARTLIST PROMO ON PROMO.codiceintart = MOVMAG.codiceintart AND PROMO.dal <= MOVMAG.data AND PROMO.al >= MOVMAG.data
         WHERE CONVERT(varchar(10), MOVMAG.data, 112) BETWEEN @inizio AND @fine AND MOVMAG.codazienda = @codiceAzienda
           AND (@magazzini = '***' OR '#' + @magazzini + '#' LIKE '%#' + MOVMAG.magazzino + '#%')
@@ -1620,47 +1621,47 @@ BEGIN
     SET NOCOUNT ON;
     IF @filialeVisible = 1
     BEGIN
-        SELECT T.codclifor, T.coddes,
-               CAST(T.Totale AS decimal(18,2)), CAST(T.TotalePrecedente AS decimal(18,2)),
-               CAST(T.Reso AS decimal(18,2)), CAST(T.ResoPrecedente AS decimal(18,2)),
-               CAST(CASE WHEN T.Totale = 0 THEN 0 ELSE T.Reso * 100 / T.Totale END AS decimal(18,2)),
-               CAST(CASE WHEN T.TotalePrecedente = 0 THEN 0 ELSE T.ResoPrecedente * 100 / T.TotalePrecedente END AS decimal(18,2)),
-               T.agente, T.ragsoc, T.filiale,
-               CAST(CASE WHEN T.TotalePrecedente = 0 THEN 0 ELSE (T.Totale - T.TotalePrecedente) * 100 / T.TotalePrecedente END AS decimal(18,2))
-        FROM (SELECT NOTETESTATE.codclifor, NOTETESTATE.coddes, NOTETESTATE.agente, ANACLIFOR.ragsoc, ANACLIFORDES.ragsoc AS filiale,
-                     SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) AS Totale,
-                     SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) AS TotalePrecedente,
-                     SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat < 0 THEN -NOTETESTATE.TotFat ELSE 0 END) AS Reso,
-                     SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat < 0 THEN -NOTETESTATE.TotFat ELSE 0 END) AS ResoPrecedente
-              FROM NOTETESTATE
-              LEFT JOIN ANACLIFOR ON '1' + ANACLIFOR.codana = NOTETESTATE.codclifor
-              LEFT JOIN ANACLIFORDES ON '1' + ANACLIFORDES.codana = NOTETESTATE.codclifor AND ANACLIFORDES.progressivo = NOTETESTATE.coddes
-              WHERE ((CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine)
-                     OR (CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente))
-                AND (@codiceAgente = '' OR NOTETESTATE.agente = @codiceAgente)
-              GROUP BY NOTETESTATE.codclifor, NOTETESTATE.coddes, NOTETESTATE.agente, ANACLIFOR.ragsoc, ANACLIFORDES.ragsoc) T
-        ORDER BY T.codclifor, T.coddes
+        SELECT NOTETESTATE.codclifor, NOTETESTATE.coddes,
+               CAST(SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) AS decimal(18,2)),
+               CAST(SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) AS decimal(18,2)),
+               CAST(SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat < 0 THEN -NOTETESTATE.TotFat ELSE 0 END) AS decimal(18,2)),
+               CAST(SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat < 0 THEN -NOTETESTATE.TotFat ELSE 0 END) AS decimal(18,2)),
+               CAST(CASE WHEN SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) = 0 THEN 0
+                    ELSE SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat < 0 THEN -NOTETESTATE.TotFat ELSE 0 END) * 100 / SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) END AS decimal(18,2)),
+               CAST(CASE WHEN SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) = 0 THEN 0
+                    ELSE SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat < 0 THEN -NOTETESTATE.TotFat ELSE 0 END) * 100 / SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) END AS decimal(18,2)),
+               NOTETESTATE.agente, ANACLIFOR.ragsoc, ANACLIFORDES.ragsoc,
+               CAST(CASE WHEN SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) = 0 THEN 0
+                    ELSE (SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) - SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END)) * 100 / SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) END AS decimal(18,2))
+        FROM NOTETESTATE
+        LEFT JOIN ANACLIFOR ON '1' + ANACLIFOR.codana = NOTETESTATE.codclifor
+        LEFT JOIN ANACLIFORDES ON '1' + ANACLIFORDES.codana = NOTETESTATE.codclifor AND ANACLIFORDES.progressivo = NOTETESTATE.coddes
+        WHERE (CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine
+               OR CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente)
+          AND (@codiceAgente = '' OR NOTETESTATE.agente = @codiceAgente)
+        GROUP BY NOTETESTATE.codclifor, NOTETESTATE.coddes, NOTETESTATE.agente, ANACLIFOR.ragsoc, ANACLIFORDES.ragsoc
+        ORDER BY NOTETESTATE.codclifor, NOTETESTATE.coddes
         RETURN 0
     END
-    SELECT T.codclifor,
-           CAST(T.Totale AS decimal(18,2)), CAST(T.TotalePrecedente AS decimal(18,2)),
-           CAST(T.Reso AS decimal(18,2)), CAST(T.ResoPrecedente AS decimal(18,2)),
-           CAST(CASE WHEN T.Totale = 0 THEN 0 ELSE T.Reso * 100 / T.Totale END AS decimal(18,2)),
-           CAST(CASE WHEN T.TotalePrecedente = 0 THEN 0 ELSE T.ResoPrecedente * 100 / T.TotalePrecedente END AS decimal(18,2)),
-           T.agente, T.ragsoc,
-           CAST(CASE WHEN T.TotalePrecedente = 0 THEN 0 ELSE (T.Totale - T.TotalePrecedente) * 100 / T.TotalePrecedente END AS decimal(18,2))
-    FROM (SELECT NOTETESTATE.codclifor, NOTETESTATE.agente, ANACLIFOR.ragsoc,
-                 SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) AS Totale,
-                 SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) AS TotalePrecedente,
-                 SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat < 0 THEN -NOTETESTATE.TotFat ELSE 0 END) AS Reso,
-                 SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat < 0 THEN -NOTETESTATE.TotFat ELSE 0 END) AS ResoPrecedente
-          FROM NOTETESTATE
-          LEFT JOIN ANACLIFOR ON '1' + ANACLIFOR.codana = NOTETESTATE.codclifor
-          WHERE ((CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine)
-                 OR (CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente))
-            AND (@codiceAgente = '' OR NOTETESTATE.agente = @codiceAgente)
-          GROUP BY NOTETESTATE.codclifor, NOTETESTATE.agente, ANACLIFOR.ragsoc) T
-    ORDER BY T.codclifor
+    SELECT NOTETESTATE.codclifor,
+           CAST(SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) AS decimal(18,2)),
+           CAST(SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) AS decimal(18,2)),
+           CAST(SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat < 0 THEN -NOTETESTATE.TotFat ELSE 0 END) AS decimal(18,2)),
+           CAST(SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat < 0 THEN -NOTETESTATE.TotFat ELSE 0 END) AS decimal(18,2)),
+           CAST(CASE WHEN SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) = 0 THEN 0
+                ELSE SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat < 0 THEN -NOTETESTATE.TotFat ELSE 0 END) * 100 / SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) END AS decimal(18,2)),
+           CAST(CASE WHEN SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) = 0 THEN 0
+                ELSE SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat < 0 THEN -NOTETESTATE.TotFat ELSE 0 END) * 100 / SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) END AS decimal(18,2)),
+           NOTETESTATE.agente, ANACLIFOR.ragsoc,
+           CAST(CASE WHEN SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) = 0 THEN 0
+                ELSE (SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) - SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END)) * 100 / SUM(CASE WHEN CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente AND NOTETESTATE.TotFat >= 0 THEN NOTETESTATE.TotFat ELSE 0 END) END AS decimal(18,2))
+    FROM NOTETESTATE
+    LEFT JOIN ANACLIFOR ON '1' + ANACLIFOR.codana = NOTETESTATE.codclifor
+    WHERE (CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizio AND @fine
+           OR CONVERT(varchar(10), NOTETESTATE.data, 112) BETWEEN @inizioPrecedente AND @finePrecedente)
+      AND (@codiceAgente = '' OR NOTETESTATE.agente = @codiceAgente)
+    GROUP BY NOTETESTATE.codclifor, NOTETESTATE.agente, ANACLIFOR.ragsoc
+    ORDER BY NOTETESTATE.codclifor
     RETURN 0
 END
 GO
@@ -1676,18 +1677,18 @@ BEGIN
     SET NOCOUNT ON;
     SELECT CAST(DATEPART(hour, MOVMAG.data) AS varchar(2)),
            CAST(SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) AS float),
-           CAST(SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0)) AS float),
+           CAST(SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0)) AS float),
            CAST(SUM(MOVMAG.qttotale) AS float),
            COUNT(DISTINCT MOVMAG.codclifor),
-           CAST(SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0)) AS float),
+           CAST(SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0)) AS float),
            CAST(CASE WHEN SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) = 0 THEN 0
-                ELSE (SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0))) * 100 / SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) END AS float),
-           CAST(CASE WHEN SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0)) = 0 THEN 0
-                ELSE (SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0))) * 100 / SUM(MOVMAG.qttotale * ISNULL(COSTI.costo, 0)) END AS float),
-           MIN(MOVMAG.data)
+                ELSE (SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0))) * 100 / SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) END AS float),
+           CAST(CASE WHEN SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0)) = 0 THEN 0
+                ELSE (SUM(MOVMAG.qttotale * MOVMAG.prezzonetto) - SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0))) * 100 / SUM(MOVMAG.qttotale * ISNULL(COSTO.prezzoeuro, 0)) END AS float),
+           CAST(MIN(MOVMAG.data) AS datetime)
     FROM MOVMAG
-    LEFT JOIN (SELECT artforn.codiceintart, MAX(artforn.prezzoeuro) AS costo FROM artforn GROUP BY artforn.codiceintart) COSTI
-           ON COSTI.codiceintart = MOVMAG.codiceintart
+    LEFT JOIN artforn COSTO ON COSTO.codiceintart = MOVMAG.codiceintart
+           AND COSTO.codiceforn = (SELECT TOP 1 artforn.codiceforn FROM artforn WHERE artforn.codiceintart = MOVMAG.codiceintart ORDER BY artforn.dtultagg DESC)
     WHERE CONVERT(varchar(10), MOVMAG.data, 112) BETWEEN @dataInizio AND @dataFine
     GROUP BY CONVERT(varchar(10), MOVMAG.data, 112), DATEPART(hour, MOVMAG.data)
     ORDER BY MIN(MOVMAG.data)
