@@ -35,10 +35,10 @@ CREATE TABLE dbo.WorkStationStampantePredefinita (
 GO
 
 -- Read with SELECT * by position: Fields(0) codice, Fields(1) ragsociale, Fields(18) Database.
--- 72 columns with DATLIC: the licence-expiry check TimeLive (001 ControlloAttivazione.vb) uses DATLIC only
--- when the table has 72 columns or more, so the spare columns keep it in force.
+-- The licence-expiry check TimeLive (001 ControlloAttivazione.vb) reads DATLIC only when the table
+-- has 72 columns or more: the spare columns keep it in force.
 CREATE TABLE dbo.ANAZIENDA (
-    codice varchar(10) NOT NULL,
+    codice varchar(20) NOT NULL,
     ragsociale varchar(255) NULL,
     indirizzo varchar(255) NULL,
     cap varchar(10) NULL,
@@ -154,7 +154,7 @@ GO
 -- codice is '1' + ANACLIFOR.codana.
 CREATE TABLE dbo.CLIENTI (
     codice varchar(20) NULL,
-    codazienda varchar(10) NULL,
+    codazienda varchar(20) NULL,
     IDLinea float NULL,
     idtabtipodoc int NULL
 )
@@ -208,7 +208,7 @@ CREATE TABLE dbo.tabtipodoc (
 )
 GO
 
--- idtipodoc int: joined to tabtipodoc.id and read as int (S.4); S.3 reads ordinal 4 as the supplier code.
+-- idtipodoc int: joined to tabtipodoc.id and read as int.
 CREATE TABLE dbo.forlinee (
     id int IDENTITY(1,1) NOT NULL,
     StatoRecord varchar(10) NULL,
@@ -251,7 +251,7 @@ CREATE TABLE dbo.CAUCON (
 GO
 
 CREATE TABLE dbo.TABLISTINI (
-    codazienda varchar(10) NULL,
+    codazienda varchar(20) NULL,
     codice varchar(50) NULL,
     descrizione varchar(255) NULL,
     sconto1 int NULL,
@@ -312,7 +312,7 @@ CREATE TABLE dbo.ARTANAG (
     descrizione varchar(255) NULL,
     famiglia varchar(50) NULL,
     codreparto int NULL,
-    codazienda varchar(10) NULL,
+    codazienda varchar(20) NULL,
     unmisura varchar(10) NULL,
     codiva varchar(50) NULL,
     TipoArt varchar(10) NULL,
@@ -349,8 +349,8 @@ CREATE TABLE dbo.artforn (
 )
 GO
 
--- codlist (price list code, TABLISTINI.codice) is what Usp_ListinoArticolo / Usp_ListiniClienteArticolo select on;
--- rows with dal and al set are promotions.
+-- codlist (the price list, TABLISTINI.codice) is what Usp_ListinoArticolo and
+-- Usp_ListiniClienteArticolo select on; rows with dal and al set are promotions.
 CREATE TABLE dbo.ARTLIST (
     progressivo int IDENTITY(1,1) NOT NULL,
     codiceintart varchar(20) NULL,
@@ -371,7 +371,7 @@ CREATE TABLE dbo.ARTLIST (
 )
 GO
 
--- anno int as read (S.6); the callers filter it with a text parameter, which SQL Server converts.
+-- anno int as read; the callers filter it with a text parameter, which SQL Server converts.
 CREATE TABLE dbo.ARTTOTA (
     codiceintart varchar(20) NULL,
     magazzino varchar(50) NULL,
@@ -403,7 +403,7 @@ GO
 
 CREATE TABLE dbo.MANUCASSE (
     codiceintart varchar(20) NULL,
-    azienda varchar(10) NULL,
+    azienda varchar(20) NULL,
     data datetime NULL,
     operazione varchar(1) NULL,
     flagdhs varchar(1) NULL,
@@ -422,7 +422,7 @@ CREATE TABLE dbo.Magazzino (
     Indirizzo varchar(255) NULL,
     Cap varchar(10) NULL,
     Localita varchar(50) NULL,
-    CodiceAziendaProprietaria varchar(10) NULL,
+    CodiceAziendaProprietaria varchar(20) NULL,
     RagioneSocialeAzienda varchar(255) NULL,
     IndirizzoAzienda varchar(255) NULL,
     CapAzienda varchar(10) NULL,
@@ -442,7 +442,8 @@ CREATE TABLE dbo.Magazzino (
 )
 GO
 
--- Read with SELECT * by position (0..20): keep this column order. PuntoStop int (8 readers; S.13 reads it as bool).
+-- Read with SELECT * by position (0..20): keep this column order.
+-- PuntoStop int: eight readers take it as int, one as bool.
 CREATE TABLE dbo.MappaMagazzino (
     StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
@@ -469,7 +470,8 @@ CREATE TABLE dbo.MappaMagazzino (
 )
 GO
 
--- Read with SELECT * by position (0 id, 1 data). codcau is text as read (S.2), though S.cs compares it with numbers.
+-- Read with SELECT * by position (0 id, 1 data).
+-- codcau is text as read; GetMagazzini compares it with numbers, which SQL Server converts.
 CREATE TABLE dbo.MOVMAG (
     id int IDENTITY(1,1) NOT NULL,
     data datetime NULL,
@@ -502,7 +504,7 @@ CREATE TABLE dbo.MOVMAG (
     provv int NULL,
     qtconsegnata float NULL,
     qtnonconsegnata float NULL,
-    codazienda varchar(10) NULL,
+    codazienda varchar(20) NULL,
     qttotale float NULL,
     codintord float NULL,
     qtdaevadere float NULL,
@@ -523,7 +525,7 @@ CREATE TABLE dbo.MOVMAG (
 )
 GO
 
--- ColliXPallet int: five readers take it as int (S.9, S.10), two as double (S.9:358, S.15:76).
+-- ColliXPallet int: five readers take it as int, two as double.
 CREATE TABLE dbo.PartiteMagazzinoTestate (
     StatoRecord varchar(10) NULL,
     DataModifica datetime NULL,
@@ -607,7 +609,7 @@ CREATE TABLE dbo.Matricola (
 )
 GO
 
--- codintord float like the other order links (written as a double, S.13); S.10 reads it as int.
+-- codintord float as written and as in the other tables; two readers take it as double, two as int.
 CREATE TABLE dbo.tracciabilita (
     pgr int IDENTITY(1,1) NOT NULL,
     lotto varchar(50) NULL,
@@ -699,7 +701,7 @@ GO
 
 CREATE TABLE dbo.NOTETESTATE (
     codiceordine int IDENTITY(1,1) NOT NULL,
-    codazienda varchar(10) NULL,
+    codazienda varchar(20) NULL,
     data datetime NULL,
     numero int NULL,
     numeroalfa varchar(50) NULL,
@@ -759,7 +761,7 @@ GO
 
 CREATE TABLE dbo.IMPETESTATE (
     codiceordine int IDENTITY(1,1) NOT NULL,
-    codazienda varchar(10) NULL,
+    codazienda varchar(20) NULL,
     data datetime NULL,
     numero int NULL,
     numeroalfa varchar(50) NULL,
@@ -819,7 +821,7 @@ GO
 
 CREATE TABLE dbo.ORDINITESTATE (
     codiceordine int IDENTITY(1,1) NOT NULL,
-    codazienda varchar(10) NULL,
+    codazienda varchar(20) NULL,
     data datetime NULL,
     numero int NULL,
     numeroalfa varchar(50) NULL,
@@ -908,7 +910,7 @@ CREATE TABLE dbo.NOTEMOVIM (
     provv int NULL,
     qtconsegnata float NULL,
     qtnonconsegnata float NULL,
-    codazienda varchar(10) NULL,
+    codazienda varchar(20) NULL,
     qttotale float NULL,
     codintord float NULL,
     qtdaevadere float NULL,
@@ -957,7 +959,7 @@ CREATE TABLE dbo.IMPEMOVIM (
     provv int NULL,
     qtconsegnata float NULL,
     qtnonconsegnata float NULL,
-    codazienda varchar(10) NULL,
+    codazienda varchar(20) NULL,
     qttotale float NULL,
     codintord int NULL,
     qtdaevadere float NULL,
@@ -974,7 +976,7 @@ CREATE TABLE dbo.IMPEMOVIM (
 )
 GO
 
--- cartxstrato float: three readers take it as double (S.15, S.22), two as int (S.23).
+-- cartxstrato float: three readers take it as double, two as int.
 CREATE TABLE dbo.ORDINIMOVIM (
     id int IDENTITY(1,1) NOT NULL,
     data datetime NULL,
@@ -1006,7 +1008,7 @@ CREATE TABLE dbo.ORDINIMOVIM (
     provv int NULL,
     qtconsegnata float NULL,
     qtnonconsegnata float NULL,
-    codazienda varchar(10) NULL,
+    codazienda varchar(20) NULL,
     qttotale float NULL,
     codintord float NULL,
     qtdaevadere float NULL,
@@ -1032,7 +1034,7 @@ CREATE TABLE dbo.OrdineMultiploTestate (
     WorkstationUtente varchar(255) NULL,
     IDOrdineMultiploTestate bigint IDENTITY(1,1) NOT NULL,
     TipoDocumento varchar(50) NULL,
-    CodiceAzienda varchar(10) NULL,
+    CodiceAzienda varchar(20) NULL,
     DataDocumento datetime NULL,
     Numero int NULL,
     NumeroAlfa varchar(50) NULL,
@@ -1083,7 +1085,7 @@ CREATE TABLE dbo.OrdineMultiploMovimenti (
     WorkstationUtente varchar(255) NULL,
     IDOrdineMultiploMovimenti bigint IDENTITY(1,1) NOT NULL,
     IDOrdineMultiploTestate bigint NULL,
-    CodiceAzienda varchar(10) NULL,
+    CodiceAzienda varchar(20) NULL,
     Data datetime NULL,
     CodiceInternoArticolo varchar(20) NULL,
     CodiceArticolo varchar(50) NULL,
@@ -1144,7 +1146,8 @@ CREATE TABLE dbo.Gruppo (
 )
 GO
 
--- IDUtente is given by the user management program (LanteVan's ModSPLock takes MAX + 1); no code here inserts users.
+-- IDUtente is given by the user management program (ModSPLock's MAX + 1); no code here inserts
+-- users.
 -- Utente and Password are encrypted; connessione '*' blocks the login.
 CREATE TABLE dbo.Utente (
     IDUtente int NOT NULL,
@@ -1157,14 +1160,16 @@ CREATE TABLE dbo.Utente (
     DataUltimoAccesso datetime NULL,
     NumeroAccessi int NULL,
     Livello float NULL,
-    Azienda varchar(10) NULL,
+    Azienda varchar(20) NULL,
     WorkstationUtente varchar(255) NULL,
     PRIMARY KEY (IDUtente)
 )
 GO
 
--- Read with SELECT * by position: Fields(10) is programmaesterno (the encrypted command): keep this column order.
--- IDGruppo and IDUtente are text, as read (S.28); the filters compare them with numbers, which SQL Server converts.
+-- Read with SELECT * by position: Fields(10) is programmaesterno (the encrypted command), so keep
+-- this column order.
+-- IDGruppo and IDUtente are text, as read; the filters compare them with numbers, which SQL Server
+-- converts.
 CREATE TABLE dbo.Menu (
     IDMenu int NOT NULL,
     IDMenuPadre int NULL,
@@ -1263,7 +1268,7 @@ GO
 -- callers read, computed from the tables above). Parameters take the types the callers send.
 -- ============================================================================================
 
--- Price of one article for a price list at a date (S.5 GetListinoArticolo, first row read):
+-- Price of one article for a price list at a date (GetListinoArticolo, first row read):
 -- codiceintart, prezzoeuro, sconto1..5, progressivo. A row for the customer wins over a general
 -- one, a promotion (dal and al set) over a standing price. @promo: -1 leaves promotions out,
 -- 1 takes them in, 0 takes only promotions. An empty @listino means any price list.
@@ -1294,7 +1299,7 @@ BEGIN
 END
 GO
 
--- Every price list row valid for the article and the customer at a date (S.5 GetListiniArticolo):
+-- Every price list row valid for the article and the customer at a date (GetListiniArticolo):
 -- price list description, codiceintart, price list code, prezzoeuro, sconto1..5 as int, progressivo.
 CREATE PROCEDURE dbo.Usp_ListiniClienteArticolo
     @codiceInternoArticolo nvarchar(50),
@@ -1317,7 +1322,7 @@ BEGIN
 END
 GO
 
--- Cut lines (S.13 GetTotaleTagli counts the rows): the lines of the commitment (IMPEMOVIM,
+-- Cut lines (GetTotaleTagli counts the rows): the lines of the commitment (IMPEMOVIM,
 -- codintord = @codiceImpegno) that the note (NOTEMOVIM, codintord = @codiceNota) delivers short
 -- or not at all.
 CREATE PROCEDURE dbo.Usp_ListaTaglio
@@ -1339,7 +1344,7 @@ BEGIN
 END
 GO
 
--- Note headers of the period for the supplier (S.27 GetNoteTestateExporter): row number (the
+-- Note headers of the period for the supplier (GetNoteTestateExporter): row number (the
 -- note's codiceordine), order, supplier's delivery note, its date, delivery date, then code,
 -- name, town, cap, address, province of the customer and of the destination.
 CREATE PROCEDURE dbo.Usp_NoteTestateExporter
@@ -1368,7 +1373,7 @@ BEGIN
 END
 GO
 
--- Lines of one note (S.27 GetNoteMovimentiExporter): row number (line id), supplier's article
+-- Lines of one note (GetNoteMovimentiExporter): row number (line id), supplier's article
 -- code, description, total pieces, packages, unit of measure.
 CREATE PROCEDURE dbo.Usp_NoteMovimentiExporter
     @codiceOrdine nvarchar(50),
@@ -1388,7 +1393,7 @@ END
 GO
 
 -- Note lines of the period for the supplier, one row per line with header, customer and
--- destination (S.27 GetNoteExporter, 32 columns). @tipoRiga, when not empty, keeps the lines of
+-- destination (GetNoteExporter, 32 columns). @tipoRiga, when not empty, keeps the lines of
 -- that line causal (CauRig).
 CREATE PROCEDURE dbo.Usp_NoteExporter
     @dataInizio datetime,
@@ -1429,7 +1434,7 @@ END
 GO
 
 -- Customers of the company (CLIENTI), of the supplier when one is given (fordes), with their
--- agent (S.27 GetAnagraficaClientiExporter, 10 text columns).
+-- agent (GetAnagraficaClientiExporter, 10 text columns).
 CREATE PROCEDURE dbo.Usp_AnagraficaClientiExporter
     @codiceFornitore nvarchar(50),
     @codiceAzienda nvarchar(50)
@@ -1448,7 +1453,7 @@ END
 GO
 
 -- Sales statistics over the warehouse movements (MOVMAG) of the company in the period
--- (S.29 GetStatisticaVendita). @inizio/@fine come as 'yyyyMMdd', both days included. @magazzini
+-- (GetStatisticaVendita). @inizio/@fine come as 'yyyyMMdd', both days included. @magazzini
 -- is '***' (every warehouse) or the warehouse names joined by '#'. @codiceFornitore, when not
 -- empty, keeps the articles the supplier delivers (artforn). Prezzo is the sold value
 -- (qttotale * prezzonetto), Costo the quantity at the purchase price of the article's supplier
@@ -1604,7 +1609,7 @@ BEGIN
 END
 GO
 
--- Notes per customer: this period against the previous one (S.29 GetStatisticheNoteCliente).
+-- Notes per customer: this period against the previous one (GetStatisticheNoteCliente).
 -- Totale is the sum of the notes' TotFat at or above zero, Reso the sum of those below zero
 -- (returns), both as decimal; percentages of returns on sales and the increase on the previous
 -- period. With @filialeVisible = 1 the rows are per destination as well: coddes at 1 and its
@@ -1666,7 +1671,7 @@ BEGIN
 END
 GO
 
--- Sales per hour of day over the movements of the period (S.30 GetStatisticaOraria): hour band,
+-- Sales per hour of day over the movements of the period (GetStatisticaOraria): hour band,
 -- sold value, cost, quantity, customers (int), revenue, margin % on the sold value, mark-up %
 -- on the cost, first movement of the band. One row per day and hour.
 CREATE PROCEDURE dbo.Usp_StatisticaOraria
