@@ -163,7 +163,8 @@ namespace SqlServerStandIn
                 string name = nameLen == 0xFFFF ? ProcName(rd.UShort()) : rd.Chars(nameLen);
                 rd.UShort();   // option flags
                 var ps = new List<Param>();
-                while (!rd.End && rd.Peek is not (0x80 or 0xFE or 0xFF)) ps.Add(rd.Param());
+                try { while (!rd.End && rd.Peek is not (0x80 or 0xFE or 0xFF)) ps.Add(rd.Param()); }
+                catch (SqlError e) { w.Error(e.Number, e.Severity, e.Message); w.Final(0xFE, TdsWriter.DoneError); break; }
                 bool more = !rd.End; if (more) rd.Byte();
                 RunProc(w, name, ps);
                 w.Final(0xFE, more ? TdsWriter.DoneMore : (ushort)0);
