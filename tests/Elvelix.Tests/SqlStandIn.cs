@@ -1,0 +1,67 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using System.Windows.Forms;
+using Xunit;
+
+namespace Elvelix.Tests
+{
+    /// <summary>Starts the SQL Server stand-in (stubs/SqlServerStandIn) on a free port with a fresh database
+    /// from database/evnorel.sql, for the tests of the collection "sql".</summary>
+    public sealed class SqlStandIn : IDisposable
+    {
+        public static readonly string Root = FindRoot();
+        readonly Process process;
+        public string ConnectionString { get; }
+
+        public SqlStandIn()
+        {
+            var psi = new ProcessStartInfo("dotnet",
+                $"\"{Path.Combine(Root, "stubs/SqlServerStandIn/bin/SqlServerStandIn.dll")}\" 0 \"{Path.Combine(Root, "database/evnorel.sql")}\"")
+            { UseShellExecute = false, RedirectStandardOutput = true };
+            process = Process.Start(psi);
+            string line = process.StandardOutput.ReadLine() ?? throw new InvalidOperationException("the SQL Server stand-in did not start");
+            string port = line.Substring(line.LastIndexOf(':') + 1);
+            ConnectionString = $"Data Source=127.0.0.1,{port};Initial Catalog=evnorel;User ID=sa;Password=sa;Pooling=false";
+        }
+
+        static string FindRoot()
+        {
+            var dir = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory);
+            while (!File.Exists(Path.Combine(dir.FullName, "Evnorel.slnx"))) dir = dir.Parent;
+            return dir.FullName;
+        }
+
+        public void Dispose()
+        {
+            try { process.Kill(); } catch (InvalidOperationException) { }
+        }
+    }
+
+    [CollectionDefinition("sql")]
+    public class SqlCollection : ICollectionFixture<SqlStandIn> { }
+
+    /// <summary>Answers the message boxes that the code under test shows (Logs.LogFile with showMessageBox):
+    /// while it lives, every message box that opens is closed and its text recorded.</summary>
+    public sealed class MessageBoxes : IDisposable
+    {
+        readonly System.Threading.Timer timer;
+        public readonly System.Collections.Concurrent.ConcurrentQueue<string> Texts = new System.Collections.Concurrent.ConcurrentQueue<string>();
+
+        public MessageBoxes()
+        {
+            timer = new System.Threading.Timer(_ =>
+            {
+                foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.GetType().Name == "MessageBoxForm").ToList())
+                    f.BeginInvoke((Action)(() => { Texts.Enqueue(MessageText(f)); f.Close(); }));
+            }, null, 200, 200);
+        }
+
+        static string MessageText(Form f) =>
+            f.GetType().GetField("msgbox_text", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)?.GetValue(f) as string ?? f.Text;
+
+        public void Dispose() => timer.Dispose();
+    }
+}
