@@ -8,8 +8,9 @@ namespace Elvelix.Tests
     [Collection("sql")]
     public class DatabaseMaintenanceTests
     {
+        readonly SqlStandIn sql;
         readonly SqlServerService service;
-        public DatabaseMaintenanceTests(SqlStandIn sql) => service = new SqlServerService("01", sql.ConnectionString);
+        public DatabaseMaintenanceTests(SqlStandIn sql) { this.sql = sql; service = new SqlServerService("01", sql.ConnectionString); }
 
         [Fact]
         public void UpdateDatabaseRunsEachGoBatchAndEsisteTabellaFindsTheTable()
@@ -22,11 +23,9 @@ namespace Elvelix.Tests
         [Fact]
         public void AFailingStatementIsAnsweredWithTheMessageBox()
         {
-            using (var boxes = new MessageBoxes())
-            {
-                service.AllineaDts("ProceduraCheNonEsiste");
-                Assert.Contains("non allineata", string.Join("|", boxes.Texts));
-            }
+            sql.Messages.Take();
+            service.AllineaDts("ProceduraCheNonEsiste");
+            Assert.Contains("non allineata", sql.Messages.Take());
         }
     }
 }

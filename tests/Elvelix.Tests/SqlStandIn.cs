@@ -15,6 +15,8 @@ namespace Elvelix.Tests
         public static readonly string Root = FindRoot();
         readonly Process process;
         public string ConnectionString { get; }
+        /// <summary>The message boxes shown while the tests run, answered so that none blocks.</summary>
+        public readonly MessageBoxes Messages = new MessageBoxes();
 
         public SqlStandIn()
         {
@@ -36,6 +38,7 @@ namespace Elvelix.Tests
 
         public void Dispose()
         {
+            Messages.Dispose();
             try { process.Kill(); } catch (InvalidOperationException) { }
         }
     }
@@ -48,19 +51,27 @@ namespace Elvelix.Tests
     public sealed class MessageBoxes : IDisposable
     {
         readonly System.Threading.Timer timer;
-        public readonly System.Collections.Concurrent.ConcurrentQueue<string> Texts = new System.Collections.Concurrent.ConcurrentQueue<string>();
+        readonly System.Collections.Concurrent.ConcurrentQueue<string> texts = new System.Collections.Concurrent.ConcurrentQueue<string>();
 
         public MessageBoxes()
         {
             timer = new System.Threading.Timer(_ =>
             {
                 foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.GetType().Name == "MessageBoxForm").ToList())
-                    f.BeginInvoke((Action)(() => { Texts.Enqueue(MessageText(f)); f.Close(); }));
+                    f.BeginInvoke((Action)(() => { texts.Enqueue(MessageText(f)); f.Close(); }));
             }, null, 200, 200);
         }
 
         static string MessageText(Form f) =>
             f.GetType().GetField("msgbox_text", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)?.GetValue(f) as string ?? f.Text;
+
+        /// <summary>The texts of the message boxes answered since the last call.</summary>
+        public string Take()
+        {
+            var all = new System.Collections.Generic.List<string>();
+            while (texts.TryDequeue(out string t)) all.Add(t);
+            return string.Join("|", all);
+        }
 
         public void Dispose() => timer.Dispose();
     }
