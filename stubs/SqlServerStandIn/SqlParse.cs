@@ -62,7 +62,7 @@ namespace SqlServerStandIn
             "as","insert","update","delete","set","into","values","with","is","null","like","in","between","case","when","then","else",
             "end","exists","distinct","top","by","asc","desc","declare","if","begin","return","exec","execute","outer","use","create",
             "drop","alter","go","print","while","option","all","except","intersect","collate" };
-        readonly List<Tok> t; int p;
+        readonly List<Tok> t; int p, parens;
         readonly string src;
 
         SqlParser(string text) { src = text; t = Lex(text); }
@@ -316,7 +316,7 @@ namespace SqlServerStandIn
         // ---- queries ----
         public Sel Query()
         {
-            Expect("select"); var q = new Sel();
+            Expect("select"); var q = new Sel(); int outerParens = parens; parens = 0;
             if (Kw("distinct")) q.Distinct = true; else Kw("all");
             if (Kw("top")) { q.Top = Op("(") ? ExprClose() : Primary(); Kw("percent"); }
             do
@@ -347,8 +347,11 @@ namespace SqlServerStandIn
                     var s = Source(j);
                     if (j is "join" or "left join") { Expect("on"); s = s with { On = Expr() }; }
                     q.From.Add(s);
+                    while (parens > 0 && Op(")")) parens--;
                 }
             }
+            if (parens > 0) throw Near();
+            parens = outerParens;
             if (Kw("where")) q.Where = Expr();
             if (Kw("group")) { Expect("by"); do q.Group.Add(Expr()); while (Op(",")); }
             if (Kw("having")) q.Having = Expr();
@@ -367,6 +370,7 @@ namespace SqlServerStandIn
         Src Source(string? join)
         {
             Src s;
+            while (Cur.Text == "(" && Cur.Kind == TK.Op && !IsKw("select", 1)) { p++; parens++; }   // Access-style ((a JOIN b ON ..) JOIN c ON ..)
             if (Op("(")) { var q = Query(); Expect(")"); s = new Src(null, q, null, join, null); }
             else
             {
