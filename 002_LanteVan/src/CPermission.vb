@@ -101,7 +101,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
                 If LCase(Tmp) = LCase(UserName) Then
 
-                    If IsDBNull(oRs("password").Value) Or oRs("password").Value = "" Then
+                    If IsDBNull(oRs("password").Value) OrElse oRs("password").Value = "" Then
                         
                         Do
                             
@@ -131,7 +131,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
                     VerifyUser = -2
 
-                    If (LCase(TmpPwd) = LCase(Password) And TmpPwd <> "" And (IsDBNull(oRs("connessione").Value) Or oRs("connessione").Value <> "*")) Then
+                    If (LCase(TmpPwd) = LCase(Password) And TmpPwd <> "" And (IsDBNull(oRs("connessione").Value) OrElse oRs("connessione").Value <> "*")) Then
 
                         'Verify the permission
                         VerifyUser = oRs("IDUtente").Value
