@@ -355,7 +355,7 @@ namespace Elvelix.DataServices
                                 item.MenuProgramma.DescrizioneRidotta = reader[3] as string;
                                 item.MenuProgramma.ProgrammaEsterno = reader[4] as String;
                                 item.MenuProgramma.Livello = reader[5] as double? == null ? 0 : (double)reader[5];
-                                if (item.MenuProgramma.IDGruppo != null) item.MenuProgramma.IDGruppo = (reader[6] as String).Trim();
+                                if (reader[6] is string) item.MenuProgramma.IDGruppo = (reader[6] as String).Trim();
                                 item.MenuProgramma.IDMenuPadre = reader[7] as int? == null ? 0 : (int)reader[7];
                                 item.MenuProgramma.Descrizione = reader[8] as String;
 
