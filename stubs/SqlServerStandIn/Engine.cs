@@ -33,6 +33,7 @@ namespace SqlServerStandIn
                     foreach (var st in SqlParser.ParseBatch(r.GetString(0)))
                         if (st is CreateTableSt ct) Tables[ct.Name] = new TableDef(ct.Name, ct.Cols);
                         else if (st is CreateProcSt cp) Procs[cp.Name] = cp;
+                        else if (st is AlterAddSt aa) Tables[aa.Table].Cols.AddRange(aa.Cols);
             }
         }
 
@@ -54,12 +55,17 @@ namespace SqlServerStandIn
     {
         readonly Engine en;
         public string Database { get; set; } = "master";
+        bool fmtOnly;                                           // SET FMTONLY ON: result shapes only, nothing run
         internal Session(Engine en) { this.en = en; }
         public void Dispose() { }
 
         sealed class Ctx
         {
-            public readonly Dictionary<string, (SqlType Type, object? Value)> Vars = new();
+            public readonly Dictionary<string, (SqlType Type, object? Value)> Vars = new()
+            {
+                ["@@trancount"] = (new(SqlKind.Int), 0L), ["@@rowcount"] = (new(SqlKind.Int), 0L), ["@@spid"] = (new(SqlKind.SmallInt), 51L),
+                ["@@version"] = (new(SqlKind.NVarChar, 300), "Microsoft SQL Server stand-in (SQLite)"), ["@@error"] = (new(SqlKind.Int), 0L)
+            };
             public bool NoCount, Returned; public int ReturnValue;
         }
 
@@ -124,7 +130,9 @@ namespace SqlServerStandIn
                     if (e.RetVar != null) c.Vars[e.RetVar.ToLowerInvariant()] = (new SqlType(SqlKind.Int), (long)ret);
                     break;
                 default:
-                    foreach (var r in Simple(st, c, batch)) yield return r;
+                    List<Result> res;
+                    lock (en.Gate) res = Simple(st, c, batch);     // translation and run see one state of the database
+                    foreach (var r in res) { if (r is Done { HasCount: true } d) c.Vars["@@rowcount"] = (new SqlType(SqlKind.Int), d.Count); yield return r; }
                     break;
             }
         }
@@ -137,7 +145,9 @@ namespace SqlServerStandIn
             switch (st)
             {
                 case NoOpSt: res.Add(NoCount); break;
-                case NoCountSt n: c.NoCount = n.On; res.Add(NoCount); break;
+                case OptionSt o:
+                    if (o.Name == "nocount") c.NoCount = o.On; else fmtOnly = o.On;
+                    res.Add(NoCount); break;
                 case UseSt u: Database = u.Db; res.Add(NoCount); break;
                 case ReturnSt r: c.ReturnValue = r.E == null ? 0 : Convert.ToInt32(SqlFunctions.FromDb(Eval(r.E, c), new SqlType(SqlKind.Int)) ?? 0); c.Returned = true; break;
                 case DeclareSt d:
@@ -148,7 +158,12 @@ namespace SqlServerStandIn
                     var vt = c.Vars.TryGetValue(s.Var.ToLowerInvariant(), out var old) ? old.Type : throw new SqlError($"Must declare the scalar variable \"{s.Var}\".", 137);
                     c.Vars[s.Var.ToLowerInvariant()] = (vt, SqlFunctions.ToDb(Eval(s.E, c), vt)); res.Add(NoCount); break;
                 case SelectSt q: Query(q.Q, c, res); break;
-                case CreateTableSt ct: CreateTable(ct, batch); res.Add(NoCount); break;
+                case CreateTableSt ct: CreateTable(ct); res.Add(NoCount); break;
+                case AlterAddSt aa:
+                    var at = Tr(c).Table(aa.Table);
+                    foreach (var col in aa.Cols) Wrap(() => en.Raw($"ALTER TABLE {SqlTranslator.Q(at.Name)} ADD COLUMN {ColumnSql(col, false)}"));
+                    en.Raw("UPDATE ss_catalog SET definition = definition || char(10) || @d WHERE name = @n", ("@n", at.Name), ("@d", aa.Text));
+                    at.Cols.AddRange(aa.Cols); res.Add(NoCount); break;
                 case CreateProcSt cp:
                     lock (en.Gate)
                     {
@@ -166,7 +181,7 @@ namespace SqlServerStandIn
                         en.Raw("DELETE FROM ss_catalog WHERE name=@n", ("@n", name));
                     }
                     res.Add(NoCount); break;
-                default: res.Add(new Done(Modify(st, c), !c.NoCount)); break;
+                default: res.Add(new Done(fmtOnly ? 0 : Modify(st, c), !c.NoCount)); break;
             }
             return res;
         }
@@ -182,7 +197,7 @@ namespace SqlServerStandIn
                 {
                     using var cmd = Command(plan.Sql, tr.Used, c);
                     using var r = cmd.ExecuteReader();
-                    while (r.Read()) { var row = new object?[r.FieldCount]; for (int i = 0; i < row.Length; i++) row[i] = r.IsDBNull(i) ? null : r.GetValue(i); rows.Add(row); }
+                    while (!fmtOnly && r.Read()) { var row = new object?[r.FieldCount]; for (int i = 0; i < row.Length; i++) row[i] = r.IsDBNull(i) ? null : r.GetValue(i); rows.Add(row); }
                     return 0;
                 });
             var types = plan.Types.Select((t, i) => t ?? SqlFunctions.Guess(rows.Select(r => r[i]))).ToList();
@@ -202,9 +217,12 @@ namespace SqlServerStandIn
         object? Eval(Ex e, Ctx c)
         {
             if (e is Lit { Type: null, Sql: "NULL" }) return null;
-            var tr = Tr(c); var q = new Sel(); q.Items.Add((e, null));
-            var plan = tr.Select(q, null);
-            lock (en.Gate) return Wrap(() => { using var cmd = Command(plan.Sql, tr.Used, c); var v = cmd.ExecuteScalar(); return v is DBNull ? null : v; });
+            var q = new Sel(); q.Items.Add((e, null));
+            lock (en.Gate)
+            {
+                var tr = Tr(c); var plan = tr.Select(q, null);
+                return Wrap(() => { using var cmd = Command(plan.Sql, tr.Used, c); var v = cmd.ExecuteScalar(); return v is DBNull ? null : v; });
+            }
         }
 
         long Modify(St st, Ctx c)
@@ -253,18 +271,19 @@ namespace SqlServerStandIn
 
         static string Store(string value, SqlType t) => SqlTypes.IsDate(t) ? $"ss_dt({value}{(t.Kind == SqlKind.Date ? ", 1" : "")})" : value;
 
-        void CreateTable(CreateTableSt ct, string? batch)
+        string ColumnSql(ColDef col, bool hasId)
         {
-            var parts = new List<string>();
+            var s = SqlTranslator.Q(col.Name) + " " + (col.Identity ? "INTEGER PRIMARY KEY AUTOINCREMENT" : SqlTypes.Decl(col.Type));
+            if (col.NotNull && !col.Identity) s += " NOT NULL";
+            if (col.Pk && !col.Identity) s += hasId ? " UNIQUE" : " PRIMARY KEY";
+            if (col.Default != null) s += " DEFAULT (" + Store(new SqlTranslator(en.Tables, _ => null, Database).E(col.Default, null), col.Type) + ")";
+            return s;
+        }
+
+        void CreateTable(CreateTableSt ct)
+        {
             bool hasId = ct.Cols.Any(x => x.Identity);
-            foreach (var col in ct.Cols)
-            {
-                var s = SqlTranslator.Q(col.Name) + " " + (col.Identity ? "INTEGER PRIMARY KEY AUTOINCREMENT" : SqlTypes.Decl(col.Type));
-                if (col.NotNull && !col.Identity) s += " NOT NULL";
-                if (col.Pk && !col.Identity) s += hasId ? " UNIQUE" : " PRIMARY KEY";
-                if (col.Default != null) s += " DEFAULT (" + Store(new SqlTranslator(en.Tables, _ => null, Database).E(col.Default, null), col.Type) + ")";
-                parts.Add(s);
-            }
+            var parts = ct.Cols.Select(col => ColumnSql(col, hasId)).ToList();
             if (ct.Pk.Count > 0 && !(hasId && ct.Pk.Count == 1 && ct.Cols.First(x => x.Identity).Name.Equals(ct.Pk[0], StringComparison.OrdinalIgnoreCase)))
                 parts.Add((hasId ? "UNIQUE (" : "PRIMARY KEY (") + string.Join(", ", ct.Pk.Select(SqlTranslator.Q)) + ")");
             lock (en.Gate)
@@ -281,7 +300,7 @@ namespace SqlServerStandIn
         SqliteCommand Command(string sql, IEnumerable<string> used, Ctx c)
         {
             var cmd = new SqliteCommand(sql, en.Db);
-            foreach (var v in used) cmd.Parameters.AddWithValue(v, c.Vars.TryGetValue(v, out var x) ? x.Value ?? DBNull.Value : DBNull.Value);
+            foreach (var v in used) cmd.Parameters.AddWithValue(SqlTranslator.PName(v), c.Vars.TryGetValue(v, out var x) ? x.Value ?? DBNull.Value : DBNull.Value);
             return cmd;
         }
 

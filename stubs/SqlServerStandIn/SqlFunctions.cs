@@ -78,6 +78,7 @@ namespace SqlServerStandIn
             c.CreateFunction("ss_dt", (object? v, long dateOnly) => Dt(v, dateOnly != 0), true);
             c.CreateFunction("ss_objname", (string? n) => n?.Split('.')[^1].Trim('[', ']'), true);
             c.CreateFunction("ss_right", (string? s, long? n) => s == null || n == null ? null : n >= s.Length ? s : s.Substring(s.Length - (int)Math.Max(0, n.Value)), true);
+            c.CreateFunction("ss_text", (object? v) => v switch { null or DBNull => null, double d => d == Math.Floor(d) && Math.Abs(d) < 1e15 ? ((long)d).ToString(Inv) : d.ToString("R", Inv), byte[] b => Encoding.UTF8.GetString(b), _ => Convert.ToString(v, Inv) }, true);
             c.CreateFunction("like", (string? p, string? v) => p == null || v == null ? (bool?)null : Like(p, v), true);
             c.CreateFunction("ss_datepart", (string p, object? v) =>
             {

@@ -42,7 +42,7 @@ namespace SqlServerStandIn
     sealed record DeleteSt(string Table, Ex? Where) : St;
     sealed record SetVarSt(string Var, Ex E) : St;
     sealed record DeclareSt(List<(string Var, SqlType Type, Ex? Init)> Vars) : St;
-    sealed record NoCountSt(bool On) : St;
+    sealed record OptionSt(string Name, bool On) : St;                   // SET NOCOUNT / FMTONLY
     sealed record NoOpSt : St;
     sealed record IfSt(Ex Cond, St Then, St? Else) : St;
     sealed record BlockSt(List<St> Body) : St;
@@ -53,6 +53,7 @@ namespace SqlServerStandIn
     sealed record CreateTableSt(string Name, List<ColDef> Cols, List<string> Pk, string Text) : St;
     sealed record ProcParam(string Name, SqlType Type, Ex? Default, bool Output);
     sealed record CreateProcSt(string Name, List<ProcParam> Params, List<St> Body) : St;
+    sealed record AlterAddSt(string Table, List<ColDef> Cols, string Text) : St;
     sealed record DropSt(bool Proc, string Name, bool IfExists) : St;
 
     sealed class SqlParser
@@ -193,6 +194,12 @@ namespace SqlServerStandIn
             if (Kw("use")) return new UseSt(Name());
             if (Kw("print")) { Expr(); return new NoOpSt(); }
             if (Kw("create")) return Create();
+            if (Kw("alter"))
+            {
+                int start = t[p - 1].Pos; Expect("table"); var tb = ObjName(); Expect("add"); var cols = new List<ColDef>();
+                do cols.Add(Column()); while (Op(","));
+                return new AlterAddSt(tb, cols, src[start..Cur.Pos]);
+            }
             if (Kw("drop"))
             {
                 bool proc = Kw("procedure") || Kw("proc"); if (!proc) Expect("table");
@@ -213,7 +220,8 @@ namespace SqlServerStandIn
             { while (Cur.Kind == TK.Id && (IsKw("isolation") || IsKw("level") || IsKw("read") || IsKw("committed") || IsKw("uncommitted") || IsKw("repeatable") || IsKw("serializable") || IsKw("snapshot"))) p++; return new NoOpSt(); }
             bool on = IsKw("on"); Op("-");
             if (Cur.Kind is TK.Id or TK.Num or TK.Str or TK.NStr) p++; else throw Near();
-            return names.Count == 1 && names[0].Equals("nocount", StringComparison.OrdinalIgnoreCase) ? new NoCountSt(on) : new NoOpSt();
+            var nm = names[0].ToLowerInvariant();
+            return names.Count == 1 && nm is "nocount" or "fmtonly" ? new OptionSt(nm, on) : new NoOpSt();
         }
 
         St Insert()
@@ -257,20 +265,7 @@ namespace SqlServerStandIn
                     if (Kw("constraint")) Name();
                     if (Kw("primary")) { Expect("key"); Kw("clustered"); Kw("nonclustered"); pk.AddRange(ColList()); Options(); continue; }
                     if (Kw("unique")) { Kw("clustered"); Kw("nonclustered"); ColList(); Options(); continue; }
-                    var cn = Name(); var ty = Type(); bool id = false, nn = false, cpk = false; Ex? def = null;
-                    while (true)
-                    {
-                        if (Kw("identity")) { id = true; if (Op("(")) { Expr(); Expect(","); Expr(); Expect(")"); } }
-                        else if (Kw("not")) { Expect("null"); nn = true; }
-                        else if (Kw("null")) { }
-                        else if (Kw("constraint")) Name();
-                        else if (Kw("default")) def = Unary();
-                        else if (Kw("primary")) { Expect("key"); Kw("clustered"); Kw("nonclustered"); cpk = true; }
-                        else if (Kw("unique")) { Kw("clustered"); Kw("nonclustered"); }
-                        else if (Kw("collate")) Name();
-                        else break;
-                    }
-                    cols.Add(new ColDef(cn, ty, id, nn, def, cpk));
+                    cols.Add(Column());
                 } while (Op(","));
                 Expect(")"); Options();
                 return new CreateTableSt(name, cols, pk, src[start..Cur.Pos]);
@@ -291,6 +286,23 @@ namespace SqlServerStandIn
                 return new CreateProcSt(name, ps, body);
             }
             throw Near();
+        }
+
+        ColDef Column()
+        {
+            var cn = Name(); var ty = Type(); bool id = false, nn = false, cpk = false; Ex? def = null;
+            while (true)
+            {
+                if (Kw("identity")) { id = true; if (Op("(")) { Expr(); Expect(","); Expr(); Expect(")"); } }
+                else if (Kw("not")) { Expect("null"); nn = true; }
+                else if (Kw("null")) { }
+                else if (Kw("constraint")) Name();
+                else if (Kw("default")) def = Unary();
+                else if (Kw("primary")) { Expect("key"); Kw("clustered"); Kw("nonclustered"); cpk = true; }
+                else if (Kw("unique")) { Kw("clustered"); Kw("nonclustered"); }
+                else if (Kw("collate")) Name();
+                else return new ColDef(cn, ty, id, nn, def, cpk);
+            }
         }
 
         List<string> ColList() { Expect("("); var l = new List<string>(); do { l.Add(Name()); if (!Kw("asc")) Kw("desc"); } while (Op(",")); Expect(")"); return l; }

@@ -59,6 +59,7 @@ namespace SqlServerStandIn
         public readonly HashSet<string> Used = new();
         public SqlTranslator(Dictionary<string, TableDef> tables, Func<string, SqlType?> varType, string db) { this.tables = tables; this.varType = varType; this.db = db; }
 
+        public static string PName(string v) => "@" + v.Replace("@", "_");
         public static string Q(string id) => "[" + id.Replace("]", "") + "]";
         public TableDef Table(string name) => tables.TryGetValue(name, out var t) ? t : throw new SqlError($"Invalid object name '{name}'.", 208);
 
@@ -132,7 +133,7 @@ namespace SqlServerStandIn
             var n = name.ToLowerInvariant();
             if (n == "@@identity") return "last_insert_rowid()";
             if (varType(n) == null && !Used.Contains(n)) throw new SqlError($"Must declare the scalar variable \"{name}\".", 137);
-            Used.Add(n); return n;
+            Used.Add(n); return PName(n);
         }
 
         public string E(Ex e, Scope? sc)
@@ -192,7 +193,7 @@ namespace SqlServerStandIn
                     if (SqlTypes.IsDate(to)) return $"ss_dt({A(0)}{(to.Kind == SqlKind.Date ? ", 1" : "")})";
                     if (SqlTypes.IsText(to))
                     {
-                        var v = SqlTypes.IsDate(from) ? $"ss_fmtdate({A(0)}, {(a.Count > 1 ? a[1] : "0")})" : $"CAST({A(0)} AS TEXT)";
+                        var v = SqlTypes.IsDate(from) ? $"ss_fmtdate({A(0)}, {(a.Count > 1 ? a[1] : "0")})" : $"ss_text({A(0)})";
                         return to.Length > 0 ? $"substr({v}, 1, {to.Length})" : v;
                     }
                     if (to.Kind is SqlKind.Decimal or SqlKind.Money) return $"round(CAST({A(0)} AS REAL), {to.Scale})";
@@ -206,7 +207,7 @@ namespace SqlServerStandIn
             switch (e)
             {
                 case Lit li: return li.Type;
-                case VarRef v: return v.Name.StartsWith("@@") ? new SqlType(SqlKind.Decimal, 0, 38, 0) : varType(v.Name.ToLowerInvariant());
+                case VarRef v: return varType(v.Name.ToLowerInvariant()) ?? (v.Name.StartsWith("@@") ? new SqlType(SqlKind.Decimal, 0, 38, 0) : null);
                 case Col c: return Resolve(c, sc)?.Type;
                 case Un u: return u.Op == "NOT" ? new SqlType(SqlKind.Int) : TypeOf(u.E, sc);
                 case Bin b when b.Op is "+" or "-" or "*" or "/" or "%" or "&" or "|" or "^":
