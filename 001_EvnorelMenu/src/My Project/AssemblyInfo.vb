@@ -16,6 +16,7 @@ Imports System.Runtime.InteropServices
 <Assembly: AssemblyTrademark("")>
 
 <Assembly: ComVisible(False)>
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("Evnorel.Tests")>
 
 'The following GUID is for the ID of the typelib if this project is exposed to COM
 <Assembly: Guid("6f0d2d55-7c3e-4b8e-9a51-2f4c1e8b0a17")>
