@@ -91,13 +91,17 @@ Namespace Global.Elvelix.EnDe
                 k = k +
                     Chr(Asc(Mid$(p.RagioneSociale, i, 1)) + Val(Mid$(p.CodiceProdotto, i, 1)) * 2 ^ i + i)
             Next i
-            For i = 1 To 6
-                sm = Math.Abs(Val(Mid$(p.CodiceProdotto, i, 1)) + 2 ^ i + Val(p.Classe) + Val(p.Port) - 128 + Val(p.Ril))
-                While sm > 256
-                    sm = sm - 128
-                End While
-                k = k + Chr(sm)
-            Next i
+            Try
+                For i = 1 To 6
+                    sm = Math.Abs(Val(Mid$(p.CodiceProdotto, i, 1)) + 2 ^ i + Val(p.Classe) + Val(p.Port) - 128 + Val(p.Ril))
+                    While sm > 256
+                        sm = sm - 128
+                    End While
+                    k = k + Chr(sm)
+                Next i
+            Catch e As Exception
+                MessageBox.Show(e.Message)
+            End Try
 
             For Each i In New Integer() {1, 3, 6}
                 sm = Val(p.Ril) + Asc(Mid$(p.RagioneSociale, i, 1))
