@@ -145,7 +145,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
         Dim SQL As String
 
         SQL = "DELETE FROM Lock"
-        SQL = SQL & " WHERE IDUtente = " & m_IDUtente
+        SQL = SQL & " WHERE IDUtente = " & IDUtente
         m_oDb.Execute(SQL)
 
     End Sub

@@ -32,7 +32,9 @@ Public Class LanteVanTests
         Assert.False(oLock.RecordLocked(1, 42, False))
         oLock.AddLock(1, 42)
         oLock.AddLock(1, 43)
-        oLock.FreeLock(1)
+        ' At the start the program frees the user's old locks with a new CLock, before its IDUtente is set.
+        Dim oStart As New LanteVan.CLock With {.Connection = db.Open()}
+        oStart.FreeLock(1)
         Assert.False(oLock.RecordLocked(1, 42, False) Or oLock.RecordLocked(1, 43, False))
     End Sub
 
@@ -90,7 +92,6 @@ Public Class LanteVanTests
         db.Sql("INSERT INTO Menu (IDMenu, Menu, Chiave) VALUES (?, ?, ?)", 13, "Vendite", "VEN")
         db.Sql("INSERT INTO MenuPerGruppo (IDGruppo, ChiaveMenu, Accesso) VALUES (?, ?, ?)", 6, "VEN", True)
         Dim p As New LanteVan.CPermission With {.Connection = db.Open()}
-        p.Permissions?.Add(1, 1)
         p.sbLoadPermission(13)
         Assert.NotNull(p.Permissions)
     End Sub

@@ -52,21 +52,21 @@ Public NotInheritable Class OdbcStandIn
     End Sub
 End Class
 
-<CollectionDefinition("odbc")>
+<CollectionDefinition("odbc", DisableParallelization:=True)>
 Public Class OdbcCollection
     Implements ICollectionFixture(Of OdbcStandIn)
 End Class
 
 ''' <summary>The windows the code opens modally, answered on the test's own thread while body runs.</summary>
 Public Module Windows
-    ''' <summary>Runs body; each window that opens meanwhile is handed once to answer. Returns body's result
+    ''' <summary>Runs body; each window that it opens is handed once to answer. Returns body's result
     ''' and the number of windows answered.</summary>
     Public Function Answering(Of T)(ByVal answer As Action(Of Form), ByVal body As Func(Of T), ByRef count As Integer) As T
         Dim seen As New HashSet(Of Form)
         Dim n = 0
         Using tm As New Timer With {.Interval = 100}
             AddHandler tm.Tick, Sub()
-                                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible And Not seen.Contains(x)).ToList()
+                                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso Not x.InvokeRequired AndAlso Not seen.Contains(x)).ToList()
                                         seen.Add(f)
                                         n += 1
                                         answer(f)
