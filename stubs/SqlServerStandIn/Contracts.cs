@@ -12,8 +12,9 @@ namespace SqlServerStandIn
     public sealed record SqlType(SqlKind Kind, int Length = 0, byte Precision = 0, byte Scale = 0);
 
     /// <summary>A parameter of sp_executesql or of a procedure called by name. Name begins with '@'.
-    /// Value is null for NULL, else bool, byte, short, int, long, float, double, decimal, DateTime, string or byte[].</summary>
-    public sealed record Param(string Name, SqlType Type, object? Value, bool Output = false);
+    /// Value is null for NULL, else bool, byte, short, int, long, float, double, decimal, DateTime, string or byte[].
+    /// Default: sent with the DEFAULT flag (a client's parameter that has no value).</summary>
+    public sealed record Param(string Name, SqlType Type, object? Value, bool Output = false, bool Default = false);
 
     public sealed record Column(string Name, SqlType Type, bool Nullable = true);
 

@@ -180,7 +180,7 @@ namespace SqlServerStandIn
             int? handle = null; Func<IEnumerable<Result>>? results = null; int? status = 0;
             switch (name.Replace("[", "").Replace("]", "").ToLowerInvariant().Replace("sys.", "").Replace("dbo.", ""))
             {
-                case "sp_executesql": results = () => session!.Execute(Text(0), Values(Text(1), ps.Skip(2))); break;
+                case "sp_executesql": results = () => session!.Execute(Text(0), Supplied(Text(0), Text(1), Values(Text(1), ps.Skip(2)))); break;
                 case "sp_prepare":
                 case "sp_prepexec":
                     handle = prepared.Count == 0 ? 1 : prepared.Keys.Max() + 1;
@@ -202,6 +202,10 @@ namespace SqlServerStandIn
             if (handle != null) w.ReturnValue(0, ps[0].Name, handle.Value);
             w.Done(0xFE, TdsWriter.DoneMore, 0, 0);
         }
+
+        /// <summary>sp_executesql's parameters have no defaults: one sent as DEFAULT fails as on SQL Server.</summary>
+        static List<Param> Supplied(string stmt, string decl, List<Param> ps) => ps.FirstOrDefault(p => p.Default) is { } p
+            ? throw new SqlError($"The parameterized query '({decl}){stmt}' expects the parameter '{p.Name}', which was not supplied.", 8178) : ps;
 
         /// <summary>The values of sp_executesql/sp_execute, named after the @params declaration where the client sent no names.</summary>
         static List<Param> Values(string decl, IEnumerable<Param> values)

@@ -21,9 +21,9 @@ namespace SqlServerStandIn
         public Param Param()
         {
             string name = Chars(Byte());
-            bool output = (Byte() & 0x01) != 0;
+            byte status = Byte();
             var (type, value) = TypedValue();
-            return new Param(name, type, value, output);
+            return new Param(name, type, value, (status & 0x01) != 0, (status & 0x02) != 0);
         }
 
         /// <summary>TYPE_INFO then the value, as SqlType and CLR value (null for NULL).</summary>
