@@ -325,9 +325,7 @@ namespace Elvelix.DataServices
                                 elem.Articolo.Descrizione = reader[4] as string;
                                 elem.Lotto.IDLotto = reader[2] as int? ?? default(int);
                                 elem.Lotto.DescrizioneLotto = reader[3] as string;
-                                // codintord is cast to int; a different column type leaves
-                                // CodiceInternoOrdine at 0 without any error.
-                                elem.Lotto.CodiceInternoOrdine = reader[5] as int? ?? default(int);
+                                elem.Lotto.CodiceInternoOrdine = reader[5] as double? ?? default(int);
 
                                 // Aggiunta dell'elemento nella lista degli elementi da restituire
                                 list.Add(elem);
@@ -394,7 +392,7 @@ namespace Elvelix.DataServices
                                 elem.Articolo.Descrizione = reader[4] as string;
                                 elem.Lotto.IDLotto = reader[2] as int? ?? default(int);
                                 elem.Lotto.DescrizioneLotto = reader[3] as string;
-                                elem.Lotto.CodiceInternoOrdine = reader[5] as int? ?? default(int);
+                                elem.Lotto.CodiceInternoOrdine = reader[5] as double? ?? default(int);
 
                                 return elem;
                             }

@@ -376,9 +376,7 @@ namespace Elvelix.DataServices
                                 item.ISAssegnato = reader[0] as string;
                                 item.Articolo.Codice = reader[1] as string;
                                 item.Articolo.Descrizione = reader[2] as string;
-                                // RiferimentoMappa is stored in CodiceMappa on the header object,
-                                // not in RiferimentoMappa as the list method does.
-                                item.PartiteMagazzinoTestate.CodiceMappa = reader[3] as string;
+                                item.PartiteMagazzinoTestate.RiferimentoMappa = reader[3] as string;
                                 item.MappaMagazzino.Corridoio = reader[4] as string;
                                 item.MappaMagazzino.Posto = reader[5] as string;
                                 item.MappaMagazzino.Box = reader[6] as string;

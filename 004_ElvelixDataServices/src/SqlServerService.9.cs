@@ -355,7 +355,7 @@ namespace Elvelix.DataServices
                                 WorkstationUtente = dataReader[3] as string,
                                 Blister = (int)(dataReader[4] as int? ?? 0),
                                 CodiceInternoArticolo = dataReader[5] as string,
-                                ColliXPallet = (double)(dataReader[6] as double? ?? 0),
+                                ColliXPallet = (double)(dataReader[6] as int? ?? 0),
                                 Data = dataReader[7] as DateTime? ?? default(DateTime),
                                 IDClasseDimensionale = (int)(dataReader[8] as int? ?? 0),
                                 IDLotto = (int)(dataReader[9] as int? ?? 0),
