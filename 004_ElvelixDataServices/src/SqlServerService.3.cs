@@ -88,7 +88,7 @@ namespace Elvelix.DataServices
                                 fml.LineeMarchio.IDMarchio = (reader[0] as int?) ?? 0;
                                 fml.LineeMarchio.Descrizione = reader[3] as string;
 
-                                string codCli = reader[4] as string;
+                                string codCli = reader[6] as string;
                                 // Drops the first character of idfornitore before the lookup. This
                                 // matches the '1' + codana form that GetMarchioLinea joins on. For
                                 // example, "1000123" becomes "000123", which is then passed to
