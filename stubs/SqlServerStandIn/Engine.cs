@@ -310,7 +310,10 @@ namespace SqlServerStandIn
             try { return f(); }
             catch (SqliteException e)
             {
-                var m = e.Message; var g = Regex.Match(m, @"no such (column|table|function): ([^\s']+)");
+                var m = e.Message; var g = Regex.Match(m, @"^SQLite Error \d+: '(.*)'\.?$", RegexOptions.Singleline);
+                if (g.Success) m = g.Groups[1].Value;
+                if (m.StartsWith("Conversion failed")) throw new SqlError(m, m.Contains("date") ? 241 : 245);
+                g = Regex.Match(m, @"no such (column|table|function): ([^\s']+)");
                 if (g.Success) throw g.Groups[1].Value switch
                 {
                     "column" => new SqlError($"Invalid column name '{g.Groups[2].Value.Split('.')[^1]}'.", 207),

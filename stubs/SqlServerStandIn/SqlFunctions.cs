@@ -20,6 +20,7 @@ namespace SqlServerStandIn
         public static DateTime? ParseDate(string s)
         {
             s = s.Trim();
+            if (s.Length == 0) return new DateTime(1900, 1, 1);     // as CONVERT(datetime, '') gives
             if (s.Length >= 19 && s[4] == '-' && s[10] == ' ' && DateTime.TryParseExact(s, Canon, Inv, DateTimeStyles.None, out var c)) return c;
             return DateTime.TryParseExact(s, Formats, Inv, DateTimeStyles.AllowWhiteSpaces, out var d) ? d : null;
         }

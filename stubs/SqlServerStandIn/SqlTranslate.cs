@@ -147,7 +147,14 @@ namespace SqlServerStandIn
                 case Bin b:
                     var op = b.Op;
                     if (op == "+" && (SqlTypes.IsText(TypeOf(b.L, sc)) || SqlTypes.IsText(TypeOf(b.R, sc))) && !IsNumber(TypeOf(b.L, sc)) && !IsNumber(TypeOf(b.R, sc))) op = "||";
-                    return "(" + E(b.L, sc) + " " + op + " " + E(b.R, sc) + ")";
+                    var right = E(b.R, sc);
+                    if (op is "=" or "<>" or "<" or ">" or "<=" or ">=" && b.L is not Col && b.R is not Col)
+                    {   // no column gives its collation: compare as SQL Server's default collation and its datetime do
+                        SqlType? lt = TypeOf(b.L, sc), rt = TypeOf(b.R, sc);
+                        if (SqlTypes.IsDate(lt) || SqlTypes.IsDate(rt)) right += " COLLATE SSDATE";
+                        else if (SqlTypes.IsText(lt) && SqlTypes.IsText(rt)) right += " COLLATE SSCI";
+                    }
+                    return "(" + E(b.L, sc) + " " + op + " " + right + ")";
                 case CaseEx k:
                     var sb = new StringBuilder("CASE");
                     if (k.Op != null) sb.Append(' ').Append(E(k.Op, sc));
