@@ -725,7 +725,7 @@ namespace Elvelix.DataServices
                                 somePagamento.PartitaIva = (reader[9] as string);
                                 somePagamento.Codice = (reader[10] as string);
                                 somePagamento.Parametri = (reader[11] as string);
-                                somePagamento.Parametri = (reader[12] as string);
+                                somePagamento.Parametri2 = (reader[12] as string);
                                 // A NULL or non-datetime datlic becomes DateTime.MinValue, not
                                 // null.
                                 somePagamento.DataLicenza = (reader[13] as DateTime?) ?? new DateTime();

@@ -510,7 +510,7 @@ namespace Elvelix.DataServices
                                     CodiceIvaSpeseVarie = dr[12] as string, 
                                     CodiceIvaLibera1 = dr[13] as string
                                 };
-                                ivaFerrovie.CodiceIvaLibera1 = dr[14] as string;
+                                ivaFerrovie.CodiceIvaLibera2 = dr[14] as string;
 
                                 return ivaFerrovie;
                             }
