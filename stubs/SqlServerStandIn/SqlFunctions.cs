@@ -146,6 +146,7 @@ namespace SqlServerStandIn
         public static object? FromDb(object? v, SqlType t)
         {
             if (v == null || v is DBNull) return null;
+            if (v is string blank && blank.Trim().Length == 0 && t.Kind is >= SqlKind.Bit and <= SqlKind.Money) v = 0L;   // '' converts to 0
             try
             {
                 switch (t.Kind)

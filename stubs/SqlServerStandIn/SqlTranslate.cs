@@ -180,7 +180,9 @@ namespace SqlServerStandIn
             switch (f.Name)
             {
                 case "": return "(" + A(0) + ")";
-                case "ISNULL": return $"coalesce({A(0)}, {A(1)})";
+                case "ISNULL":   // the replacement takes the type of the checked value, as in SQL Server
+                    var t0 = TypeOf(f.Args[0], sc);
+                    return $"coalesce({A(0)}, {(SqlTypes.IsDate(t0) ? $"ss_dt({A(1)})" : IsNumber(t0) ? $"CAST({A(1)} AS {SqlTypes.Decl(t0!)})" : A(1))})";
                 case "GETDATE": case "SYSDATETIME": case "CURRENT_TIMESTAMP": return "ss_now()";
                 case "YEAR": case "MONTH": case "DAY": return $"CAST(ss_datepart('{f.Name.ToLowerInvariant()}', {A(0)}) AS INTEGER)";
                 case "DATEPART": return $"CAST(ss_datepart({A(0)}, {A(1)}) AS INTEGER)";
