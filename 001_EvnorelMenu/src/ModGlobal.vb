@@ -38,7 +38,7 @@ Module ModGlobal
             cmd.Parameters.Append(cmd.CreateParameter("IDUtente", ADODB.DataTypeEnum.adInteger, ADODB.ParameterDirectionEnum.adParamInput, 0, VerifyUser))
             rs = cmd.Execute()
             IDLivello = 0
-            If Not rs.EOF Then IDLivello = Val(GetNotNullValue(rs.Fields("Livello").Value))
+            If Not rs.EOF Then IDLivello = Val(NoNull(rs.Fields("Livello").Value))
             rs.Close()
         End If
     End Function
@@ -61,7 +61,7 @@ Module ModGlobal
             cmd.Parameters.Append(cmd.CreateParameter("IDUtente", ADODB.DataTypeEnum.adInteger, ADODB.ParameterDirectionEnum.adParamInput, 0, IDUtente))
         End If
         rs = cmd.Execute()
-        fnExistMenu = Val(GetNotNullValue(rs.Fields(0).Value)) > 0
+        fnExistMenu = Val(NoNull(rs.Fields(0).Value)) > 0
         rs.Close()
     End Function
 
@@ -94,15 +94,15 @@ Module ModGlobal
         tvw.Nodes.Clear()
         rs = cmd.Execute()
         Do While Not rs.EOF
-            nodo = New TreeNode(GetNotNullValue(rs.Fields("Menu").Value))
+            nodo = New TreeNode(NoNull(rs.Fields("Menu").Value))
             nodo.Name = Format(rs.Fields("IDMenu").Value)
-            chiave = GetNotNullValue(rs.Fields("ChiaveIcona").Value)
+            chiave = NoNull(rs.Fields("ChiaveIcona").Value)
             If Len(chiave) > 0 Then
                 nodo.ImageIndex = CType(tvw.FindForm, FrmMenu).DammiIndice(chiave)
                 nodo.SelectedImageIndex = nodo.ImageIndex
             End If
             nodi(nodo.Name) = nodo
-            padri(nodo.Name) = Format(GetNotNullValue(rs.Fields("IDMenuPadre").Value))
+            padri(nodo.Name) = NoNull(rs.Fields("IDMenuPadre").Value)
             rs.MoveNext()
         Loop
         rs.Close()

@@ -110,9 +110,9 @@ Public Class Recordset
 
     Friend Sub SetValue(ByVal i As Integer, ByVal v As Object)
         Dim row = Current()
-        If LockType = LockTypeEnum.adLockReadOnly Then Throw ReadOnlyError()
         ' The same value again (as VB writes back a property passed ByRef) leaves the row as it is.
         If Object.Equals(row(i), v) Then Return
+        If LockType = LockTypeEnum.adLockReadOnly Then Throw ReadOnlyError()
         If m_Original Is Nothing Then m_Original = row.Clone()
         row(i) = v
         If Not m_Changed.Contains(i) Then m_Changed.Add(i)
