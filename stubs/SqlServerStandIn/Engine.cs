@@ -320,6 +320,7 @@ namespace SqlServerStandIn
                     "table" => new SqlError($"Invalid object name '{g.Groups[2].Value}'.", 208),
                     _ => new SqlError($"'{g.Groups[2].Value}' is not a recognized built-in function name.", 195)
                 };
+                if ((g = Regex.Match(m, @"ambiguous column name: (\S+)")).Success) throw new SqlError($"Ambiguous column name '{g.Groups[1].Value.Split('.')[^1]}'.", 209);
                 if ((g = Regex.Match(m, @"NOT NULL constraint failed: (\w+)\.(\w+)")).Success)
                     throw new SqlError($"Cannot insert the value NULL into column '{g.Groups[2].Value}', table '{g.Groups[1].Value}'; column does not allow nulls. INSERT fails.", 515);
                 if (m.Contains("UNIQUE constraint failed")) throw new SqlError("Violation of PRIMARY KEY constraint. Cannot insert duplicate key. " + m, 2627, 14);
