@@ -351,9 +351,7 @@ namespace Elvelix.DataServices
                                 smpl = new SequenzaPrelievoOrdine();
                                 smpl.CodiceMappa = dataReader[0] as string;
                                 smpl.SequenzaPrelievo = (dataReader[1] as int?) == null ? 0 : (int)(dataReader[1] as int?);
-                                // PuntoStop is read here as a bool. A NULL value, or a value of a
-                                // different type, yields false.
-                                smpl.PuntoStop = (dataReader[2] as bool?) == null ? false : (bool)(dataReader[2] as bool?);
+                                smpl.PuntoStop = (dataReader[2] as int?) == null ? false : (int)(dataReader[2] as int?) != 0;
                                 smpl.CodiceInternoArticolo = dataReader[3] as string;
                                 smpl.RiferimentoMappa = dataReader[4] as string;
                                 smpl.CodiceArticolo = dataReader[5] as string;

@@ -87,7 +87,7 @@ namespace Elvelix.Tests
         }
 
         [Fact]
-        public void FictitiousPickingShowsWhichLocationsHoldAnArticle()
+        public void PickingLocationsShowTheArticlesTheyHoldAndAnOrdersSequence()
         {
             StockBatchesTests.Exec(sql, "INSERT INTO ARTANAG (codiceint, codice, descrizione) VALUES (@p0, @p1, @p2)", "WMA1", "WM-ART", "Articolo mappa");
             var assigned = Map("WMT_00000021", 7304, "WMF", "D", "01", "1");
@@ -112,6 +112,12 @@ namespace Elvelix.Tests
             Assert.Equal(new[] { (6.5, "WM-ART", "WMT_00000021", "P") }, stocked.Select(x => (x.PartiteMagazzinoDettaglio.Giacenza, x.AnagraficaArticoli.Codice, x.MappaMagazzino.CodiceMappa, x.MappaMagazzino.Tipo)));
             Assert.Single(service.GetMappaMagazzinoArticoli(codiceInternoArticolo: "WMA1"));
             Assert.Empty(service.GetMappaMagazzinoArticoli(7304, 9));
+
+            assigned.SequenzaPrelievo = 4; assigned.PuntoStop = 1;
+            service.UpdatMappaMagazzino(assigned);
+            foreach (var articolo in new[] { "WMA1", "WMA1??" })
+                StockBatchesTests.Exec(sql, "INSERT INTO NOTEMOVIM (codintord, codiceintart) VALUES (7304, @p0)", articolo);
+            Assert.Equal(new[] { ("WMT_00000021", 4, true, "WMF-01-1", "WM-ART", assigned.IDMappa) }, service.GetSequenzaPrelievoNote(7304).Select(x => (x.CodiceMappa, x.SequenzaPrelievo, x.PuntoStop, x.RiferimentoMappa, x.CodiceArticolo, x.IDMappa)));
         }
     }
 }
