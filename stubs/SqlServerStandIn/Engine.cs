@@ -90,7 +90,7 @@ namespace SqlServerStandIn
 
         IEnumerable<Result> CallProc(string name, List<(string? Name, object? Value)> args, bool noCount)
         {
-            var nm = name.Split('.')[^1];
+            var nm = name.Split('.')[^1].Trim('[', ']');
             if (!en.Procs.TryGetValue(nm, out var proc)) throw new SqlError($"Could not find stored procedure '{name}'.", 2812);
             var c = new Ctx { NoCount = noCount };
             for (int i = 0; i < proc.Params.Count; i++)
@@ -165,21 +165,17 @@ namespace SqlServerStandIn
                     en.Raw("UPDATE ss_catalog SET definition = definition || char(10) || @d WHERE name = @n", ("@n", at.Name), ("@d", aa.Text));
                     at.Cols.AddRange(aa.Cols); res.Add(NoCount); break;
                 case CreateProcSt cp:
-                    lock (en.Gate)
-                    {
-                        if (en.Procs.ContainsKey(cp.Name) || en.Tables.ContainsKey(cp.Name)) throw new SqlError($"There is already an object named '{cp.Name}' in the database.", 2714);
-                        en.Raw("INSERT INTO ss_catalog VALUES (@n, @d)", ("@n", cp.Name), ("@d", batch)); en.Procs[cp.Name] = cp;
-                    }
+                    if (en.Procs.ContainsKey(cp.Name) || en.Tables.ContainsKey(cp.Name)) throw new SqlError($"There is already an object named '{cp.Name}' in the database.", 2714);
+                    en.Raw("INSERT INTO ss_catalog VALUES (@n, @d)", ("@n", cp.Name), ("@d", batch)); en.Procs[cp.Name] = cp;
                     res.Add(NoCount); break;
                 case DropSt dr:
-                    lock (en.Gate)
+                    if (!(dr.Proc ? en.Procs.Remove(dr.Name) : en.Tables.Remove(dr.Name)))
                     {
-                        var name = dr.Name;
-                        if (!(dr.Proc ? en.Procs.Remove(name) : en.Tables.Remove(name)))
-                        { if (dr.IfExists) { res.Add(NoCount); break; } throw new SqlError($"Cannot drop the {(dr.Proc ? "procedure" : "table")} '{name}', because it does not exist or you do not have permission.", 3701); }
-                        if (!dr.Proc) Sqlite($"DROP TABLE {SqlTranslator.Q(name)}", new List<string>(), c);
-                        en.Raw("DELETE FROM ss_catalog WHERE name=@n", ("@n", name));
+                        if (dr.IfExists) { res.Add(NoCount); break; }
+                        throw new SqlError($"Cannot drop the {(dr.Proc ? "procedure" : "table")} '{dr.Name}', because it does not exist or you do not have permission.", 3701);
                     }
+                    if (!dr.Proc) en.Raw($"DROP TABLE {SqlTranslator.Q(dr.Name)}");
+                    en.Raw("DELETE FROM ss_catalog WHERE name=@n", ("@n", dr.Name));
                     res.Add(NoCount); break;
                 default: res.Add(new Done(fmtOnly ? 0 : Modify(st, c), !c.NoCount)); break;
             }
@@ -192,8 +188,7 @@ namespace SqlServerStandIn
         {
             var tr = Tr(c); var plan = tr.Select(q, null);
             var rows = new List<object?[]>();
-            lock (en.Gate)
-                Wrap(() =>
+            Wrap(() =>
                 {
                     using var cmd = Command(plan.Sql, tr.Used, c);
                     using var r = cmd.ExecuteReader();
@@ -234,20 +229,12 @@ namespace SqlServerStandIn
                     var t = tr.Table(i.Table); var sc = new Scope(null);
                     var cols = i.Cols?.Select(n => t.Cols.FirstOrDefault(x => x.Name.Equals(n, StringComparison.OrdinalIgnoreCase)) ?? throw new SqlError($"Invalid column name '{n}'.", 207)).ToList()
                                ?? t.Cols.Where(x => !x.Identity).ToList();
-                    if (cols.FirstOrDefault(x => x.Identity) is ColDef idc)
+                    if (cols.Any(x => x.Identity))
                         throw new SqlError($"Cannot insert explicit value for identity column in table '{t.Name}' when IDENTITY_INSERT is set to OFF.", 544);
-                    sql = $"INSERT INTO {SqlTranslator.Q(t.Name)} ({string.Join(", ", cols.Select(x => SqlTranslator.Q(x.Name)))}) ";
-                    if (i.Rows != null)
-                        sql += "VALUES " + string.Join(", ", i.Rows.Select(row =>
-                        {
-                            if (row.Count != cols.Count) throw new SqlError("There are more columns in the INSERT statement than values specified in the VALUES clause.", 109);
-                            return "(" + string.Join(", ", row.Select((e, k) => Store(tr.E(e, sc), cols[k].Type))) + ")";
-                        }));
-                    else
-                    {
-                        var plan = tr.Select(i.Q!, null);
-                        sql = $"INSERT INTO {SqlTranslator.Q(t.Name)} ({string.Join(", ", cols.Select(x => SqlTranslator.Q(x.Name)))}) {plan.Sql}";
-                    }
+                    sql = $"INSERT INTO {SqlTranslator.Q(t.Name)} ({string.Join(", ", cols.Select(x => SqlTranslator.Q(x.Name)))}) " + (i.Rows == null ? tr.Select(i.Q!, null).Sql :
+                        "VALUES " + string.Join(", ", i.Rows.Select(row => row.Count != cols.Count
+                            ? throw new SqlError("There are more columns in the INSERT statement than values specified in the VALUES clause.", 109)
+                            : "(" + string.Join(", ", row.Select((e, k) => Store(tr.E(e, sc), cols[k].Type))) + ")")));
                     break;
                 case UpdateSt u:
                     var ut = tr.Table(u.Table); var us = new Scope(null);
@@ -266,7 +253,7 @@ namespace SqlServerStandIn
                     break;
                 default: throw new SqlError("Unsupported statement.");
             }
-            lock (en.Gate) return Sqlite(sql, tr.Used, c);
+            return Wrap(() => { using var cmd = Command(sql, tr.Used, c); return cmd.ExecuteNonQuery(); });
         }
 
         static string Store(string value, SqlType t) => SqlTypes.IsDate(t) ? $"ss_dt({value}{(t.Kind == SqlKind.Date ? ", 1" : "")})" : value;
@@ -286,16 +273,11 @@ namespace SqlServerStandIn
             var parts = ct.Cols.Select(col => ColumnSql(col, hasId)).ToList();
             if (ct.Pk.Count > 0 && !(hasId && ct.Pk.Count == 1 && ct.Cols.First(x => x.Identity).Name.Equals(ct.Pk[0], StringComparison.OrdinalIgnoreCase)))
                 parts.Add((hasId ? "UNIQUE (" : "PRIMARY KEY (") + string.Join(", ", ct.Pk.Select(SqlTranslator.Q)) + ")");
-            lock (en.Gate)
-            {
-                if (en.Tables.ContainsKey(ct.Name) || en.Procs.ContainsKey(ct.Name)) throw new SqlError($"There is already an object named '{ct.Name}' in the database.", 2714);
-                Wrap(() => en.Raw($"CREATE TABLE {SqlTranslator.Q(ct.Name)} ({string.Join(", ", parts)})"));
-                en.Raw("INSERT INTO ss_catalog VALUES (@n, @d)", ("@n", ct.Name), ("@d", ct.Text));
-                en.Tables[ct.Name] = new TableDef(ct.Name, ct.Cols);
-            }
+            if (en.Tables.ContainsKey(ct.Name) || en.Procs.ContainsKey(ct.Name)) throw new SqlError($"There is already an object named '{ct.Name}' in the database.", 2714);
+            Wrap(() => en.Raw($"CREATE TABLE {SqlTranslator.Q(ct.Name)} ({string.Join(", ", parts)})"));
+            en.Raw("INSERT INTO ss_catalog VALUES (@n, @d)", ("@n", ct.Name), ("@d", ct.Text));
+            en.Tables[ct.Name] = new TableDef(ct.Name, ct.Cols);
         }
-
-        int Sqlite(string sql, IEnumerable<string> used, Ctx c) => Wrap(() => { using var cmd = Command(sql, used, c); return cmd.ExecuteNonQuery(); });
 
         SqliteCommand Command(string sql, IEnumerable<string> used, Ctx c)
         {

@@ -62,7 +62,7 @@ namespace SqlServerStandIn
             "select","from","where","group","order","having","union","inner","left","right","full","cross","join","on","and","or","not",
             "as","insert","update","delete","set","into","values","with","is","null","like","in","between","case","when","then","else",
             "end","exists","distinct","top","by","asc","desc","declare","if","begin","return","exec","execute","outer","use","create",
-            "drop","alter","go","print","while","option","all","except","intersect","collate" };
+            "drop","alter","go","print","while","option","all","except","intersect","collate","commit","rollback" };
         readonly List<Tok> t; int p, parens;
         readonly string src;
 
