@@ -138,6 +138,7 @@ namespace SqlServerStandIn
                 case DateTime d: return Text(d);
                 case Guid g: return g.ToString().ToUpperInvariant();
                 case string s when SqlTypes.IsDate(t): return Dt(s, t!.Kind == SqlKind.Date);
+                case string s when SqlTypes.IsText(t) && t!.Length > 0 && s.Length > t.Length: return s[..t.Length];   // a variable keeps its declared length
                 default: return v;
             }
         }

@@ -318,10 +318,11 @@ namespace SqlServerStandIn
         void Skip() { Expect("("); int d = 1; while (d > 0 && Cur.Kind != TK.End) { if (Cur.Kind == TK.Op && Cur.Text == "(") d++; if (Cur.Kind == TK.Op && Cur.Text == ")") d--; p++; } }
         void Hints() { if (IsKw("with") && Next.Text == "(") { p++; Skip(); } }
 
-        SqlType Type()
+        SqlType Type(int defaultLength = -2)     // CAST/CONVERT to varchar without a length take 30
         {
             var name = ObjName().ToLowerInvariant(); int a = -2, b = 0;
             if (Op("(")) { a = Kw("max") ? -1 : int.Parse(t[p++].Text, CultureInfo.InvariantCulture); if (Op(",")) b = int.Parse(t[p++].Text, CultureInfo.InvariantCulture); Expect(")"); }
+            if (a == -2 && (name.Contains("char") || name.Contains("binary"))) a = defaultLength;
             return SqlTypes.Parse(name, a, b) ?? throw Err($"Column, parameter, or variable : Cannot find data type {name}.", 2715);
         }
 
@@ -478,8 +479,8 @@ namespace SqlServerStandIn
                 return new CaseEx(op, w, el);
             }
             if (Kw("exists")) { Expect("("); var q = Query(); Expect(")"); return new ExistsEx(q); }
-            if (IsKw("cast") && Next.Text == "(") { p += 2; var e = Expr(); Expect("as"); var ty = Type(); Expect(")"); return new Call("CONVERT", new List<Ex> { e }, false, ty); }
-            if (IsKw("convert") && Next.Text == "(") { p += 2; var ty = Type(); var a = new List<Ex>(); while (Op(",")) a.Add(Expr()); Expect(")"); return new Call("CONVERT", a, false, ty); }
+            if (IsKw("cast") && Next.Text == "(") { p += 2; var e = Expr(); Expect("as"); var ty = Type(30); Expect(")"); return new Call("CONVERT", new List<Ex> { e }, false, ty); }
+            if (IsKw("convert") && Next.Text == "(") { p += 2; var ty = Type(30); var a = new List<Ex>(); while (Op(",")) a.Add(Expr()); Expect(")"); return new Call("CONVERT", a, false, ty); }
             if (k.Kind is TK.Id or TK.QId && !(k.Kind == TK.Id && Reserved.Contains(k.Text) && !IsKw("left") && !IsKw("right")))
             {
                 var parts = new List<string> { t[p++].Text };
