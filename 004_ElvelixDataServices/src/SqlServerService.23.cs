@@ -201,7 +201,7 @@ namespace Elvelix.DataServices
 		                                    TotaleDocumento,TotaleIvaDocumento,	TotaleImponibileDocumento,DataPrevistaConsegna,DataConsegna,
                                             Acconto,SpeseTrasporto,SpeseAccessorie,SpeseIncasso,SpeseArt15,CodiceEsenzioneIva,
                                             Sconto1,Sconto2,Sconto3,Sconto4,Sconto5,CodiceCausaleMagazzino,IDMagazzino,Porto,AspettoBeni,Peso,NumeroColli,
-                                            Note,DataOraTrasporto,TipoDocumento,DataInizioPagamento,CodiceCausaleMagazzino,SpeseTrasportoPercentuale,CodiceAzienda,
+                                            Note,DataOraTrasporto,TipoDocumento,DataInizioPagamento,CodiceCausaleContabile,SpeseTrasportoPercentuale,CodiceAzienda,
                                             IDDocumentoRiferimento,
                                             coalesce((select ragsoc from ANACLIFOR where codana=IDCliente),'') as ragioneSocialeCliente,
                                             IsLocked,LockedBy
@@ -264,10 +264,6 @@ namespace Elvelix.DataServices
                                 ordine.DataOraTrasporto = rdr[37] as DateTime? ?? default(DateTime?);
                                 ordine.TipoDocumento = rdr[38] as string;
                                 ordine.DataInizioPagamento = rdr[39] as DateTime? ?? default(DateTime?);
-                                // Position 40 is the second CodiceCausaleMagazzino in the select
-                                // list, and it is stored as CodiceCausaleContabile. This field
-                                // therefore always receives the same value as
-                                // CodiceCausaleMagazzino at position 30.
                                 ordine.CodiceCausaleContabile = rdr[40] as string;
                                 ordine.SpeseTrasportoPercentuale = rdr[41] as decimal? ?? 0;
                                 ordine.CodiceAzienda = rdr[42] as string;

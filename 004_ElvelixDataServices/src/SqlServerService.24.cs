@@ -125,7 +125,7 @@ namespace Elvelix.DataServices
                 {
                     con.Open();
                     // The destination row is joined only when its progressivo equals
-                    // CodiceDestinazione and IDCliente equals '1' followed by its codana. When no
+                    // CodiceDestinazione and IDCliente equals its codana. When no
                     // destination row matches, isnull falls back to the customer's own name, town
                     // and province. Because the join to ANACLIFOR is an inner join, a header whose
                     // customer is missing there returns no row at all.
@@ -134,7 +134,7 @@ namespace Elvelix.DataServices
 		                                    isnull(ANACLIFORDES.provincia, ANACLIFOR.provincia) as Privincia,
 	                                       OrdineMultiploTestate.IDCliente
                                     from OrdineMultiploTestate 
-                                    left join ANACLIFORDES  on ANACLIFORDES.progressivo = OrdineMultiploTestate.CodiceDestinazione and OrdineMultiploTestate.IDCliente = '1' + ANACLIFORDES.codana
+                                    left join ANACLIFORDES  on ANACLIFORDES.progressivo = OrdineMultiploTestate.CodiceDestinazione and OrdineMultiploTestate.IDCliente = ANACLIFORDES.codana
                                     inner join ANACLIFOR on ANACLIFOR.codana = OrdineMultiploTestate.IDCliente
                                     where IDOrdineMultiploTestate=" +
                                    iDOrdineMultiploTestate + " and CodiceAzienda=@CodiceAzienda";

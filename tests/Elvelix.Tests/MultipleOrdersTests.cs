@@ -23,7 +23,7 @@ namespace Elvelix.Tests
 
         OrdineMultiploTestate Ordine(string tipo, string cliente)
         {
-            var ordine = new OrdineMultiploTestate { CodiceAzienda = "MO", TipoDocumento = tipo, DataDocumento = DateTime.Today, Numero = service.GetNextNumeroDocumento(tipo), IDCliente = cliente, TotaleDocumento = 122.5m, Note = "prima" };
+            var ordine = new OrdineMultiploTestate { CodiceAzienda = "MO", TipoDocumento = tipo, DataDocumento = DateTime.Today, Numero = service.GetNextNumeroDocumento(tipo), IDCliente = cliente, TotaleDocumento = 122.5m, Note = "prima", CodiceCausaleMagazzino = "CM", CodiceCausaleContabile = "CC" };
             service.InsertOrdineMultiploTestate(ordine);
             return ordine;
         }
@@ -32,6 +32,7 @@ namespace Elvelix.Tests
         public void AMultipleOrderIsSavedFoundUpdatedAndRemoved()
         {
             Exec("INSERT INTO ANACLIFOR (codana, ragsoc, comune) VALUES ('MO01', 'Bianchi', 'Lucca')");
+            Exec("INSERT INTO ANACLIFORDES (codana, progressivo, ragsoc) VALUES ('MO01', 2, 'Deposito Bianchi')");
             Exec("INSERT INTO OrdineMultiploTestate (StatoRecord, TipoDocumento, CodiceAzienda, DataDocumento, Numero) VALUES ('1', 'MOA', 'MO', '20200105', 40)");
             var ordine = Ordine("MOA", "MO01");
             Assert.Equal(1, ordine.Numero);
@@ -40,14 +41,17 @@ namespace Elvelix.Tests
             var letto = service.GetOrdineMultiploTestate(ordine.IDOrdineMultiploTestate);
             Assert.Equal(("1", "MO01", "Bianchi", 122.5m, "prima", DateTime.Today, "MOA"), (letto.StatoRecord, letto.IDCliente, letto.Cliente, letto.TotaleDocumento, letto.Note, letto.DataDocumento.Value, letto.TipoDocumento));
             Assert.Equal((true, service.WorkstationUtente), (letto.IsLocked, letto.LockedBy));
-            Assert.Equal(ordine.IDOrdineMultiploTestate, service.GetOrdineMultiploTestate("MOA", DateTime.Today, DateTime.Today).Single().IDOrdineMultiploTestate);
+            var perData = service.GetOrdineMultiploTestate("MOA", DateTime.Today, DateTime.Today).Single();
+            Assert.Equal((ordine.IDOrdineMultiploTestate, "CM", "CC"), (perData.IDOrdineMultiploTestate, perData.CodiceCausaleMagazzino, perData.CodiceCausaleContabile));
             var destinazione = service.GetDestinazioneOrdineMultiploTestate(ordine.IDOrdineMultiploTestate);
             Assert.Equal(("Bianchi", "Lucca", "MO01"), (destinazione.RagioneSociale, destinazione.Comune, destinazione.Codice));
 
-            ordine.Note = "dopo"; ordine.TotaleDocumento = 200.25m;
+            ordine.Note = "dopo"; ordine.TotaleDocumento = 200.25m; ordine.CodiceDestinazione = 2;
             service.UpdateOrdineMultiploTestate(ordine);
             letto = service.GetOrdineMultiploTestate(ordine.IDOrdineMultiploTestate);
-            Assert.Equal(("dopo", 200.25m), (letto.Note, letto.TotaleDocumento));
+            Assert.Equal(("dopo", 200.25m, 2), (letto.Note, letto.TotaleDocumento, letto.CodiceDestinazione));
+            destinazione = service.GetDestinazioneOrdineMultiploTestate(ordine.IDOrdineMultiploTestate);
+            Assert.Equal(("Deposito Bianchi", "Lucca", "MO01"), (destinazione.RagioneSociale, destinazione.Comune, destinazione.Codice));
 
             service.DeleteOrdineMultiploTestate(ordine);
             Assert.Null(service.GetOrdineMultiploTestate(ordine.IDOrdineMultiploTestate));
