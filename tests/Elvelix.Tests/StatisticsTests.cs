@@ -18,10 +18,12 @@ namespace Elvelix.Tests
         static readonly DateTime Dal = new DateTime(2033, 6, 1), Al = new DateTime(2033, 6, 30);
         static bool pronto;
         static int codiceNota;
+        readonly SqlStandIn sql;
         readonly SqlServerService service;
 
         public StatisticsTests(SqlStandIn sql)
         {
+            this.sql = sql;
             service = new SqlServerService("ST", sql.ConnectionString);
             if (pronto) return;
             pronto = true;
@@ -80,6 +82,10 @@ namespace Elvelix.Tests
             var magazzini = new ObservableCollection<Magazzino> { new Magazzino { Descrizione = "SEDE", IsSelected = true }, new Magazzino { Descrizione = "FILIALE" }, new Magazzino { Descrizione = "ALTRO", IsSelected = true } };
             Assert.Equal(new[] { "S-1" }, Vendite("Articoli", magazzini: magazzini).Select(v => v.CodiceArticolo));
             Assert.Equal(new[] { "S-2" }, Vendite("Articoli", fornitore: "STG").Select(v => v.CodiceArticolo));
+
+            sql.Messages.Take();
+            Assert.Null(Vendite("Articoli", magazzini: new ObservableCollection<Magazzino> { new Magazzino { Descrizione = "SEDE" } }));
+            Assert.NotEmpty(sql.Messages.Take());
         }
 
         [Fact]
