@@ -16,6 +16,7 @@ Module ModGlobal
 
     Public Sub sbOpenDatabase()
         oDb = New ADODB.Connection
+        oDb.CursorLocation = ADODB.CursorLocationEnum.adUseClient
         oDb.Open(Connessione)
     End Sub
 

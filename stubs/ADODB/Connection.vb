@@ -7,6 +7,8 @@ Public Class Connection
     Friend Odbc As OdbcConnection
 
     Public Property CommandTimeout As Integer = 30
+    ' The recordsets opened on this connection take it (adUseClient: static, with a true RecordCount).
+    Public Property CursorLocation As CursorLocationEnum = CursorLocationEnum.adUseServer
 
     Public Sub Open(ByVal ConnectionString As String)
         Odbc = New OdbcConnection(ToOdbc(ConnectionString))

@@ -8,6 +8,11 @@ Public Enum CursorTypeEnum
     adOpenStatic = 3
 End Enum
 
+Public Enum CursorLocationEnum
+    adUseServer = 2
+    adUseClient = 3
+End Enum
+
 Public Enum LockTypeEnum
     adLockUnspecified = -1
     adLockReadOnly = 1

@@ -1,10 +1,11 @@
 ' Stand-in for ADODB.Recordset, Fields and Field (ActiveX Data Objects, COM, not to be had here), over System.Data.Odbc.
 ' Rows are read when the recordset opens. RecordCount is -1 on forward-only and dynamic cursors, as ADO gives it on
-' server-side cursors; a read-only recordset (the default lock) refuses changes; Update writes the changed fields
+' server-side cursors; a recordset takes its connection's CursorLocation, and client-side ones are static; a read-only recordset (the default lock) refuses changes; Update writes the changed fields
 ' back with an UPDATE of the source's table keyed by the row's original values.
 Public Class Recordset
     Public Property CursorType As CursorTypeEnum = CursorTypeEnum.adOpenForwardOnly
     Public Property LockType As LockTypeEnum = LockTypeEnum.adLockReadOnly
+    Public Property CursorLocation As CursorLocationEnum = CursorLocationEnum.adUseServer
 
     Friend Names As New List(Of String)
     Private m_Types As New List(Of Type)
@@ -37,6 +38,8 @@ Public Class Recordset
         Dim m = System.Text.RegularExpressions.Regex.Match(sql, "\bFROM\s+([\w\[\]\.]+)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         m_Table = m.Groups(1).Value
         m_Conn = conn
+        CursorLocation = conn.CursorLocation
+        If CursorLocation = CursorLocationEnum.adUseClient Then CursorType = CursorTypeEnum.adOpenStatic
         m_Pos = 0
         m_Original = Nothing
         m_Open = True
