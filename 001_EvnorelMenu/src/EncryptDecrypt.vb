@@ -72,49 +72,22 @@ Namespace Global.Elvelix.EnDe
         End Sub
 
         ''' <summary>
-        ''' The activation key of the record's fields, computed as CreaChiaveAttivazione does.
+        ''' The activation key of the record's fields: CreaChiaveAttivazione run on them.
         ''' </summary>
         Public Shared Function BuildChiaveAttivazione(ByVal p As KeyParameters) As String
-            Dim i, sm
-            Dim k As String = ""
+            Dim letta As ControlloAttivazione.tipoKeyattivazione = KeyAttivazione
 
-            For i = 1 To 11
-                k = k + Chr(Asc(Mid$(p.RagioneSociale, i, 1)) + Val(Mid$(p.PartitaIva, 12 - i, 1)))
-            Next i
-            sm = 0
-            For i = 1 To 6
-                sm = sm + Val(Mid$(p.CodiceProdotto, i, 1))
-            Next
-            sm = sm + Val(p.Classe)
-            k += Mid$(Str$(100 + sm), 3)
-            For i = 1 To 6
-                k = k +
-                    Chr(Asc(Mid$(p.RagioneSociale, i, 1)) + Val(Mid$(p.CodiceProdotto, i, 1)) * 2 ^ i + i)
-            Next i
+            KeyAttivazione.Prod = p.CodiceProdotto
+            KeyAttivazione.Classe = p.Classe
+            KeyAttivazione.port = p.Port
+            KeyAttivazione.Ril = p.Ril
+            KeyAttivazione.rs = p.RagioneSociale
+            KeyAttivazione.pi = p.PartitaIva
             Try
-                For i = 1 To 6
-                    sm = Math.Abs(Val(Mid$(p.CodiceProdotto, i, 1)) + 2 ^ i + Val(p.Classe) + Val(p.Port) - 128 + Val(p.Ril))
-                    While sm > 256
-                        sm = sm - 128
-                    End While
-                    k = k + Chr(sm)
-                Next i
-            Catch e As Exception
-                MessageBox.Show(e.Message)
+                Return CreaChiaveAttivazione()
+            Finally
+                KeyAttivazione = letta
             End Try
-
-            For Each i In New Integer() {1, 3, 6}
-                sm = Val(p.Ril) + Asc(Mid$(p.RagioneSociale, i, 1))
-                While sm > 255
-                    If sm < 383 Then
-                        sm = sm - 128
-                    Else
-                        sm = sm - 256
-                    End If
-                End While
-                k += Chr(sm)
-            Next
-            Return k
         End Function
 
         Public Shared Function DecifraKey(ByVal Testo As String, ByVal Chiave As String) As String
