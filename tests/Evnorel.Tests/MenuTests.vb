@@ -10,7 +10,7 @@ Public Class MenuTests
 
     Public Sub New(ByVal db As OdbcStandIn)
         Me.db = db
-        For Each p In {"i9prog", "directorylavoro/i9prog", "evnorelutenti", "evnorelaziende.exe", "updater/elvelix.updater.exe", "manuale/avvio.bat", "ammyy.exe", "evnorelpiattaforma", "evnorelold"}
+        For Each p In {"i9prog", "directorylavoro/i9prog", "evnorelutenti", "evnorelaziende.exe", "Updater/Elvelix.Updater.exe", "manuale/AVVIO.BAT", "Ammyy.exe", "evnorelpiattaforma", "evnorelold"}
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Cartella, p)))
             File.WriteAllText(Path.Combine(Cartella, p), $"#!/bin/sh{vbLf}echo ""$0 $@"" >> {Cartella}/log{vbLf}sleep 20{vbLf}")
             Process.Start("chmod", "+x " & Path.Combine(Cartella, p)).WaitForExit()
@@ -23,6 +23,10 @@ Public Class MenuTests
                cifra.Invoke(Nothing, {nome, "USERNAME_KEY_PLACEHOLDER"}), cifra.Invoke(Nothing, {"pwd", id & gruppo & "PASSWORD_KEY_PLACEHOLDER"}))
     End Sub
 
+    Private Sub AddAzienda(ByVal codice As String, ByVal nome As String, Optional ByVal parametri2 As String = "")
+        db.Sql("INSERT INTO ANAZIENDA (codice, ragsociale, Parametri2, [Database]) VALUES (?, ?, ?, 'SQL')", codice, nome, parametri2)
+    End Sub
+
     ''' <summary>A Menu entry with its command encrypted as the menu program reads it (key Ril, livello, IDMenu).</summary>
     Private Sub AddMenu(ByVal id As Integer, ByVal padre As Integer, ByVal voce As String, ByVal utente As Integer, ByVal gruppo As Integer,
                         Optional ByVal comando As String = "\i9prog", Optional ByVal livello As Integer = -9, Optional ByVal ril As String = "I9RIL")
@@ -31,7 +35,7 @@ Public Class MenuTests
     End Sub
 
     ''' <summary>What frminizionew leaves behind the licence check, then a new FrmMenu shown.</summary>
-    Private Function Menu(ByVal nome As String, ByVal codice As String, Optional ByRef messaggi As Integer = 0) As FrmMenu
+    Private Function Menu(ByVal nome As String, ByVal codice As String) As FrmMenu
         KeyAttivazione.Ril = "I9RIL"
         KeyAttivazione.rs = "I9SOCIETA"
         Personalizza = Nothing
@@ -46,15 +50,29 @@ Public Class MenuTests
         Azienda.Open("select * from anazienda where codice=" & Apici(codice), oDb, ADODB.CursorTypeEnum.adOpenUnspecified, ADODB.LockTypeEnum.adLockUnspecified)
         LeggiAzienda()
         Dim f As New FrmMenu
-        Answering(Sub(m)
-                      If m IsNot f Then CType(m.AcceptButton, Button).PerformClick()
-                  End Sub, Function()
-                               f.Show()
-                               ' Xvfb has no window manager to activate it.
-                               Evento(f, "FrmMenu_Activated", EventArgs.Empty)
-                               Return f
-                           End Function, messaggi)
+        f.Show()
+        ' Xvfb has no window manager to activate it.
+        Evento(f, "FrmMenu_Activated", EventArgs.Empty)
         Return f
+    End Function
+
+    ''' <summary>Runs body, answering each message box it shows with risposta, each other window with rispondi;
+    ''' gives the texts of the messages.</summary>
+    Private Shared Function Messaggi(ByVal body As Action, Optional ByVal risposta As DialogResult = DialogResult.OK, Optional ByVal rispondi As Action(Of Form) = Nothing) As List(Of String)
+        Dim testi As New List(Of String), n As Integer
+        Answering(Sub(m)
+                      Dim testo = m.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                      If testo IsNot Nothing Then
+                          testi.Add(testo.GetValue(m))
+                          m.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = risposta.ToString()).PerformClick()
+                      ElseIf rispondi IsNot Nothing AndAlso Not TypeOf m Is FrmMenu Then
+                          rispondi(m)
+                      End If
+                  End Sub, Function()
+                               body()
+                               Return n
+                           End Function, n)
+        Return testi
     End Function
 
     ''' <summary>The lines the started programs wrote, waiting up to 10 s for n of them.</summary>
@@ -64,7 +82,7 @@ Public Class MenuTests
             If File.Exists(log) AndAlso File.ReadAllLines(log).Length >= n Then Exit For
             Threading.Thread.Sleep(100)
         Next
-        Avviati = If(File.Exists(log), File.ReadAllLines(log), {})
+        Avviati = If(File.Exists(log), File.ReadAllLines(log), {}).Select(Function(l) l.TrimEnd()).ToArray()
         File.Delete(log)
     End Function
 
@@ -74,7 +92,7 @@ Public Class MenuTests
 
     <Fact>
     Public Sub TheTreeHoldsTheUsersMenusNestedWithLabelsAndAdminButtons()
-        db.Sql("INSERT INTO ANAZIENDA (codice, ragsociale) VALUES ('I9A', 'I9 Alfa')")
+        AddAzienda("I9A", "I9 Alfa")
         AddUser(901, 0, "i9admin")
         AddMenu(901, 0, "I9 Magazzino", 901, 0)
         AddMenu(902, 901, "I9 Articoli", 901, 0)
@@ -96,7 +114,7 @@ Public Class MenuTests
 
     <Fact>
     Public Sub ATreeEntryStartsItsCommandFromTheWorkingFolderOnDoubleClickOrEnter()
-        db.Sql("INSERT INTO ANAZIENDA (codice, ragsociale) VALUES ('I9B', 'I9 Beta')")
+        AddAzienda("I9B", "I9 Beta")
         AddUser(910, 3, "i9lancio")
         AddMenu(910, 0, "I9 Vendite", 910, 3)
         AddMenu(911, 0, "I9 Vecchio", 910, 3, "c:\directorylavoro\i9prog /AZ:" & "0001".PadRight(18) & "/PS:" & "XXXX".PadRight(20) & "x,1")
@@ -108,6 +126,98 @@ Public Class MenuTests
             f.tvTreeView.SelectedNode = f.tvTreeView.Nodes("911")
             Evento(f, "tvTreeView_KeyUp", New KeyEventArgs(Keys.Return))
             Assert.Equal({Cartella & "/directorylavoro/i9prog" & argomenti}, Avviati(1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheFastFunctionButtonsShowAndStartTheirProgramsAndTooManyGiveTheMessage()
+        AddAzienda("I9C", "I9 Gamma")
+        AddUser(920, 0, "i9veloce")
+        AddMenu(920, 0, "I9 Cassa", 920, 0)
+        AddMenu(921, 0, "I9 Troppo", 920, 0)
+        db.Sql("INSERT INTO FunzioneVeloce (Indice, IDMenu) VALUES (9, 920), (950, 921)")
+        Dim f As FrmMenu = Nothing
+        Dim testi = Messaggi(Sub() f = Menu("i9veloce", "I9C"))
+        Assert.Equal({"Attenzione !!" & vbCrLf & "Il numero di punsanti non sufficenti per le funzioni assegnate..." & vbCrLf & "[I9 Troppo]"}, testi)
+        Using f
+            Dim b = CType(f.Controls("9"), Button)
+            Assert.Equal({"I9 Cassa", "2"}, {b.Text, b.ImageIndex.ToString()})
+            b.PerformClick()
+            Assert.Equal({Cartella & "/i9prog /AZ:I9C /PS:I9SO /UT:00000920"}, Avviati(1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CambiaAziendaTakesTheChosenCompanyButNotWhileAStartedProgramRunsWithParameter55()
+        AddAzienda("I9D", "I9 Delta", New String("N"c, 34) & "S")
+        AddAzienda("I9E", "I9 Epsilon")
+        AddUser(930, 0, "i9cambio")
+        AddMenu(930, 0, "I9 Ordini", 930, 0)
+        Using f = Menu("i9cambio", "I9D")
+            f.tvTreeView.SelectedNode = f.tvTreeView.Nodes("930")
+            Evento(f, "tvTreeView_KeyUp", New KeyEventArgs(Keys.Return))
+            Assert.Single(Avviati(1))
+            Assert.Equal({"Attenzione ci sono programmi ancora attivi"}, Messaggi(Sub() f.CambiaAzienda.PerformClick()))
+            Dim avviato = Process.GetProcessById(Val(f.GetType().GetField("ProgrammiAttivi", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+            avviato.Kill()
+            avviato.WaitForExit()
+            Messaggi(Sub() f.CambiaAzienda.PerformClick(), rispondi:=Sub(s)
+                                                                            Dim l = CType(s, FRMSELAZIENDA).lstAziende
+                                                                            l.SelectedIndex = l.FindString("I9E - ")
+                                                                            CType(s, FRMSELAZIENDA).cmdOK.PerformClick()
+                                                                        End Sub)
+            Assert.Equal({"I9E", "I9 Epsilon"}, {Azienda.Fields(0).Value, f.lblSocieta.Text})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AlertsShowTheButtonAndFrmAvvisiListsThemStartsTheirProgramAndF5Refreshes()
+        AddAzienda("I9F", "I9 Zeta")
+        AddUser(940, 0, "i9avvisi")
+        AddMenu(940, 0, "I9 Avvisi", 940, 0)
+        Using f = Menu("i9avvisi", "I9F")
+            Assert.False(hAvvisi.ContainsKey("3"))
+            db.Sql("INSERT INTO ARTASSOCIAZIONEPREZZI (dal, al) VALUES (?, ?)", Today.AddDays(10), Today.AddDays(11))
+            db.Sql("INSERT INTO ARTANAG (codiceint, codreparto) VALUES ('I9ART', 909)")
+            db.Sql("INSERT INTO TABREPA (codice) VALUES (909)")
+            db.Sql("INSERT INTO MANUCASSE (codiceintart, azienda, data, operazione) VALUES ('I9ART', 'I9F', ?, 'V')", Today)
+            Evento(f, "FrmMenu_KeyDown", New KeyEventArgs(Keys.F5))
+            ' With the toolbar full it sits in its overflow.
+            Assert.True(f.avvisi.Available)
+            Dim elenco As String() = {}
+            Messaggi(Sub() f.avvisi.PerformClick(), rispondi:=Sub(a)
+                                                                      Dim l = CType(a, frmAvvisi).lvwAvvisi
+                                                                      elenco = l.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).OrderBy(Function(t) t).ToArray()
+                                                                      l.Items("3").Selected = True
+                                                                      Evento(a, "lvwAvvisi_MouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+                                                                  End Sub)
+            Assert.Equal({"Nuove Associazioneprezzi", "Nuovi frontalini da stampare", "Variazioni non inviate in cassa"}, elenco)
+            Assert.Equal({Cartella & "/evnorelold /az:I9F /pr:frontalini"}, Avviati(1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheToolbarButtonsStartTheirPrograms()
+        AddAzienda("I9G", "I9 Eta")
+        AddUser(960, 0, "i9bottoni")
+        AddMenu(960, 0, "I9 Bottoni", 960, 0)
+        Using f = Menu("i9bottoni", "I9G")
+            For Each b In {f.Gestionemenu, f.ToolStripButton5, f.Aggiornamenti, f.btnAzienda, f.Manuale, f.Assistenza}
+                b.PerformClick()
+            Next
+            Assert.Equal({"/Ammyy.exe", "/Updater/Elvelix.Updater.exe /pr:server", "/evnorelaziende.exe", "/evnorelutenti /az:I9G /pr:menu /ch:elvelix2004", "/evnorelutenti /az:I9G /pr:utenti /ch:elvelix2004", "/manuale/AVVIO.BAT"},
+                         Avviati(6).Select(Function(l) l.Replace(Cartella, "")).OrderBy(Function(l) l, StringComparer.Ordinal).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosingAnsweredNoKeepsTheMenu()
+        AddAzienda("I9H", "I9 Theta")
+        AddUser(970, 0, "i9chiudi")
+        AddMenu(970, 0, "I9 Chiudi", 970, 0)
+        Using f = Menu("i9chiudi", "I9H")
+            Assert.Equal({"Attenzione, il programma sta per essere chiuso. Sicuro di voler continuare?"}, Messaggi(Sub() f.ToolStripButton1.PerformClick(), DialogResult.No))
+            Assert.True(f.Visible)
         End Using
     End Sub
 
