@@ -418,7 +418,7 @@ direset:
                 hAvvisi.Add("1", "Nuove Associazioneprezzi")
             End If
             'MANUALI CHE DEVONO ESSERE INVIATE IN CASSA...
-            If TipoCassa.ToUpper <> "EPSON" Then
+            If UCase(TipoCassa) <> "EPSON" Then
                 Sql = "SELECT top 1 * from manucasse where (flagdhs <> 'S' or flagdhs is null) and data <=getdate()"
 
 

@@ -41,7 +41,7 @@ Public Class MenuTests
         Personalizza = Nothing
         DirectoryLavoro = Cartella
         Connessione = "Dsn=Evnorel;uid=sa;pwd=;database=evnorel"
-        TipoCassa = "DHS"
+        TipoCassa = Nothing ' no cassefiscali file
         sbOpenDatabase()
         oPermission = New LanteVan.CPermission With {.Connection = oDb}
         IDUser = VerifyUser(nome, "pwd")
