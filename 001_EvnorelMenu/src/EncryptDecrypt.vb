@@ -57,10 +57,12 @@ Namespace Global.Elvelix.EnDe
             ka.R = k.R
             ka.mat = k.Mat
             ka.dt = Crittografare(Format(k.Data, "dd/MM/yyyy"), Ril & "SECRET_KEY_PLACEHOLDER")
-            ka.odbc = Crittografare(k.Odbc & "", Ril & "SECRET_KEY_PLACEHOLDER")
-            ka.database = Crittografare(k.DatabaseName & "", Ril & "SECRET_KEY_PLACEHOLDER")
-            ka.username = Crittografare(k.UserName & "", Ril & "SECRET_KEY_PLACEHOLDER")
-            ka.password = Crittografare(k.Password & "", Ril & "SECRET_KEY_PLACEHOLDER")
+            ' Padded with spaces as a fixed-length field is: Mono's FilePut fills an empty one with
+            ' NULs, which GetParameter's RTrim keeps and Decifrare cannot take.
+            ka.odbc = LSet(Crittografare(k.Odbc & "", Ril & "SECRET_KEY_PLACEHOLDER"), 15)
+            ka.database = LSet(Crittografare(k.DatabaseName & "", Ril & "SECRET_KEY_PLACEHOLDER"), 15)
+            ka.username = LSet(Crittografare(k.UserName & "", Ril & "SECRET_KEY_PLACEHOLDER"), 15)
+            ka.password = LSet(Crittografare(k.Password & "", Ril & "SECRET_KEY_PLACEHOLDER"), 15)
 
             f = FreeFile()
             FileOpen(f, FileName, OpenMode.Random, OpenAccess.Write, OpenShare.Shared, Len(ka))
