@@ -104,7 +104,9 @@ Public Class frmSpactkey
                 service.UpdateMenuProgramma(Menu)
             Next
             Try
-                frmChiusuraInCorso.Close()
+                ' The window lives on its own thread: it is closed there, once shown (closed before, it would stay open).
+                Do Until frmChiusuraInCorso.Visible : Threading.Thread.Sleep(10) : Loop
+                frmChiusuraInCorso.Invoke(New MethodInvoker(AddressOf frmChiusuraInCorso.Close))
             Catch ex As Exception
 
             End Try
