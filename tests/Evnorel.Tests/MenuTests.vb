@@ -221,4 +221,53 @@ Public Class MenuTests
         End Using
     End Sub
 
+    ''' <summary>A licence record as CreateSpactKey writes it, with any R (not a valid one).</summary>
+    Private Shared Sub Chiave(ByVal file As String, ByVal ril As String)
+        Elvelix.EnDe.EncryptDecrypt.CreateSpactKey(file, New Elvelix.DataModel.CodeModel.KeyParameters With {
+            .CodiceProdotto = "I9PROD", .Classe = "01", .Port = "01", .Ril = ril, .RagioneSociale = "I9SOCIETA", .PartitaIva = "00000000000",
+            .R = "x", .Mat = "I9MAT", .Data = Today, .Odbc = "Evnorel", .DatabaseName = "evnorel", .UserName = "sa", .Password = ""})
+    End Sub
+
+    <Fact>
+    Public Sub SpactkeyShowsTheRecordEditsAndSavesItAndCambioSocietaReEncryptsTheMenuCommands()
+        AddAzienda("I9S", "I9 Sigma")
+        AddUser(980, 0, "i9chiave")
+        AddMenu(980, 0, "I9 Chiave", 980, 0, ril:="I9OLD")
+        Dim programma = Path.GetDirectoryName(GetType(FrmMenu).Assembly.Location)
+        Chiave(Path.Combine(Cartella, "SPACTKEY"), "I9RIL")
+        Chiave(Path.Combine(programma, "Spactkey.old"), "I9OLD")
+        Chiave(Path.Combine(programma, "Spactkey"), "I9NEW")
+        Dim salvata = Path.Combine(Cartella, "salvata"), visti As New List(Of String)
+        Try
+            Using f = Menu("i9chiave", "I9S")
+                Messaggi(Sub() f.Spactkey.PerformClick(), rispondi:=Sub(k)
+                                                                      Dim s = TryCast(k, frmSpactkey)
+                                                                      If s Is Nothing Then ' Salva's file dialog
+                                                                          Dim nome = k.Controls.OfType(Of ComboBox)().Single(Function(c) c.Text = "Spactkey")
+                                                                          nome.Text = salvata
+                                                                          k.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
+                                                                          Return
+                                                                      End If
+                                                                      visti.Add(RTrim(s.txtRagioneSociale.Text) & "|" & s.txtRil.Text & "|" & s.txtConnectionString.Text)
+                                                                      s.BeginInvoke(Sub()
+                                                                                        s.txtHost.Text = "127.0.0.1,14330"
+                                                                                        s.txtUserName.Text = "i9user"
+                                                                                        visti.Add(s.txtConnectionString.Text)
+                                                                                        s.btnSalva.PerformClick()
+                                                                                        s.Button1.PerformClick()
+                                                                                        s.Close()
+                                                                                    End Sub)
+                                                                  End Sub)
+            End Using
+            Assert.Equal({"I9SOCIETA|I9RIL|Data Source=;Initial Catalog=evnorel;User ID=sa;", "Data Source=127.0.0.1,14330;Initial Catalog=evnorel;User ID=i9user;"}, visti)
+            Dim r = Elvelix.EnDe.EncryptDecrypt.GetParameter(salvata)
+            Assert.Equal({"I9RIL", "i9user", "x"}, {r.Ril, r.UserName, RTrim(r.R)})
+            Assert.Equal("\i9prog", ModCrittografare.Decifrare(db.Sql("SELECT programmaesterno FROM Menu WHERE IDMenu = 980"), "I9NEW-9980"))
+        Finally
+            File.Delete(Path.Combine(programma, "Spactkey.old"))
+            File.Delete(Path.Combine(programma, "Spactkey"))
+        End Try
+    End Sub
+
+
 End Class
