@@ -10,11 +10,14 @@ Public Class MenuTests
 
     Public Sub New(ByVal db As OdbcStandIn)
         Me.db = db
-        For Each p In {"i9prog", "directorylavoro/i9prog", "evnorelutenti", "evnorelaziende.exe", "Updater/Elvelix.Updater.exe", "manuale/AVVIO.BAT", "Ammyy.exe", "evnorelpiattaforma", "evnorelold"}
+        For Each p In {"i9prog", "directorylavoro/i9prog", "evnorelutenti", "evnorelaziende.exe", "Updater/Elvelix.Updater.exe", "manuale/AVVIO.BAT", "Ammyy.exe", "evnorelpiattaforma", "evnorelold", "browser.exe"}
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Cartella, p)))
-            File.WriteAllText(Path.Combine(Cartella, p), $"#!/bin/sh{vbLf}echo ""$0 $@"" >> {Cartella}/log{vbLf}sleep 20{vbLf}")
+            File.WriteAllText(Path.Combine(Cartella, p), $"#!/bin/sh{vbLf}echo ""$0 $@"" >> {Cartella}/log{vbLf}exec sleep 60 >/dev/null{vbLf}")
             Process.Start("chmod", "+x " & Path.Combine(Cartella, p)).WaitForExit()
         Next
+        DirectoryLavoro = Cartella
+        Connessione = "Dsn=Evnorel;uid=sa;pwd=;database=evnorel"
+        sbOpenDatabase()
     End Sub
 
     Private Sub AddUser(ByVal id As Integer, ByVal gruppo As Integer, ByVal nome As String)
@@ -34,15 +37,13 @@ Public Class MenuTests
                id, padre, voce, voce, ModCrittografare.Crittografare(comando, ril & livello & id), gruppo, utente, livello)
     End Sub
 
-    ''' <summary>What frminizionew leaves behind the licence check, then a new FrmMenu shown.</summary>
-    Private Function Menu(ByVal nome As String, ByVal codice As String) As FrmMenu
+    ''' <summary>What frminizionew leaves behind the licence check (DirectoryLavoro, Connessione and oDb set), then a new
+    ''' FrmMenu shown.</summary>
+    Friend Shared Function Menu(ByVal nome As String, ByVal codice As String) As FrmMenu
         KeyAttivazione.Ril = "I9RIL"
         KeyAttivazione.rs = "I9SOCIETA"
         Personalizza = Nothing
-        DirectoryLavoro = Cartella
-        Connessione = "Dsn=Evnorel;uid=sa;pwd=;database=evnorel"
         TipoCassa = Nothing ' no cassefiscali file
-        sbOpenDatabase()
         oPermission = New LanteVan.CPermission With {.Connection = oDb}
         IDUser = VerifyUser(nome, "pwd")
         UserName = nome
@@ -269,5 +270,57 @@ Public Class MenuTests
         End Try
     End Sub
 
+
+    ''' <summary>The menu's paths run by Program in a process of its own: "chiusura user company" starts the first
+    ''' tree entry and closes the menu (the closing ends the programs started, and the program ends); "logo user
+    ''' company folder" clicks the logo with Mono's registry (MONO_REGISTRY_PATH) in folder.</summary>
+    Friend Shared Sub Percorso(ByVal args() As String)
+        If args(0) = "logo" Then Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", args(3))
+        Dim f = Menu(args(1), args(2))
+        If args(0) = "logo" Then
+            Try
+                Program.Raise(f.pctLogo, "OnClick")
+            Catch ex As Reflection.TargetInvocationException
+                Console.WriteLine("ERR:" & ex.InnerException.GetType().Name)
+            End Try
+            Return
+        End If
+        f.tvTreeView.SelectedNode = f.tvTreeView.Nodes(0)
+        Evento(f, "tvTreeView_KeyUp", New KeyEventArgs(Keys.Return))
+        Console.WriteLine("PID:" & Val(f.GetType().GetField("ProgrammiAttivi", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+        f.Close()
+        For i = 1 To 50 ' the closing notice shows on a thread of its own
+            If Application.OpenForms.OfType(Of frmChiusuraInCorso)().Any() Then Console.WriteLine("notice") : Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Console.Out.Flush()
+        End
+    End Sub
+
+    <Fact>
+    Public Sub ClosingAnsweredYesShowsTheNoticeAndEndsTheProgramsStarted()
+        AddAzienda("I9Z", "I9 Omega")
+        AddUser(990, 0, "i9fine")
+        AddMenu(990, 0, "I9 Fine", 990, 0)
+        Dim uscita = Program.RunPath(Cartella, "chiusura", "i9fine", "I9Z")
+        Assert.Contains("MSG:Attenzione, il programma sta per essere chiuso. Sicuro di voler continuare?", uscita)
+        Assert.Contains("notice", uscita)
+        Assert.Single(Avviati(1))
+        Dim stato = $"/proc/{Split(Split(uscita, "PID:")(1), vbLf)(0).Trim()}/stat"
+        Assert.True(Not File.Exists(stato) OrElse File.ReadAllText(stato).Contains(") Z "))
+    End Sub
+
+    <Fact>
+    Public Sub TheLogoOpensTheRegisteredBrowserAndFailsWithoutOne()
+        AddAzienda("I9L", "I9 Lambda")
+        AddUser(995, 0, "i9logo")
+        AddMenu(995, 0, "I9 Logo", 995, 0)
+        Dim registro = Path.Combine(Cartella, "registro"), chiave = Path.Combine(registro, "ClassesRoot/http/shell/open/command")
+        Assert.Contains("ERR:InvalidOperationException", Program.RunPath(Cartella, "logo", "i9logo", "I9L", registro))
+        Directory.CreateDirectory(chiave)
+        File.WriteAllText(Path.Combine(chiave, "values.xml"), $"<values><value name="""" type=""string"">&quot;{Cartella}/Browser.exe&quot; &quot;%1&quot;</value></values>")
+        Program.RunPath(Cartella, "logo", "i9logo", "I9L", registro)
+        Assert.Equal({Cartella & "/browser.exe www.softwarehouse.example"}, Avviati(1))
+    End Sub
 
 End Class
