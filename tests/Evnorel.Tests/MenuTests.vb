@@ -117,13 +117,13 @@ Public Class MenuTests
     Public Sub ATreeEntryStartsItsCommandFromTheWorkingFolderOnDoubleClickOrEnter()
         AddAzienda("I9B", "I9 Beta")
         AddUser(910, 3, "i9lancio")
-        AddMenu(910, 0, "I9 Vendite", 910, 3)
+        AddMenu(910, 0, "I9 Vendite", 910, 3, "\i9prog ~") ' "~" is encrypted above Chr(127)
         AddMenu(911, 0, "I9 Vecchio", 910, 3, "c:\directorylavoro\i9prog /AZ:" & "0001".PadRight(18) & "/PS:" & "XXXX".PadRight(20) & "x,1")
         Using f = Menu("i9lancio", "I9B")
             Dim argomenti = " /AZ:I9B /PS:I9SO /UT:00030910"
             f.tvTreeView.SelectedNode = f.tvTreeView.Nodes("910")
             Evento(f, "tvTreeView_NodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(f.tvTreeView.SelectedNode, MouseButtons.Left, 2, 0, 0))
-            Assert.Equal({Cartella & "/i9prog" & argomenti}, Avviati(1))
+            Assert.Equal({Cartella & "/i9prog ~" & argomenti}, Avviati(1))
             f.tvTreeView.SelectedNode = f.tvTreeView.Nodes("911")
             Evento(f, "tvTreeView_KeyUp", New KeyEventArgs(Keys.Return))
             Assert.Equal({Cartella & "/directorylavoro/i9prog" & argomenti}, Avviati(1))
@@ -198,14 +198,16 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub TheToolbarButtonsStartTheirPrograms()
+    Public Sub TheToolbarButtonsStartTheirProgramsAndAbbassaMinimises()
         AddAzienda("I9G", "I9 Eta")
         AddUser(960, 0, "i9bottoni")
         AddMenu(960, 0, "I9 Bottoni", 960, 0)
         Using f = Menu("i9bottoni", "I9G")
-            For Each b In {f.Gestionemenu, f.ToolStripButton5, f.Aggiornamenti, f.btnAzienda, f.Manuale, f.Assistenza}
+            For Each b In {f.Gestionemenu, f.ToolStripButton5, f.Aggiornamenti, f.btnAzienda, f.Manuale, f.Assistenza, f.ToolStripButton3}
                 b.PerformClick()
             Next
+            ' Abbassa: with no window manager on Xvfb to minimise it, the state the form asked for.
+            Assert.Equal(FormWindowState.Minimized, GetType(Form).GetField("window_state", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
             Assert.Equal({"/Ammyy.exe", "/Updater/Elvelix.Updater.exe /pr:server", "/evnorelaziende.exe", "/evnorelutenti /az:I9G /pr:menu /ch:elvelix2004", "/evnorelutenti /az:I9G /pr:utenti /ch:elvelix2004", "/manuale/AVVIO.BAT"},
                          Avviati(6).Select(Function(l) l.Replace(Cartella, "")).OrderBy(Function(l) l, StringComparer.Ordinal).ToArray())
         End Using
