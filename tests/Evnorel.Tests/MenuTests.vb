@@ -1,8 +1,9 @@
 Imports EvnorelMenu
 
-''' <summary>FrmMenu's jobs (7–13 and the closing refused), shown as frminizionew leaves it behind the
-''' licence check: licence fields, working folder, connection, logged-in user and company set. The
-''' programs the menu starts are scripts in the working folder that write their command line to "log".</summary>
+''' <summary>FrmMenu's jobs (7–14), shown as frminizionew leaves it behind the licence check: licence fields,
+''' working folder, connection, logged-in user and company set. The programs the menu starts are scripts in
+''' the working folder that write their command line to "log". Toolbar buttons are checked by Available: on
+''' a narrow screen the last ones sit in the toolbar's overflow.</summary>
 <Collection("odbc")>
 Public Class MenuTests
     Private ReadOnly db As OdbcStandIn
@@ -33,7 +34,7 @@ Public Class MenuTests
     ''' <summary>A Menu entry with its command encrypted as the menu program reads it (key Ril, livello, IDMenu).</summary>
     Private Sub AddMenu(ByVal id As Integer, ByVal padre As Integer, ByVal voce As String, ByVal utente As Integer, ByVal gruppo As Integer,
                         Optional ByVal comando As String = "\i9prog", Optional ByVal livello As Integer = -9, Optional ByVal ril As String = "I9RIL")
-        db.Sql("INSERT INTO Menu (IDMenu, IDMenuPadre, Menu, DescrizioneRidotta, ChiaveIcona, programmaesterno, IDGruppo, IDUtente, Controllo, livello) VALUES (?, ?, ?, ?, 'leaf', ?, ?, ?, 'ok', ?)",
+        db.Sql("INSERT INTO Menu (IDMenu, IDMenuPadre, Menu, DescrizioneRidotta, ChiaveIcona, programmaesterno, IDGruppo, IDUtente, livello) VALUES (?, ?, ?, ?, 'leaf', ?, ?, ?, ?)",
                id, padre, voce, voce, ModCrittografare.Crittografare(comando, ril & livello & id), gruppo, utente, livello)
     End Sub
 
@@ -103,13 +104,13 @@ Public Class MenuTests
             Assert.Equal({"I9 Alfa", "i9admin", "I9RIL I9SOCIETA"}, {f.lblSocieta.Text, f.lblUtente.Text, f.lblLicenza.Text})
             Assert.Equal("I9 Magazzino", f.tvTreeView.Nodes.Cast(Of TreeNode)().Single().Text)
             Assert.Equal("I9 Articoli", f.tvTreeView.Nodes("901").Nodes.Cast(Of TreeNode)().Single().Text)
-            Assert.True(f.Spactkey.Visible And f.Gestionemenu.Visible And f.Aggiornamenti.Visible And f.btnAzienda.Visible And f.ToolStripButton5.Visible)
+            Assert.True(f.Spactkey.Available And f.Gestionemenu.Available And f.Aggiornamenti.Available And f.btnAzienda.Available And f.ToolStripButton5.Available)
         End Using
         ' A user without menus of his own has his group's; not in group 0, no admin buttons.
         AddUser(905, 909, "i9utente")
         Using f = Menu("i9utente", "I9A")
             Assert.Equal("I9 Del gruppo", f.tvTreeView.Nodes.Cast(Of TreeNode)().Single().Text)
-            Assert.False(f.Spactkey.Visible Or f.Gestionemenu.Visible Or f.Aggiornamenti.Visible Or f.btnAzienda.Visible Or f.ToolStripButton5.Visible)
+            Assert.False(f.Spactkey.Available Or f.Gestionemenu.Available Or f.Aggiornamenti.Available Or f.btnAzienda.Available Or f.ToolStripButton5.Available)
         End Using
     End Sub
 
@@ -183,7 +184,6 @@ Public Class MenuTests
             db.Sql("INSERT INTO TABREPA (codice) VALUES (909)")
             db.Sql("INSERT INTO MANUCASSE (codiceintart, azienda, data, operazione) VALUES ('I9ART', 'I9F', ?, 'V')", Today)
             Evento(f, "FrmMenu_KeyDown", New KeyEventArgs(Keys.F5))
-            ' With the toolbar full it sits in its overflow.
             Assert.True(f.avvisi.Available)
             Dim elenco As String() = {}
             Messaggi(Sub() f.avvisi.PerformClick(), rispondi:=Sub(a)
@@ -236,6 +236,7 @@ Public Class MenuTests
         AddAzienda("I9S", "I9 Sigma")
         AddUser(980, 0, "i9chiave")
         AddMenu(980, 0, "I9 Chiave", 980, 0, ril:="I9OLD")
+        db.Sql("UPDATE Menu SET Controllo = 'ok' WHERE IDMenu = 980")
         Dim programma = Path.GetDirectoryName(GetType(FrmMenu).Assembly.Location)
         Chiave(Path.Combine(Cartella, "SPACTKEY"), "I9RIL")
         Chiave(Path.Combine(programma, "Spactkey.old"), "I9OLD")
@@ -271,7 +272,6 @@ Public Class MenuTests
             File.Delete(Path.Combine(programma, "Spactkey"))
         End Try
     End Sub
-
 
     ''' <summary>The menu's paths run by Program in a process of its own: "chiusura user company" starts the first
     ''' tree entry and closes the menu (the closing ends the programs started, and the program ends); "logo user
