@@ -3,7 +3,7 @@ Imports EvnorelMenu
 
 ''' <summary>
 ''' One path of the program's own code in a process of its own, for the paths that end the program (End,
-''' Application.Exit): `mono Evnorel.Tests.exe path args…` from the working folder. It sets what LeggieControllaKey
+''' Application.Exit): `mono Evnorel.Tests.exe path args…` from the working folder (RunPath). It sets what LeggieControllaKey
 ''' sets and answers each window the path opens, writing a line for each: "MSG:" and a message's text; the
 ''' first-password box (InputBox) and frmPassword are answered with the path's arguments.
 ''' </summary>
@@ -20,6 +20,9 @@ Public Module Program
 
     Private Function Run(ByVal args() As String) As Integer
         Select Case args(0)
+            Case "start"
+                ' The program's own start: its Load reads the working folder, runs the update check and stops at the licence check.
+                Application.Run(New frmevnoRel)
             Case "timelive"
                 ' TimeLive in a Load, as frmevnoRel runs it.
                 Dim f As New Form
@@ -39,7 +42,9 @@ Public Module Program
                 f.chkCambiaPass.Checked = args.Length > 3
                 Raise(f._cmdField_0, "OnClick")
                 Console.WriteLine($"{IDUser} {IDGroup} {IDLivello} {UserName}")
-                Application.Run()
+                If IDUser > 0 Then Application.Run()
+            Case "chiusura", "logo"
+                MenuTests.Percorso(args)
         End Select
     End Function
 
@@ -50,7 +55,7 @@ Public Module Program
             Console.WriteLine("frmPassword")
             CType(f, frmPassword).txtPassword.Text = args(3)
             CType(f, frmPassword).txtConferma.Text = args(3)
-        ElseIf f.GetType().Assembly Is GetType(Interaction).Assembly Then
+        ElseIf f.GetType() Is GetType(Form) AndAlso f.Controls.OfType(Of TextBox)().Any() Then
             Console.WriteLine("InputBox")
             f.Controls.OfType(Of TextBox)().Single().Text = args(2)
         ElseIf TypeOf f Is frminizionew Then
@@ -70,16 +75,20 @@ Public Module Program
         Return f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)
     End Function
 
-    ''' <summary>Runs a path in a process of its own, on the test's display, from a working folder "evnorel" that holds
-    ''' a damaged spactkey (so frminizionew stops at the licence check, as it must); gives its output once it ends.</summary>
-    Public Function RunPath(ByVal ParamArray args() As String) As String
-        Dim cartella As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "evnorel")
-        Directory.CreateDirectory(cartella)
-        File.WriteAllText(Path.Combine(cartella, "spactkey"), New String("x"c, 409))
-        Dim psi As New ProcessStartInfo("mono", """" & Assembly.GetExecutingAssembly().Location & """ " & Join(args))
+    ''' <summary>A new working folder "evnorel" that holds a damaged spactkey (so the licence check stops the program, as it must).</summary>
+    Public Function WorkingFolder() As String
+        WorkingFolder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "evnorel")
+        Directory.CreateDirectory(WorkingFolder)
+        File.WriteAllText(Path.Combine(WorkingFolder, "spactkey"), New String("x"c, 409))
+    End Function
+
+    ''' <summary>Runs a path in a process of its own from the working folder, on the test's display; gives its output once it ends.</summary>
+    Public Function RunPath(ByVal cartella As String, ByVal ParamArray args() As String) As String
+        Dim psi As New ProcessStartInfo("mono", """" & New Uri(Assembly.GetExecutingAssembly().CodeBase).LocalPath & """ " & Join(args))
         psi.WorkingDirectory = cartella
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
+        psi.StandardOutputEncoding = Text.Encoding.UTF8
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         psi.EnvironmentVariables("LANG") = "it_IT.UTF-8"
         Using p As Process = Process.Start(psi)
