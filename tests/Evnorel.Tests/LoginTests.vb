@@ -89,7 +89,7 @@ Public Class LoginTests
     <Fact>
     Public Sub TimeLiveWarnsAndEnds()
         db.Sql("INSERT INTO ANAZIENDA (codice, ragsociale) VALUES ('I8TL', 'Otto Srl')")
-        Dim prima = db.Sql("SELECT TOP 1 codice FROM ANAZIENDA"), datlic = db.Sql("SELECT DATLIC FROM ANAZIENDA WHERE codice = ?", prima)
+        Dim prima = db.Sql("SELECT * FROM ANAZIENDA"), datlic = db.Sql("SELECT DATLIC FROM ANAZIENDA WHERE codice = ?", prima)
         Dim n As Integer
         Try
             For Each giorni In {30, 10}

@@ -79,7 +79,10 @@ Public Module Program
     Public Function WorkingFolder() As String
         WorkingFolder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "evnorel")
         Directory.CreateDirectory(WorkingFolder)
-        File.WriteAllText(Path.Combine(WorkingFolder, "spactkey"), New String("x"c, 409))
+        ' LeggiDirectoryLavoro looks for spactkey, LeggieControllaKey reads SPACTKEY: one file under both names on Linux.
+        For Each n In {"spactkey", "SPACTKEY"}
+            File.WriteAllText(Path.Combine(WorkingFolder, n), New String("x"c, 409))
+        Next
     End Function
 
     ''' <summary>Runs a path in a process of its own from the working folder, on the test's display; gives its output once it ends.</summary>
