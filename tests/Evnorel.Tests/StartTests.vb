@@ -8,10 +8,9 @@ Public Class StartTests
     <InlineData(False)>
     <InlineData(True)>
     Public Sub TheStartStopsAtItsMessage(ByVal chiaveDanneggiata As Boolean)
-        Dim cartella As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "evnorel")
+        Dim cartella As String = If(chiaveDanneggiata, WorkingFolder(), Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "evnorel"))
         Dim finestra As String = ""
         Directory.CreateDirectory(cartella)
-        If chiaveDanneggiata Then File.WriteAllText(Path.Combine(cartella, "spactkey"), New String("x"c, 409))
 
         Using x As Process = Process.Start(New ProcessStartInfo("Xvfb", "-displayfd 1 -screen 0 1024x768x24 -nolisten tcp") With {.UseShellExecute = False, .RedirectStandardOutput = True})
             Dim schermo As String = ":" & x.StandardOutput.ReadLine()
