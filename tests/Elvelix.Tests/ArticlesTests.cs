@@ -1,5 +1,4 @@
 using System;
-using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.DataModel.DataBaseModel;
 using Elvelix.DataServices;
@@ -22,7 +21,7 @@ namespace Elvelix.Tests
             inseriti = true;
             service.InsertAnagraficaArticoli(new AnagraficaArticoli { Codice = "AR-1", Descrizione = "AR Pasta", Famiglia = "F1", CodiceReparto = 3, CodiceInterno = "ARI1", CodiceAzienda = "AR" });
             service.InsertAnagraficaArticoli(new AnagraficaArticoli { Codice = "AR-2", Descrizione = "AR Riso", CodiceInterno = "ARI2", CodiceAzienda = "AR" });
-            Exec(@"UPDATE ARTANAG SET unmisura = 'PZ', codiva = '22', coefficienti1 = 6, coefficienti2 = 1.5, TipoArt = 'K' WHERE codiceint = 'ARI1';
+            sql.Exec(@"UPDATE ARTANAG SET unmisura = 'PZ', codiva = '22', coefficienti1 = 6, coefficienti2 = 1.5, TipoArt = 'K' WHERE codiceint = 'ARI1';
                 UPDATE ARTANAG SET coefficienti1 = 4 WHERE codiceint = 'ARI2';
                 INSERT INTO artforn (codiceintart, codiceforn, codiceartforn, prezzoeuro, pzcar, carstr, carped, dtultagg) VALUES
                     ('ARI1', 'F1', 'FA1', 2.5, 12, 4, 40, '20240101'), ('ARI1', 'F2', 'FA2', 2.75, 10, 5, 30, '20240301'), ('ARI1', 'F3', 'FA3', 3, 99, 9, 90, '29991231'),
@@ -33,12 +32,6 @@ namespace Elvelix.Tests
                     ('ARI1', 'ARL', 'ARCLI', 9, 0, NULL, NULL),
                     ('ARI1', 'ARL', NULL, 8, 2, '20200101', '29991231'),
                     ('ARI1', 'ARL', NULL, 7, 0, '20200101', '20200131')");
-        }
-
-        object Exec(string text)
-        {
-            using (var cnn = new SqlConnection(sql.ConnectionString))
-            using (var cmd = new SqlCommand(text, cnn)) { cnn.Open(); return cmd.ExecuteScalar(); }
         }
 
         [Fact]
@@ -98,7 +91,7 @@ namespace Elvelix.Tests
             Assert.Null(service.GetArticoliTotali("ARI1", "ARM", "2023"));
             Assert.Equal(new[] { "ARM", "ARM2" }, service.GetArticoliTotali("ARM", "2024").Where(t => t.CodiceInternoArticolo.StartsWith("ARI")).Select(t => t.Magazzino).OrderBy(m => m));
 
-            Exec("INSERT INTO ARTBARRE (codiceabarre, codiceintart) VALUES ('99990771', 'ARI1'), ('8001234', 'ARI1')");
+            sql.Exec("INSERT INTO ARTBARRE (codiceabarre, codiceintart) VALUES ('99990771', 'ARI1'), ('8001234', 'ARI1')");
             Assert.Equal(new[] { "8001234", "99990771" }, service.GetArticoliCodiceBarreByCodiceInternoArticolo("ARI1").Select(b => b.CodiceBarre).OrderBy(b => b));
             Assert.Contains(service.GetArticoliCodiceBarreForPicking(), b => b.CodiceBarre == "99990771" && b.CodiceInternoArticolo == "ARI1");
             Assert.DoesNotContain(service.GetArticoliCodiceBarreForPicking(), b => b.CodiceBarre == "8001234");
@@ -107,14 +100,14 @@ namespace Elvelix.Tests
         [Fact]
         public void StockDetailsOrdersAndHistoryOfAnArticle()
         {
-            int ordine = Convert.ToInt32(Exec(@"INSERT INTO ANACLIFOR (codana, ragsoc, partitaiva) VALUES ('AR0001', 'AR Fornitore', '0404');
+            int ordine = Convert.ToInt32(sql.Exec(@"INSERT INTO ANACLIFOR (codana, ragsoc, partitaiva) VALUES ('AR0001', 'AR Fornitore', '0404');
                 INSERT INTO FORNITO (codice) VALUES ('2AR0001');
                 INSERT INTO ORDINITESTATE (codazienda, data, numero, codclifor, numbollafor, acconto, TotFat) VALUES ('AR', '20240410', 74, '2AR0001', 12, 50, 300);
                 SELECT IDENT_CURRENT('ORDINITESTATE')"));
-            long testata = Convert.ToInt64(Exec($@"INSERT INTO PartiteMagazzinoTestate (StatoRecord, CodiceInternoArticolo, Tipo, Data, CodiceMappa, QuantitaColli, Blister, IDDocumentoOrigine, TabellaOrigine)
+            long testata = Convert.ToInt64(sql.Exec($@"INSERT INTO PartiteMagazzinoTestate (StatoRecord, CodiceInternoArticolo, Tipo, Data, CodiceMappa, QuantitaColli, Blister, IDDocumentoOrigine, TabellaOrigine)
                     VALUES ('1', 'ARI1', 'C', '20240411', 'ARMAP', 4, 2, {ordine}, 'ORDINI');
                 SELECT IDENT_CURRENT('PartiteMagazzinoTestate')"));
-            long dettaglio = Convert.ToInt64(Exec($@"INSERT INTO PartiteMagazzinoDettaglio (StatoRecord, IDPartiteMagazzinoTestata, CodiceInternoArticolo, IDMappaFine, Giacenza, QuantitaColli)
+            long dettaglio = Convert.ToInt64(sql.Exec($@"INSERT INTO PartiteMagazzinoDettaglio (StatoRecord, IDPartiteMagazzinoTestata, CodiceInternoArticolo, IDMappaFine, Giacenza, QuantitaColli)
                     VALUES ('1', {testata}, 'ARI1', 7401, 24, 4), ('1', {testata}, 'ARI2', 7401, 0, 1);
                 INSERT INTO ORDINIMOVIM (data, numero, codiceintart, qtpezzi, qtconsegnata, cartxpedane, codintord) VALUES ('20240410', 74, 'ARI1', 48, 24, 40, {ordine});
                 SELECT MIN(IDPartiteMagazzinoDettaglio) FROM PartiteMagazzinoDettaglio WHERE IDPartiteMagazzinoTestata = {testata}"));
@@ -141,7 +134,7 @@ namespace Elvelix.Tests
         [Fact]
         public void LogsAreReadUpToTheEndOfTheLastDay()
         {
-            Exec(@"INSERT INTO ArticoliLogs (data, Tabella, Descrizione, Codice, CodiceInternoArticolo, Operazione, OldPrezzo, NewPrezzo, CodiceBarre) VALUES
+            sql.Exec(@"INSERT INTO ArticoliLogs (data, Tabella, Descrizione, Codice, CodiceInternoArticolo, Operazione, OldPrezzo, NewPrezzo, CodiceBarre) VALUES
                 ('20230302 18:00', 'ARTLIST', 'AR Prezzo', 'AR-1', 'ARI1', 'U', 10, 11, '800'), ('20230303 09:00', 'ARTANAG', 'AR Nuovo', 'AR-2', 'ARI2', 'I', NULL, NULL, NULL),
                 ('20230301', 'ARTANAG', 'AR Vecchio', 'AR-3', 'ARI3', 'D', NULL, NULL, NULL)");
             var logs = service.GetArticoliLogs(new DateTime(2023, 3, 2), new DateTime(2023, 3, 2));

@@ -1,4 +1,3 @@
-using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.DataServices;
 using Xunit;
@@ -18,8 +17,7 @@ namespace Elvelix.Tests
             service = new SqlServerService("CS", sql.ConnectionString);
             if (inseriti) return;
             inseriti = true;
-            using (var cnn = new SqlConnection(sql.ConnectionString))
-            using (var cmd = new SqlCommand(@"
+            sql.Exec(@"
                 INSERT INTO ANACLIFOR (codana, partitaiva, ragsoc, indirizzo, cap, comune, provincia, telefono, email, Sito) VALUES
                     ('CS0001', '0101', 'CS Rossi', 'Via A 1', '70100', 'Bari', 'BA', '080', 'r@cs.it', 'cs.it'),
                     ('CS0002', '0202', 'CS Fornitore', 'Via F 2', '20100', 'Milano', 'MI', '02', NULL, NULL);
@@ -29,8 +27,7 @@ namespace Elvelix.Tests
                 INSERT INTO ANACLIFORDES (codana, progressivo, ragsoc, indirizzo, cap, comune, provincia, IDLinea, Gchiusura, IDAgente, telefono) VALUES
                     ('CS0001', 1, 'CS Rossi Deposito ', 'Via B 2', '70026', 'Modugno', NULL, 7, 3, 'CSAG1', ' 080 '),
                     ('CS0001', 2, NULL, 'Via C 3', NULL, 'Bitonto', 'BA', NULL, NULL, NULL, NULL);
-                INSERT INTO fordes (idfornitore, idcliente, iddest, stato, codicedelforn) VALUES ('CS0002', 'CS0001', 1, 'A', 'X1')", cnn))
-            { cnn.Open(); cmd.ExecuteNonQuery(); }
+                INSERT INTO fordes (idfornitore, idcliente, iddest, stato, codicedelforn) VALUES ('CS0002', 'CS0001', 1, 'A', 'X1')");
         }
 
         [Fact]

@@ -1,5 +1,4 @@
 using System;
-using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.DataModel.DataBaseModel;
 using Elvelix.DataServices;
@@ -15,16 +14,10 @@ namespace Elvelix.Tests
         readonly SqlServerService service;
         public ExportersTests(SqlStandIn sql) { this.sql = sql; service = new SqlServerService("EX", sql.ConnectionString); }
 
-        void Exec(string text)
-        {
-            using (var con = new SqlConnection(sql.ConnectionString))
-            using (var cmd = new SqlCommand(text, con)) { con.Open(); cmd.ExecuteNonQuery(); }
-        }
-
         [Fact]
         public void TheEmailExporterOfASupplierAndDocumentTypeIsFound()
         {
-            Exec("INSERT INTO EmailExporter (TipoDocumento, IDFornitore, Programma, PathFile, NomeFile, CodiceDestinatario, TipoEsportazione) VALUES ('EXD', '2EX01', 'mail.exe', '/tmp', 'ord.csv', 'a@b.it', 'CSV')");
+            sql.Exec("INSERT INTO EmailExporter (TipoDocumento, IDFornitore, Programma, PathFile, NomeFile, CodiceDestinatario, TipoEsportazione) VALUES ('EXD', '2EX01', 'mail.exe', '/tmp', 'ord.csv', 'a@b.it', 'CSV')");
             var e = service.GetEmailExporter("2EX01", "EXD");
             Assert.Equal(("EXD", "2EX01", "mail.exe", "/tmp", "ord.csv", "a@b.it", "CSV"), (e.TipoDocumento, e.IDFornitore, e.Programma, e.PathFile, e.NomeFile, e.CodiceDestinatario, e.TipoEsportazione));
             Assert.Null(service.GetEmailExporter("2EX01", "EXB"));
@@ -33,12 +26,12 @@ namespace Elvelix.Tests
         [Fact]
         public void TheNotesOfASupplierAndTheCustomersAreExportedThroughTheirProcedures()
         {
-            Exec("INSERT INTO ANACLIFOR (codana, ragsoc, comune, cap, indirizzo, provincia, partitaiva, telefono) VALUES ('EX01', 'Cliente EX', 'Pisa', '56100', 'via Roma 1', 'PI', 'IT01', '050')");
-            Exec("INSERT INTO ANACLIFORDES (codana, progressivo, ragsoc, comune, IDAgente) VALUES ('EX01', 1, 'Dest EX', 'Siena', 'AG1')");
-            Exec("INSERT INTO ARTANAG (codiceint, codice, descrizione) VALUES ('EXA1', 'E-1', 'Olio')");
-            Exec("INSERT INTO artforn (codiceintart, codiceforn, codiceartforn) VALUES ('EXA1', 'EXF', 'F-9')");
-            Exec("INSERT INTO CLIENTI (codice, codazienda) VALUES ('1EX01', 'EX')");
-            Exec("INSERT INTO fordes (idfornitore, idcliente) VALUES ('EXF', 'EX01')");
+            sql.Exec("INSERT INTO ANACLIFOR (codana, ragsoc, comune, cap, indirizzo, provincia, partitaiva, telefono) VALUES ('EX01', 'Cliente EX', 'Pisa', '56100', 'via Roma 1', 'PI', 'IT01', '050')");
+            sql.Exec("INSERT INTO ANACLIFORDES (codana, progressivo, ragsoc, comune, IDAgente) VALUES ('EX01', 1, 'Dest EX', 'Siena', 'AG1')");
+            sql.Exec("INSERT INTO ARTANAG (codiceint, codice, descrizione) VALUES ('EXA1', 'E-1', 'Olio')");
+            sql.Exec("INSERT INTO artforn (codiceintart, codiceforn, codiceartforn) VALUES ('EXA1', 'EXF', 'F-9')");
+            sql.Exec("INSERT INTO CLIENTI (codice, codazienda) VALUES ('1EX01', 'EX')");
+            sql.Exec("INSERT INTO fordes (idfornitore, idcliente) VALUES ('EXF', 'EX01')");
             var nota = new NoteTestate { Data = new DateTime(2032, 5, 10), CodiceClienteFornitore = "1EX01", CodiceDestinazione = 1, CodiceFornitore = "EXF", NumeroBollaFornitore = 12, DataConsegna = new DateTime(2032, 5, 12), CodiceAgente = "AG1" };
             service.InsertNoteTestate(nota);
             service.InsertNoteMovimenti(new NoteMovimenti { CodiceInternoArticolo = "EXA1", QuantitaTotale = 24, QuantitaCartoni = 2, UnitaMisura = "PZ", CausaleRiga = "V", PrezzoNetto = 1.5, CodiceIva = "22", CodiceInternoOrdine = nota.CodiceOrdine, CodiceAzienda = "EX" });

@@ -1,5 +1,4 @@
 using System;
-using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.DataModel.DataBaseModel;
 using Elvelix.DataServices;
@@ -18,8 +17,7 @@ namespace Elvelix.Tests
         [Fact]
         public void ALauncherIsSavedListedUpdatedRunAndRemoved()
         {
-            using (var con = new SqlConnection(sql.ConnectionString))
-            using (var cmd = new SqlCommand("INSERT INTO ANACLIFOR (codana, ragsoc) VALUES ('LT01', 'Fornitore LT')", con)) { con.Open(); cmd.ExecuteNonQuery(); }
+            sql.Exec("INSERT INTO ANACLIFOR (codana, ragsoc) VALUES ('LT01', 'Fornitore LT')");
             var launcher = new Launcher { IDFornitore = "2LT01", DescrizioneFunzionalita = "Esporta", NomeProgramma = "exp.exe", ParametriProgramma = "-q", PathInput = "in", FileInput = "a.txt", PathOutput = "out", FileOutput = "b.txt", Tipologia = "E", TipoDocumento = "LTD", DataUltimaEsecuzione = new DateTime(2026, 1, 2) };
             service.InsertLauncher(launcher);
             var letto = service.GetLauncher("LTD").Single();

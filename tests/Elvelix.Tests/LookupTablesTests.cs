@@ -1,5 +1,4 @@
 using System;
-using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.DataModel.DataBaseModel;
 using Elvelix.DataServices;
@@ -14,16 +13,10 @@ namespace Elvelix.Tests
         readonly SqlServerService service;
         public LookupTablesTests(SqlStandIn sql) { this.sql = sql; service = new SqlServerService("LT", sql.ConnectionString); }
 
-        void Exec(string text)
-        {
-            using (var cnn = new SqlConnection(sql.ConnectionString))
-            using (var cmd = new SqlCommand(text, cnn)) { cnn.Open(); cmd.ExecuteNonQuery(); }
-        }
-
         [Fact]
         public void PaymentsCausalsAndPriceListsAreRead()
         {
-            Exec(@"INSERT INTO TABPAGAMENTI (codice, descr) VALUES ('LTP', 'LT Rimessa diretta');
+            sql.Exec(@"INSERT INTO TABPAGAMENTI (codice, descr) VALUES ('LTP', 'LT Rimessa diretta');
                 INSERT INTO CAUMAG (codice, descrizione) VALUES ('LTM', 'LT Carico');
                 INSERT INTO CAUCON (codice, descrizione) VALUES ('LTC', 'LT Fattura');
                 INSERT INTO TABLISTINI (codazienda, codice, descrizione, sconto1, sconto5) VALUES ('LT', 'L1', 'LT Ingrosso', 10, 5), ('LT', 'L2', 'LT Dettaglio', NULL, NULL), ('XX', 'L3', 'Altra', 0, 0)");
@@ -75,7 +68,7 @@ namespace Elvelix.Tests
         [Fact]
         public void TheCompanyIsReadWithBothItsParameterStrings()
         {
-            Exec("INSERT INTO ANAZIENDA (codice, ragsociale, città, pi, parametri, Parametri2, DATLIC) VALUES ('LT01', 'LT Srl', 'Bari', '0123', 'P1', 'P2', '20301231')");
+            sql.Exec("INSERT INTO ANAZIENDA (codice, ragsociale, città, pi, parametri, Parametri2, DATLIC) VALUES ('LT01', 'LT Srl', 'Bari', '0123', 'P1', 'P2', '20301231')");
             var azienda = service.GetAzienda("LT01");
             Assert.Equal("LT Srl Bari 0123 P1 P2 20301231", $"{azienda.RagioneSociale} {azienda.Citta} {azienda.PartitaIva} {azienda.Parametri} {azienda.Parametri2} {azienda.DataLicenza:yyyyMMdd}");
             var inLista = service.GetAzienda().Single(a => a.Codice == "LT01");
@@ -86,7 +79,7 @@ namespace Elvelix.Tests
         [Fact]
         public void VatCodesAndTheCounterItemsAreRead()
         {
-            Exec(@"INSERT INTO tabiva (codice, descrizione, aliquota) VALUES ('LT22', 'LT Ordinaria', 22), ('LT10', 'LT Ridotta', 10), ('LT04', 'LT Minima', 4);
+            sql.Exec(@"INSERT INTO tabiva (codice, descrizione, aliquota) VALUES ('LT22', 'LT Ordinaria', 22), ('LT10', 'LT Ridotta', 10), ('LT04', 'LT Minima', 4);
                 INSERT INTO contropartite VALUES ('CF', 'CN', 'CA', 'CI', 'CE', 'L1', 'L2', 'L3', 'L4', 'LT22', 'LT10', 'LT04', 'LT22', 'LT10', 'NOIVA')");
             Assert.Equal("LT Ordinaria 22", $"{service.GetIva("LT22").Descrizione} {service.GetIva("LT22").Aliquota}");
             Assert.Null(service.GetIva("LT99"));

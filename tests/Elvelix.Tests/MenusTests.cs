@@ -1,4 +1,3 @@
-using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.DataModel.DataBaseModel;
 using Elvelix.DataServices;
@@ -20,7 +19,7 @@ namespace Elvelix.Tests
             if (inseriti) return;
             inseriti = true;
             // IDMenu, IDMenuPadre, Menu, Ordine, Finale, programmaesterno, IDGruppo, IDUtente, Controllo, livello
-            Exec(@"INSERT INTO Menu (IDMenu, IDMenuPadre, Menu, Ordine, Finale, programmaesterno, IDGruppo, IDUtente, Controllo, livello, Chiave) VALUES
+            sql.Exec(@"INSERT INTO Menu (IDMenu, IDMenuPadre, Menu, Ordine, Finale, programmaesterno, IDGruppo, IDUtente, Controllo, livello, Chiave) VALUES
                 (7001, 7000, 'MT Vendite', 2, 0, 'ven.exe', '70', NULL, 'MT_CTRL', 3, 'K7001'),
                 (7002, 7000, 'MT Basso', 1, 0, 'bas.exe', '70', NULL, NULL, 1, 'K7002'),
                 (7003, 7000, 'MT Finale', 1, 1, 'fin.exe', '70', NULL, NULL, 5, 'K7003'),
@@ -30,12 +29,6 @@ namespace Elvelix.Tests
                 (7006, 7001, 'MT Proprio', 0, 0, 'pro.exe', NULL, '71', NULL, NULL, 'K7006');
                 INSERT INTO Gruppo (IDGruppo, Gruppo, Livello) VALUES (70, 'MT Vendite', 2);
                 INSERT INTO FunzioneVeloce (Indice, IDMenu) VALUES (7001, 7004), (7000, 7001), (7002, 7005)");
-        }
-
-        void Exec(string text)
-        {
-            using (var cnn = new SqlConnection(sql.ConnectionString))
-            using (var cmd = new SqlCommand(text, cnn)) { cnn.Open(); cmd.ExecuteNonQuery(); }
         }
 
         [Fact]

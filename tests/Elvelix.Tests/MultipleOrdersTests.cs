@@ -1,5 +1,4 @@
 using System;
-using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.DataModel.DataBaseModel;
 using Elvelix.DataServices;
@@ -15,12 +14,6 @@ namespace Elvelix.Tests
         readonly SqlServerService service;
         public MultipleOrdersTests(SqlStandIn sql) { this.sql = sql; service = new SqlServerService("MO", sql.ConnectionString); }
 
-        void Exec(string text)
-        {
-            using (var con = new SqlConnection(sql.ConnectionString))
-            using (var cmd = new SqlCommand(text, con)) { con.Open(); cmd.ExecuteNonQuery(); }
-        }
-
         OrdineMultiploTestate Ordine(string tipo, string cliente)
         {
             var ordine = new OrdineMultiploTestate { CodiceAzienda = "MO", TipoDocumento = tipo, DataDocumento = DateTime.Today, Numero = service.GetNextNumeroDocumento(tipo), IDCliente = cliente, TotaleDocumento = 122.5m, Note = "prima", CodiceCausaleMagazzino = "CM", CodiceCausaleContabile = "CC" };
@@ -31,9 +24,9 @@ namespace Elvelix.Tests
         [Fact]
         public void AMultipleOrderIsSavedFoundUpdatedAndRemoved()
         {
-            Exec("INSERT INTO ANACLIFOR (codana, ragsoc, comune) VALUES ('MO01', 'Bianchi', 'Lucca')");
-            Exec("INSERT INTO ANACLIFORDES (codana, progressivo, ragsoc) VALUES ('MO01', 2, 'Deposito Bianchi')");
-            Exec("INSERT INTO OrdineMultiploTestate (StatoRecord, TipoDocumento, CodiceAzienda, DataDocumento, Numero) VALUES ('1', 'MOA', 'MO', '20200105', 40)");
+            sql.Exec("INSERT INTO ANACLIFOR (codana, ragsoc, comune) VALUES ('MO01', 'Bianchi', 'Lucca')");
+            sql.Exec("INSERT INTO ANACLIFORDES (codana, progressivo, ragsoc) VALUES ('MO01', 2, 'Deposito Bianchi')");
+            sql.Exec("INSERT INTO OrdineMultiploTestate (StatoRecord, TipoDocumento, CodiceAzienda, DataDocumento, Numero) VALUES ('1', 'MOA', 'MO', '20200105', 40)");
             var ordine = Ordine("MOA", "MO01");
             Assert.Equal(1, ordine.Numero);
             Assert.Equal(2, service.GetNextNumeroDocumento("MOA"));
@@ -91,8 +84,8 @@ namespace Elvelix.Tests
         [Fact]
         public void ARecordLockHoldsUntilRemovedAndASecondOneIsRefused()
         {
-            Exec("INSERT INTO Menu (IDMenu, Menu) VALUES (9301, 'Ordini MO')");
-            Exec("INSERT INTO Utente (IDUtente, Cognome, Nome) VALUES (9301, 'Verdi', 'Anna')");
+            sql.Exec("INSERT INTO Menu (IDMenu, Menu) VALUES (9301, 'Ordini MO')");
+            sql.Exec("INSERT INTO Utente (IDUtente, Cognome, Nome) VALUES (9301, 'Verdi', 'Anna')");
             service.IDUtente = 9301;
             service.AddLock(9301, 77, "anna", "");
             Assert.True(service.RecordLocked(9301, 77));

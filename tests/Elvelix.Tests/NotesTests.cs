@@ -1,5 +1,4 @@
 using System;
-using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.DataModel.DataBaseModel;
 using Elvelix.DataServices;
@@ -14,17 +13,6 @@ namespace Elvelix.Tests
         readonly SqlStandIn sql;
         readonly SqlServerService service;
         public NotesTests(SqlStandIn sql) { this.sql = sql; service = new SqlServerService("NT", sql.ConnectionString); }
-
-        void Exec(string text, params object[] values)
-        {
-            using (var con = new SqlConnection(sql.ConnectionString))
-            using (var cmd = new SqlCommand(text, con))
-            {
-                for (int i = 0; i < values.Length; i++) cmd.Parameters.AddWithValue("@p" + i, values[i] ?? DBNull.Value);
-                con.Open();
-                cmd.ExecuteNonQuery();
-            }
-        }
 
         NoteTestate Nota(string codclifor, int coddes, long idMultiplo = 0)
         {
@@ -63,8 +51,8 @@ namespace Elvelix.Tests
         [Fact]
         public void TheDestinationOfANoteFallsBackFieldByFieldToTheCustomer()
         {
-            Exec("INSERT INTO ANACLIFOR (codana, ragsoc, comune, provincia) VALUES ('NT002', 'Rossi', 'Pisa', 'PI')");
-            Exec("INSERT INTO ANACLIFORDES (codana, progressivo, ragsoc, comune) VALUES ('NT002', 3, 'Magazzino Rossi', 'Cascina')");
+            sql.Exec("INSERT INTO ANACLIFOR (codana, ragsoc, comune, provincia) VALUES ('NT002', 'Rossi', 'Pisa', 'PI')");
+            sql.Exec("INSERT INTO ANACLIFORDES (codana, progressivo, ragsoc, comune) VALUES ('NT002', 3, 'Magazzino Rossi', 'Cascina')");
             var d = service.GetDestinazioneNota(Nota("1NT002", 3).CodiceOrdine);
             Assert.Equal(("Magazzino Rossi", "Cascina", "PI", "1NT002"), (d.RagioneSociale, d.Comune, d.Provincia, d.Codice));
             d = service.GetDestinazioneNota(Nota("1NT002", 0).CodiceOrdine);

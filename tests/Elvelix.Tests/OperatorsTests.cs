@@ -1,5 +1,4 @@
 using System;
-using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.DataServices;
 using Xunit;
@@ -14,11 +13,9 @@ namespace Elvelix.Tests
         public OperatorsTests(SqlStandIn sql)
         {
             service = new SqlServerService("OP", sql.ConnectionString) { WorkstationUtente = "OP-PC / luca" };
-            using (var con = new SqlConnection(sql.ConnectionString))
-            using (var cmd = new SqlCommand("IF NOT EXISTS (SELECT 1 FROM Gruppo WHERE IDGruppo = 9401) BEGIN " +
+            sql.Exec("IF NOT EXISTS (SELECT 1 FROM Gruppo WHERE IDGruppo = 9401) BEGIN " +
                 "INSERT INTO Gruppo (IDGruppo, Gruppo, Livello) VALUES (9401, 'Magazzinieri', 2); " +
-                "INSERT INTO Utente (IDUtente, IDGruppo, Utente, Password, Cognome, Nome, NumeroAccessi, Livello, Azienda) VALUES (9401, 9401, 'u-enc', 'p-enc', 'Neri', 'Luca', 3, 2.5, 'OP') END", con))
-            { con.Open(); cmd.ExecuteNonQuery(); }
+                "INSERT INTO Utente (IDUtente, IDGruppo, Utente, Password, Cognome, Nome, NumeroAccessi, Livello, Azienda) VALUES (9401, 9401, 'u-enc', 'p-enc', 'Neri', 'Luca', 3, 2.5, 'OP') END");
         }
 
         [Fact]

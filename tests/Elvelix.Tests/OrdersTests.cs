@@ -15,25 +15,14 @@ namespace Elvelix.Tests
         readonly SqlServerService service;
         public OrdersTests(SqlStandIn sql) { this.sql = sql; service = new SqlServerService("OT", sql.ConnectionString); }
 
-        void Exec(string text, params object[] values)
-        {
-            using (var con = new SqlConnection(sql.ConnectionString))
-            using (var cmd = new SqlCommand(text, con))
-            {
-                for (int i = 0; i < values.Length; i++) cmd.Parameters.AddWithValue("@p" + i, values[i]);
-                con.Open();
-                cmd.ExecuteNonQuery();
-            }
-        }
-
         /// <summary>An order of supplier "2" + codana on the given day, with two lines (10 and 6 pieces).</summary>
         OrdiniTestate Ordine(string codana, int giorno)
         {
-            Exec("INSERT INTO ANACLIFOR (codana, ragsoc) VALUES (@p0, 'Fornitore ' + @p0)", codana);
+            sql.Exec("INSERT INTO ANACLIFOR (codana, ragsoc) VALUES (@p0, 'Fornitore ' + @p0)", codana);
             var ordine = new OrdiniTestate { Data = new DateTime(2031, 4, giorno), CodiceClienteFornitore = "2" + codana, NumeroBollaFornitore = 55, DataConsegna = new DateTime(2031, 4, giorno + 4), Inevaso = codana, Prenotazione = true, Note = "mattina" };
             service.InsertOrdiniTestate(ordine);
             foreach (var (art, qt) in new[] { (codana + "A", 10.0), (codana + "B", 6.0) })
-                Exec("INSERT INTO ORDINIMOVIM (data, codintord, codiceintart, qtcartoni, pzxcartoni, qttotale, codazienda) VALUES ('20310401', @p0, @p1, 2, @p2 / 2, @p2, 'OT')", ordine.CodiceOrdine, art, qt);
+                sql.Exec("INSERT INTO ORDINIMOVIM (data, codintord, codiceintart, qtcartoni, pzxcartoni, qttotale, codazienda) VALUES ('20310401', @p0, @p1, 2, @p2 / 2, @p2, 'OT')", ordine.CodiceOrdine, art, qt);
             return ordine;
         }
 
@@ -75,9 +64,9 @@ namespace Elvelix.Tests
         public void OrderLinesAreReadWithArticlesAndTheDeliveredQuantityIsVerified()
         {
             var ordine = Ordine("OT03", 3);
-            Exec("INSERT INTO ARTANAG (codiceint, codice, descrizione, famiglia, codreparto) VALUES ('OT03A', 'A-1', 'Acqua', 'BEV', 4)");
-            Exec("INSERT INTO artforn (codiceintart, codiceforn, codiceartforn) VALUES ('OT03A', 'OT03', 'F-77')");
-            Exec("INSERT INTO MOVMAG (codintord, codiceintart) VALUES (@p0, 'OT03A')", ordine.CodiceOrdine);
+            sql.Exec("INSERT INTO ARTANAG (codiceint, codice, descrizione, famiglia, codreparto) VALUES ('OT03A', 'A-1', 'Acqua', 'BEV', 4)");
+            sql.Exec("INSERT INTO artforn (codiceintart, codiceforn, codiceartforn) VALUES ('OT03A', 'OT03', 'F-77')");
+            sql.Exec("INSERT INTO MOVMAG (codintord, codiceintart) VALUES (@p0, 'OT03A')", ordine.CodiceOrdine);
 
             var righe = service.GetOrdiniMovimento(ordine.CodiceOrdine);
             Assert.Equal(new[] { "OT03A", "OT03B" }, righe.Select(r => r.CodiceInternoArticolo));

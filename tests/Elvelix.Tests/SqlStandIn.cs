@@ -1,4 +1,5 @@
 using System;
+using System.Data.SqlClient;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
@@ -27,6 +28,19 @@ namespace Elvelix.Tests
             string line = process.StandardOutput.ReadLine() ?? throw new InvalidOperationException("the SQL Server stand-in did not start");
             string port = line.Substring(line.LastIndexOf(':') + 1);
             ConnectionString = $"Data Source=127.0.0.1,{port};Initial Catalog=evnorel;User ID=sa;Password=sa;Pooling=false";
+        }
+
+        /// <summary>Runs text (test data the services don't write) with its parameters @p0, @p1 … straight on the
+        /// database; gives the first value of its result, if any.</summary>
+        public object Exec(string text, params object[] values)
+        {
+            using (var con = new SqlConnection(ConnectionString))
+            using (var cmd = new SqlCommand(text, con))
+            {
+                for (int i = 0; i < values.Length; i++) cmd.Parameters.AddWithValue("@p" + i, values[i] ?? DBNull.Value);
+                con.Open();
+                return cmd.ExecuteScalar();
+            }
         }
 
         static string FindRoot()

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.ObjectModel;
-using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.DataModel.CodeModel;
 using Elvelix.DataModel.StoreProcedureModel;
@@ -27,23 +26,22 @@ namespace Elvelix.Tests
             service = new SqlServerService("ST", sql.ConnectionString);
             if (pronto) return;
             pronto = true;
-            Action<string> exec = text => { using (var con = new SqlConnection(sql.ConnectionString)) using (var cmd = new SqlCommand(text, con)) { con.Open(); cmd.ExecuteNonQuery(); } };
-            exec("INSERT INTO ANACLIFOR (codana, ragsoc) VALUES ('ST01', 'Rossi ST')");
-            exec("INSERT INTO ANACLIFORDES (codana, progressivo, ragsoc) VALUES ('ST01', 4, 'Filiale ST')");
-            exec("INSERT INTO ARTANAG (codiceint, codice, descrizione, famiglia, codreparto) VALUES ('STA1', 'S-1', 'Pane', 'FORNO', 7)");
-            exec("INSERT INTO ARTANAG (codiceint, codice, descrizione, famiglia, codreparto) VALUES ('STA2', 'S-2', 'Latte', 'FRIGO', 8)");
-            exec("INSERT INTO artforn (codiceintart, codiceforn, codiceartforn, prezzoeuro, dtultagg) VALUES ('STA1', 'STF', 'F-1', 1, '20330101')");
-            exec("INSERT INTO artforn (codiceintart, codiceforn, codiceartforn, prezzoeuro, dtultagg) VALUES ('STA2', 'STG', 'G-2', 0.5, '20330101')");
-            exec("INSERT INTO ARTLIST (codiceintart, codlist, prezzoeuro, dal, al) VALUES ('STA1', 'P', 2, '20330601', '20330605')");
+            sql.Exec("INSERT INTO ANACLIFOR (codana, ragsoc) VALUES ('ST01', 'Rossi ST')");
+            sql.Exec("INSERT INTO ANACLIFORDES (codana, progressivo, ragsoc) VALUES ('ST01', 4, 'Filiale ST')");
+            sql.Exec("INSERT INTO ARTANAG (codiceint, codice, descrizione, famiglia, codreparto) VALUES ('STA1', 'S-1', 'Pane', 'FORNO', 7)");
+            sql.Exec("INSERT INTO ARTANAG (codiceint, codice, descrizione, famiglia, codreparto) VALUES ('STA2', 'S-2', 'Latte', 'FRIGO', 8)");
+            sql.Exec("INSERT INTO artforn (codiceintart, codiceforn, codiceartforn, prezzoeuro, dtultagg) VALUES ('STA1', 'STF', 'F-1', 1, '20330101')");
+            sql.Exec("INSERT INTO artforn (codiceintart, codiceforn, codiceartforn, prezzoeuro, dtultagg) VALUES ('STA2', 'STG', 'G-2', 0.5, '20330101')");
+            sql.Exec("INSERT INTO ARTLIST (codiceintart, codlist, prezzoeuro, dal, al) VALUES ('STA1', 'P', 2, '20330601', '20330605')");
             foreach (var (data, totale, des) in new[] { (new DateTime(2033, 6, 3), 100.0, 4), (new DateTime(2033, 6, 20), -10.0, 4), (new DateTime(2032, 6, 15), 80.0, 4) })
             {
                 var nota = new NoteTestate { Data = data, CodiceClienteFornitore = "1ST01", CodiceDestinazione = des, CodiceAgente = "AGS", TotaleFattura = totale };
                 service.InsertNoteTestate(nota);
                 codiceNota = codiceNota == 0 ? nota.CodiceOrdine : codiceNota;
             }
-            exec("INSERT INTO MOVMAG (data, codiceintart, qttotale, prezzonetto, codclifor, magazzino, codazienda, codintord) VALUES ('20330603 09:15', 'STA1', 10, 2, '1ST01', 'SEDE', 'ST', " + codiceNota + ")");
-            exec("INSERT INTO MOVMAG (data, codiceintart, qttotale, prezzonetto, codclifor, magazzino, codazienda) VALUES ('20330610 09:40', 'STA1', 5, 2, '1ST02', 'SEDE', 'ST')");
-            exec("INSERT INTO MOVMAG (data, codiceintart, qttotale, prezzonetto, codclifor, magazzino, codazienda) VALUES ('20330610 17:05', 'STA2', 4, 1.5, '1ST01', 'FILIALE', 'ST')");
+            sql.Exec("INSERT INTO MOVMAG (data, codiceintart, qttotale, prezzonetto, codclifor, magazzino, codazienda, codintord) VALUES ('20330603 09:15', 'STA1', 10, 2, '1ST01', 'SEDE', 'ST', " + codiceNota + ")");
+            sql.Exec("INSERT INTO MOVMAG (data, codiceintart, qttotale, prezzonetto, codclifor, magazzino, codazienda) VALUES ('20330610 09:40', 'STA1', 5, 2, '1ST02', 'SEDE', 'ST')");
+            sql.Exec("INSERT INTO MOVMAG (data, codiceintart, qttotale, prezzonetto, codclifor, magazzino, codazienda) VALUES ('20330610 17:05', 'STA2', 4, 1.5, '1ST01', 'FILIALE', 'ST')");
         }
 
         System.Collections.Generic.List<StatisticheVendita> Vendite(string groupCase, int promozioni = 1, string fornitore = "", ObservableCollection<Magazzino> magazzini = null) =>

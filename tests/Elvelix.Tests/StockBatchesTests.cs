@@ -15,18 +15,6 @@ namespace Elvelix.Tests
         readonly SqlServerService service;
         public StockBatchesTests(SqlStandIn sql) { this.sql = sql; service = new SqlServerService("01", sql.ConnectionString); }
 
-        /// <summary>Runs one statement with the values as @p0, @p1, … and returns its first value: rows no SqlServerService method writes.</summary>
-        internal static object Exec(SqlStandIn sql, string statement, params object[] values)
-        {
-            using (var conn = new SqlConnection(sql.ConnectionString))
-            using (var cmd = new SqlCommand(statement, conn))
-            {
-                for (int i = 0; i < values.Length; i++) cmd.Parameters.AddWithValue("@p" + i, values[i]);
-                conn.Open();
-                return cmd.ExecuteScalar();
-            }
-        }
-
         PartiteMagazzinoTestate Header(string articolo, int documento, string tabella = "OrdiniTestate", int idLotto = 0, string matricola = null)
         {
             var h = new PartiteMagazzinoTestate { CodiceInternoArticolo = articolo, Data = new DateTime(2026, 5, 4), ColliXPallet = 4, PezziXCollo = 2.5, QuantitaColli = 3, QuantitaPezzi = 7.5, Matricola = matricola, RiferimentoMappa = "SB-R1", Tipo = "P", IDDocumentoOrigine = documento, TabellaOrigine = tabella, IDLotto = idLotto, IDMappa = documento };
@@ -37,7 +25,7 @@ namespace Elvelix.Tests
         [Fact]
         public void BatchHeaderIsInsertedReadUpdatedAndRemoved()
         {
-            Exec(sql, "INSERT INTO ARTANAG (codiceint, codice, descrizione) VALUES (@p0, @p1, @p2)", "SBA1", "SB-ART1", "Articolo partite");
+            sql.Exec("INSERT INTO ARTANAG (codiceint, codice, descrizione) VALUES (@p0, @p1, @p2)", "SBA1", "SB-ART1", "Articolo partite");
             var h = Header("SBA1", 8101, matricola: "SBT000000001");
             foreach (var r in new[] { service.GetPartiteMagazzinoTestate(h.IDPartiteMagazzinoTestate), service.GetPartiteMagazzinoTestate("SBT000000001"), service.GetPartiteMagazzinoTestateWithArticolo(8101, "OrdiniTestate").Single() })
                 Assert.Equal((h.IDPartiteMagazzinoTestate, "SBA1", new DateTime(2026, 5, 4), 4.0, 2.5, 7.5, "SB-R1", 8101, "OrdiniTestate"),
@@ -101,14 +89,14 @@ namespace Elvelix.Tests
         [Fact]
         public void LotsAreRecordedFoundThroughTheirBatchesAndDeleted()
         {
-            Exec(sql, "INSERT INTO ARTANAG (codiceint, codice, descrizione) VALUES (@p0, @p1, @p2)", "SBA3", "SB-ART3", "Articolo lotti");
+            sql.Exec("INSERT INTO ARTANAG (codiceint, codice, descrizione) VALUES (@p0, @p1, @p2)", "SBA3", "SB-ART3", "Articolo lotti");
             var carico = Lotto("SB-L1", "C");
             var scarico = Lotto("SB-L2", "S");
             Assert.Equal((1.0, 2.0, carico.IDLotto + 1), (carico.NumeroProgressivoRiga, scarico.NumeroProgressivoRiga, scarico.IDLotto));
             var read = service.GetLottoByIdLotto(carico.IDLotto);
             Assert.Equal(("SB-L1", "SBA3", 12.5, 8103.0, 1.0, new DateTime(2026, 9, 30), "Veneto"),
                 (read.DescrizioneLotto, read.CodiceInternoArticolo, read.Pezzi, read.CodiceInternoOrdine, read.NumeroProgressivoRiga, read.DataScadenza.Value, read.Regione));
-            int nota = Convert.ToInt32(Exec(sql, "INSERT INTO NOTEMOVIM (codiceintart, codintord, IDLotto) VALUES (@p0, @p1, @p2); SELECT max(id) FROM NOTEMOVIM", "SBA3", 8103, scarico.IDLotto));
+            int nota = Convert.ToInt32(sql.Exec("INSERT INTO NOTEMOVIM (codiceintart, codintord, IDLotto) VALUES (@p0, @p1, @p2); SELECT max(id) FROM NOTEMOVIM", "SBA3", 8103, scarico.IDLotto));
             Assert.Equal("SB-L2", service.GetLottoByIdNotaMovimento(nota).DescrizioneLotto);
 
             var h = Header("SBA3", 8103, "SBDoc", carico.IDLotto);
@@ -117,7 +105,7 @@ namespace Elvelix.Tests
             foreach (var al in new[] { service.GetPartiteMagazzinoTestateArticoloLotto(8103, "SBDoc").Single(), service.GetPartiteMagazzinoTestateArticoloLotto((int)h.IDPartiteMagazzinoTestate) })
                 Assert.Equal((h.IDPartiteMagazzinoTestate, "SB-ART3", carico.IDLotto, "SB-L1", 8103.0, 7.5),
                     (al.PartiteMagazzinoTestate.IDPartiteMagazzinoTestate, al.Articolo.Codice, al.Lotto.IDLotto, al.Lotto.DescrizioneLotto, al.Lotto.CodiceInternoOrdine, al.PartiteMagazzinoTestate.QuantitaPezzi));
-            Exec(sql, "UPDATE tracciabilita SET IdTracesistenza = 8103 WHERE pgr IN (@p0, @p1)", carico.IDLotto, scarico.IDLotto);
+            sql.Exec("UPDATE tracciabilita SET IdTracesistenza = 8103 WHERE pgr IN (@p0, @p1)", carico.IDLotto, scarico.IDLotto);
             Assert.Equal(h.IDPartiteMagazzinoTestate, service.PartiteMagazzinoTestateByIDLotto(scarico.IDLotto, "SBDoc").IDPartiteMagazzinoTestate);
             Assert.Null(service.PartiteMagazzinoTestateByIDLotto(scarico.IDLotto, "OrdiniTestate"));
 
@@ -129,7 +117,7 @@ namespace Elvelix.Tests
         [Fact]
         public void StockPerLotIsFoundByItsDocumentDayAndUpdated()
         {
-            Exec(sql, "INSERT INTO tracesistenza (lotto, codiceintart, doc, tipo, forn, qt, dtdoc, Mag, dtscad, idtracciabilitacarico) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9)",
+            sql.Exec("INSERT INTO tracesistenza (lotto, codiceintart, doc, tipo, forn, qt, dtdoc, Mag, dtscad, idtracciabilitacarico) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9)",
                 "SB-L9", "SBA4", "SB-DOC9", "C", "F01", 20.0, new DateTime(2026, 4, 2), "01", new DateTime(2026, 12, 31), 77L);
             var g = service.GetLottoGiacenza("SB-DOC9", "SB-L9", new DateTime(2026, 4, 2, 15, 0, 0), "SBA4");
             Assert.Equal(("C", "F01", 20.0, "01", new DateTime(2026, 12, 31), 77L), (g.Tipo, g.Fornitore, g.Pezzi, g.Magazzino, g.DataScadenza.Value, g.IDLotto));

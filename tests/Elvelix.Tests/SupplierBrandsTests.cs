@@ -1,4 +1,3 @@
-using System.Data.SqlClient;
 using System.Linq;
 using Elvelix.DataModel.DataBaseModel;
 using Elvelix.DataServices;
@@ -13,12 +12,6 @@ namespace Elvelix.Tests
         readonly SqlServerService service;
         public SupplierBrandsTests(SqlStandIn sql) { this.sql = sql; service = new SqlServerService("SB", sql.ConnectionString); }
 
-        object Exec(string text)
-        {
-            using (var cnn = new SqlConnection(sql.ConnectionString))
-            using (var cmd = new SqlCommand(text, cnn)) { cnn.Open(); return cmd.ExecuteScalar(); }
-        }
-
         [Fact]
         public void ASupplierContractOfABrandLineIsEnabledAndGivesTheDocumentTypeOfItsCustomers()
         {
@@ -28,13 +21,13 @@ namespace Elvelix.Tests
             service.InsertLineeMarchio(linea);
             var tipo = new TipoDocumento { Descrizione = "SB Bolla" };
             service.InsertTipoDocumento(tipo);
-            Exec($@"UPDATE tabmarchi SET CodGru = 'G1' WHERE id = {marchio.IDMarchio};
+            sql.Exec($@"UPDATE tabmarchi SET CodGru = 'G1' WHERE id = {marchio.IDMarchio};
                 INSERT INTO ANACLIFOR (codana, ragsoc) VALUES ('SB0001', 'SB Cliente'), ('SB0002', 'SB Fornitore');
                 INSERT INTO ANACLIFORDES (codana, progressivo) VALUES ('SB0001', 1);
                 INSERT INTO CLIENTI (codice, codazienda, IDLinea, idtabtipodoc) VALUES ('1SB0001', 'SB', {linea.IDLineeMarchio}, {tipo.IDTipoDocumento});
                 INSERT INTO forlinee (StatoRecord, idlinea, idmarchio, idtipodoc, idarticolo, idfornitore)
                     VALUES ('0', {linea.IDLineeMarchio}, {marchio.IDMarchio}, {tipo.IDTipoDocumento}, 'SBART', '2SB0002')");
-            int contratto = (int)Exec("SELECT id FROM forlinee WHERE idarticolo = 'SBART'");
+            int contratto = (int)sql.Exec("SELECT id FROM forlinee WHERE idarticolo = 'SBART'");
 
             Assert.Empty(service.GetFornitoreMarchioLinea(marchio.IDMarchio, linea.IDLineeMarchio));
             service.AbilitaContrattiFornitore(contratto);
@@ -60,7 +53,7 @@ namespace Elvelix.Tests
             service.InsertMarchio(marchio);
             var linea = new LineeMarchio { Descrizione = "SB Senza", IDMarchio = marchio.IDMarchio };
             service.InsertLineeMarchio(linea);
-            Exec($"INSERT INTO forlinee (StatoRecord, idlinea, idmarchio) VALUES ('1', {linea.IDLineeMarchio}, {marchio.IDMarchio})");
+            sql.Exec($"INSERT INTO forlinee (StatoRecord, idlinea, idmarchio) VALUES ('1', {linea.IDLineeMarchio}, {marchio.IDMarchio})");
             sql.Messages.Take();
             Assert.Null(service.GetFornitoreMarchioLinea(marchio.IDMarchio, linea.IDLineeMarchio));
             Assert.NotEqual("", sql.Messages.Take());

@@ -89,7 +89,7 @@ namespace Elvelix.Tests
         [Fact]
         public void PickingLocationsShowTheArticlesTheyHoldAndAnOrdersSequence()
         {
-            StockBatchesTests.Exec(sql, "INSERT INTO ARTANAG (codiceint, codice, descrizione) VALUES (@p0, @p1, @p2)", "WMA1", "WM-ART", "Articolo mappa");
+            sql.Exec("INSERT INTO ARTANAG (codiceint, codice, descrizione) VALUES (@p0, @p1, @p2)", "WMA1", "WM-ART", "Articolo mappa");
             var assigned = Map("WMT_00000021", 7304, "WMF", "D", "01", "1");
             var free = Map("WMT_00000022", 7304, "WMF", "D", "01", "2");
             var header = new PartiteMagazzinoTestate { IDMappa = assigned.IDMappa, CodiceMappa = assigned.CodiceMappa, RiferimentoMappa = "WMF-01-1", CodiceInternoArticolo = "WMA1", Tipo = "P" };
@@ -116,7 +116,7 @@ namespace Elvelix.Tests
             assigned.SequenzaPrelievo = 4; assigned.PuntoStop = 1;
             service.UpdatMappaMagazzino(assigned);
             foreach (var articolo in new[] { "WMA1", "WMA1??" })
-                StockBatchesTests.Exec(sql, "INSERT INTO NOTEMOVIM (codintord, codiceintart) VALUES (7304, @p0)", articolo);
+                sql.Exec("INSERT INTO NOTEMOVIM (codintord, codiceintart) VALUES (7304, @p0)", articolo);
             Assert.Equal(new[] { ("WMT_00000021", 4, true, "WMF-01-1", "WM-ART", assigned.IDMappa) }, service.GetSequenzaPrelievoNote(7304).Select(x => (x.CodiceMappa, x.SequenzaPrelievo, x.PuntoStop, x.RiferimentoMappa, x.CodiceArticolo, x.IDMappa)));
         }
     }
