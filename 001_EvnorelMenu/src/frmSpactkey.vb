@@ -87,9 +87,8 @@ Public Class frmSpactkey
         If IO.File.Exists(OlfFile) And IO.File.Exists(OldKeyFile) Then
             Dim KeyParametersOLd As Elvelix.DataModel.CodeModel.KeyParameters = EncryptDecrypt.GetParameter(OlfFile)
             Dim KeyParametersCurrent As Elvelix.DataModel.CodeModel.KeyParameters = EncryptDecrypt.GetParameter(OldKeyFile)
-            ' Start passes Nothing as obj.
-            Dim Message As New System.Threading.Thread(AddressOf ShowBusyMessage)
-            Message.Start()
+            ' The window is shown on this thread, which made it: Mono handles a window on that thread only.
+            ShowBusyMessage(Nothing)
             For Each Menu As Elvelix.DataModel.DataBaseModel.MenuProgramma In MenuProgrammiDaModificare
                 ' The per-entry key is Ril joined with Livello and IDMenu, so only Ril differs
                 ' between the two keys. For example, Ril "A1", Livello "2" and IDMenu "15" give
@@ -104,9 +103,7 @@ Public Class frmSpactkey
                 service.UpdateMenuProgramma(Menu)
             Next
             Try
-                ' The window lives on its own thread: it is closed there, once shown (closed before, it would stay open).
-                Do Until frmChiusuraInCorso.Visible : Threading.Thread.Sleep(10) : Loop
-                frmChiusuraInCorso.Invoke(New MethodInvoker(AddressOf frmChiusuraInCorso.Close))
+                frmChiusuraInCorso.Hide()
             Catch ex As Exception
 
             End Try
@@ -115,7 +112,8 @@ Public Class frmSpactkey
     End Sub
 
     Private Sub ShowBusyMessage(ByVal obj As Object)
-        frmChiusuraInCorso.ShowDialog()
+        frmChiusuraInCorso.Show()
+        frmChiusuraInCorso.Refresh()
     End Sub
 
 End Class

@@ -259,11 +259,14 @@ Public Class MenuTests
                                                                                         visti.Add(s.txtConnectionString.Text)
                                                                                         s.btnSalva.PerformClick()
                                                                                         s.Button1.PerformClick()
+                                                                                        ' The please-wait window was shown and is closed once the work is done.
+                                                                                        Dim attesa = Application.OpenForms.OfType(Of frmChiusuraInCorso)().Single()
+                                                                                        visti.Add(attesa.LblMessage.Text & "|" & attesa.Visible)
                                                                                         s.Close()
                                                                                     End Sub)
                                                                   End Sub)
             End Using
-            Assert.Equal({"I9SOCIETA|I9RIL|Data Source=;Initial Catalog=evnorel;User ID=sa;", "Data Source=127.0.0.1,14330;Initial Catalog=evnorel;User ID=i9user;"}, visti)
+            Assert.Equal({"I9SOCIETA|I9RIL|Data Source=;Initial Catalog=evnorel;User ID=sa;", "Data Source=127.0.0.1,14330;Initial Catalog=evnorel;User ID=i9user;", "Attendere prego ........|False"}, visti)
             Dim r = Elvelix.EnDe.EncryptDecrypt.GetParameter(salvata)
             Assert.Equal({"I9RIL", "i9user", "x"}, {r.Ril, r.UserName, RTrim(r.R)})
             Assert.Equal("\i9prog", ModCrittografare.Decifrare(db.Sql("SELECT programmaesterno FROM Menu WHERE IDMenu = 980"), "I9NEW-9980"))
