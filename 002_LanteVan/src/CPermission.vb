@@ -69,6 +69,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
         oRs.Open(SQL, m_oDb)
 
         Do While Not oRs.EOF
+            m_Permissions.Add(oRs.Fields("IDMenu").Value, oRs.Fields("Accesso").Value, Menu:="" & oRs.Fields("Menu").Value, sKey:="" & oRs.Fields("Chiave").Value)
             oRs.MoveNext()
         Loop
 

@@ -74,7 +74,7 @@ namespace Elvelix.DataServices
                                     CodiceMappa= read[18] as string,
                                     QuantitaColli = read[19] as double? ?? 0,
                                     QuantitaPezzi = read[20] as double? ?? 0,
-                                    ColliXPallet = read[21] as double? ?? 0,
+                                    ColliXPallet = read[21] as int? ?? 0,
                                     PezziXCollo = read[22] as double? ?? 0,
                                     Blister = read[23] as int? ?? 0,
                                     TabellaOrigine = read[24] as string,

@@ -104,8 +104,8 @@ namespace Elvelix.Tests
                 INSERT INTO FORNITO (codice) VALUES ('2AR0001');
                 INSERT INTO ORDINITESTATE (codazienda, data, numero, codclifor, numbollafor, acconto, TotFat) VALUES ('AR', '20240410', 74, '2AR0001', 12, 50, 300);
                 SELECT IDENT_CURRENT('ORDINITESTATE')"));
-            long testata = Convert.ToInt64(sql.Exec($@"INSERT INTO PartiteMagazzinoTestate (StatoRecord, CodiceInternoArticolo, Tipo, Data, CodiceMappa, QuantitaColli, Blister, IDDocumentoOrigine, TabellaOrigine)
-                    VALUES ('1', 'ARI1', 'C', '20240411', 'ARMAP', 4, 2, {ordine}, 'ORDINI');
+            long testata = Convert.ToInt64(sql.Exec($@"INSERT INTO PartiteMagazzinoTestate (StatoRecord, CodiceInternoArticolo, Tipo, Data, CodiceMappa, QuantitaColli, ColliXPallet, Blister, IDDocumentoOrigine, TabellaOrigine)
+                    VALUES ('1', 'ARI1', 'C', '20240411', 'ARMAP', 4, 40, 2, {ordine}, 'ORDINI');
                 SELECT IDENT_CURRENT('PartiteMagazzinoTestate')"));
             long dettaglio = Convert.ToInt64(sql.Exec($@"INSERT INTO PartiteMagazzinoDettaglio (StatoRecord, IDPartiteMagazzinoTestata, CodiceInternoArticolo, IDMappaFine, Giacenza, QuantitaColli)
                     VALUES ('1', {testata}, 'ARI1', 7401, 24, 4), ('1', {testata}, 'ARI2', 7401, 0, 1);
@@ -113,8 +113,8 @@ namespace Elvelix.Tests
                 SELECT MIN(IDPartiteMagazzinoDettaglio) FROM PartiteMagazzinoDettaglio WHERE IDPartiteMagazzinoTestata = {testata}"));
 
             var d = service.GetArticoliMagazzinoDettagli(dettaglio);
-            Assert.Equal($"C 20240411 ARMAP 4 2 ORDINI {ordine} {testata} 74 12 50 300 AR Fornitore 0404",
-                $"{d.PartiteMagazzinoTestate.Tipo} {d.PartiteMagazzinoTestate.Data:yyyyMMdd} {d.PartiteMagazzinoTestate.CodiceMappa} {d.PartiteMagazzinoTestate.QuantitaColli} {d.PartiteMagazzinoTestate.Blister} {d.PartiteMagazzinoTestate.TabellaOrigine} " +
+            Assert.Equal($"C 20240411 ARMAP 4 40 2 ORDINI {ordine} {testata} 74 12 50 300 AR Fornitore 0404",
+                $"{d.PartiteMagazzinoTestate.Tipo} {d.PartiteMagazzinoTestate.Data:yyyyMMdd} {d.PartiteMagazzinoTestate.CodiceMappa} {d.PartiteMagazzinoTestate.QuantitaColli} {d.PartiteMagazzinoTestate.ColliXPallet} {d.PartiteMagazzinoTestate.Blister} {d.PartiteMagazzinoTestate.TabellaOrigine} " +
                 $"{d.PartiteMagazzinoTestate.IDDocumentoOrigine} {d.PartiteMagazzinoTestate.IDPartiteMagazzinoTestate} {d.OrdiniTestate.Numero} {d.OrdiniTestate.NumeroBollaFornitore} {d.OrdiniTestate.Acconto} {d.OrdiniTestate.TotaleFattura} " +
                 $"{d.AnagraficaFornitori.RagioneSociale} {d.AnagraficaFornitori.PartitaIva}");
 

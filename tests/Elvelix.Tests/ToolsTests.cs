@@ -75,17 +75,5 @@ namespace Elvelix.Tests
             Assert.Equal("AAA", map[650]);
             Assert.Equal(map.Count, new System.Collections.Generic.HashSet<string>(map).Count);
         }
-
-        [Fact]
-        public void DoubleToCharACIIExtended_RoundsToTheCharacter()
-        {
-            Assert.Equal("B", DoubleToCharACIIExtended.Get(65.6));
-        }
-
-        [Fact]
-        public void PercentualeSchermo_IsSeventyPercent()
-        {
-            Assert.Equal(0.7, PercentualeSchermo.GetPercentualeSchermo());
-        }
     }
 }

@@ -89,11 +89,12 @@ Public Class LanteVanTests
     Public Sub SbLoadPermissionReadsTheUsersMenusIntoANewCollection()
         db.Sql("INSERT INTO Gruppo (IDGruppo, Gruppo) VALUES (?, ?)", 6, "Cassa")
         AddUser(13, 6, "Carla", "pwd")
-        db.Sql("INSERT INTO Menu (IDMenu, Menu, Chiave) VALUES (?, ?, ?)", 13, "Vendite", "VEN")
-        db.Sql("INSERT INTO MenuPerGruppo (IDGruppo, ChiaveMenu, Accesso) VALUES (?, ?, ?)", 6, "VEN", True)
+        db.Sql("INSERT INTO Menu (IDMenu, Menu, Chiave) VALUES (?, ?, ?), (?, ?, ?), (?, ?, ?)", 13, "Vendite", "VEN", 14, "Magazzino", "MAG", 15, "Utenti", "UTE")
+        db.Sql("INSERT INTO MenuPerGruppo (IDGruppo, ChiaveMenu, Accesso) VALUES (?, ?, ?), (?, ?, ?), (?, ?, ?)", 6, "VEN", True, 6, "MAG", False, 7, "UTE", True)
         Dim p As New LanteVan.CPermission With {.Connection = db.Open()}
         p.sbLoadPermission(13)
-        Assert.NotNull(p.Permissions)
+        Assert.Equal({"13 True Vendite", "14 False Magazzino"}, p.Permissions.Cast(Of LanteVan.CManage)().Select(Function(m) $"{m.IDMenu} {CBool(m.Accesso)} {m.Menu}").OrderBy(Function(x) x))
+        Assert.Equal(14, p.Permissions("MAG").IDMenu)
     End Sub
 
     <Fact>

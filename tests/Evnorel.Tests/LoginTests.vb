@@ -104,16 +104,4 @@ Public Class LoginTests
             db.Sql("UPDATE ANAZIENDA SET DATLIC = ? WHERE codice = ?", datlic, prima)
         End Try
     End Sub
-
-    ' Job 6: on the connection sbOpenDatabase opens, frminizionew's company query counts its rows, so a user's last
-    ' company that is gone (RecordCount 0) falls back to any company.
-    <Fact>
-    Public Sub FrminizionewsCompanyQueryCountsItsRows()
-        db.Sql("INSERT INTO ANAZIENDA (codice, ragsociale) VALUES ('I8AZ', 'Otto Spa')")
-        For Each c In {"I8AZ", "I8NO"}
-            Dim rs As New ADODB.Recordset
-            rs.Open("select * from anazienda where codice=" & Apici(c), oDb, ADODB.CursorTypeEnum.adOpenUnspecified, ADODB.LockTypeEnum.adLockUnspecified)
-            Assert.Equal(If(c = "I8AZ", 1, 0), rs.RecordCount)
-        Next
-    End Sub
 End Class

@@ -137,13 +137,19 @@ Public Class MenuTests
         AddUser(920, 0, "i9veloce")
         AddMenu(920, 0, "I9 Cassa", 920, 0)
         AddMenu(921, 0, "I9 Troppo", 920, 0)
-        db.Sql("INSERT INTO FunzioneVeloce (Indice, IDMenu) VALUES (9, 920), (950, 921)")
+        AddMenu(922, 0, "I9 Foglia", 920, 0)
+        db.Sql("UPDATE Menu SET ChiaveIcona = 'leaf2' WHERE IDMenu = 922")
+        db.Sql("INSERT INTO FunzioneVeloce (Indice, IDMenu) VALUES (9, 920), (10, 922), (950, 921)")
         Dim f As FrmMenu = Nothing
         Dim testi = Messaggi(Sub() f = Menu("i9veloce", "I9C"))
         Assert.Equal({"Attenzione !!" & vbCrLf & "Il numero di punsanti non sufficenti per le funzioni assegnate..." & vbCrLf & "[I9 Troppo]"}, testi)
         Using f
             Dim b = CType(f.Controls("9"), Button)
             Assert.Equal({"I9 Cassa", "2"}, {b.Text, b.ImageIndex.ToString()})
+            ' The icon key LEAF2 takes the fourth image, which the button paints.
+            Dim foglia = CType(f.Controls("10"), Button)
+            Assert.Equal(3, foglia.ImageIndex)
+            foglia.DrawToBitmap(New Drawing.Bitmap(foglia.Width, foglia.Height), foglia.ClientRectangle)
             b.PerformClick()
             Assert.Equal({Cartella & "/i9prog /AZ:I9C /PS:I9SO /UT:00000920"}, Avviati(1))
         End Using
