@@ -1,3 +1,4 @@
+using System.Data.SqlClient;
 using Elvelix.DataModel.CodeModel;
 using Xunit;
 
@@ -17,6 +18,8 @@ namespace Elvelix.Tests
             k.ConnectionString = "altro";
             k.Password = "";
             Assert.Equal("Data Source=srv01;Initial Catalog=Magazzino;User ID=app;", k.ConnectionString);
+            k.Password = "x;Initial Catalog=altro";
+            Assert.Equal(("Magazzino", "x;Initial Catalog=altro"), (new SqlConnectionStringBuilder(k.ConnectionString).InitialCatalog, new SqlConnectionStringBuilder(k.ConnectionString).Password));
         }
     }
 }

@@ -4,6 +4,7 @@ namespace Elvelix.DataModel.CodeModel
     using Catel.Data;
     using System.Runtime.Serialization;
     using System.Text;
+    using System.Data.Common;
 
     /// <summary>
     /// Holds licence fields and database settings as one Catel savable model. Setting Host,
@@ -324,23 +325,19 @@ namespace Elvelix.DataModel.CodeModel
         private void BuildConnectionString()
         {
             StringBuilder sb = new StringBuilder();
-            sb.Append("Data Source=");
             // A null Host appends nothing, which leaves "Data Source=;"; the same holds for
             // DatabaseName and UserName.
-            sb.Append(Host);
+            DbConnectionStringBuilder.AppendKeyValuePair(sb, "Data Source", Host);
             sb.Append(";");
-            sb.Append("Initial Catalog=");
-            sb.Append(DatabaseName);
+            DbConnectionStringBuilder.AppendKeyValuePair(sb, "Initial Catalog", DatabaseName);
             sb.Append(";");
-            sb.Append("User ID=");
-            sb.Append(UserName);
+            DbConnectionStringBuilder.AppendKeyValuePair(sb, "User ID", UserName);
             sb.Append(";");
             // Without a password the string ends after the "User ID=...;" segment and has no
             // Password key at all.
             if (!string.IsNullOrEmpty(Password))
             {
-                sb.Append("Password=");
-                sb.Append(Password);
+                DbConnectionStringBuilder.AppendKeyValuePair(sb, "Password", Password);
                 sb.Append(";");
             }
 
