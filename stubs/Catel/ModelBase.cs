@@ -73,7 +73,12 @@ namespace Catel.Data
             if (_values.TryGetValue(property.Name, out old) && Equals(old, value))
                 return;
             _values[property.Name] = value;
-            PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(property.Name));
+            RaisePropertyChanged(property.Name);
+        }
+
+        protected void RaisePropertyChanged(string propertyName)
+        {
+            PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(propertyName));
         }
 
         protected virtual void ValidateFields(List<IFieldValidationResult> validationResults) { }

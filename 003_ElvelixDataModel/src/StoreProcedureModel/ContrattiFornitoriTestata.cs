@@ -44,7 +44,7 @@ namespace Elvelix.DataModel.StoreProcedureModel
             get { return GetValue<ObservableCollection<ContrattiFornitoreLinee>>(ContrattiFornitoreProperty); }
             // Replacing the collection raises a change for this property. Adding or removing lines
             // raises only the collection's own CollectionChanged event.
-            set { SetValue(ContrattiFornitoreProperty, value); }
+            set { SetValue(ContrattiFornitoreProperty, value); RaisePropertyChanged("ContrattiFornitoreLinee"); }
         }
 
         /// <summary>
