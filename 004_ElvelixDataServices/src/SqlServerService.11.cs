@@ -117,8 +117,8 @@ namespace Elvelix.DataServices {
         
         /// <summary>
         /// Returns the next serial number: the numeric part of the highest stored serial plus one.
-        /// It returns 1 when the table is empty, when the top value is "0", or when reading or
-        /// parsing fails.
+        /// It returns 1 when the table is empty or when the top value is "0". Reading or parsing
+        /// failures are logged and rethrown.
         /// </summary>
         public long GetNextMatricola() {
             try {
@@ -137,8 +137,8 @@ namespace Elvelix.DataServices {
                                     // Characters 4 to 11 of the serial are parsed as the counter.
                                     // For example, "XXXX00000042" gives 42, so the method returns
                                     // 43. A value shorter than 12 characters, a null, or a
-                                    // non-numeric slice throws, and the catch block then returns
-                                    // 1.
+                                    // non-numeric slice throws, and the catch block then logs and
+                                    // rethrows it.
                                     ultMatricola = long.Parse(ultMatricolaStr.Substring(4, 8));
                                 }
                                 else {
@@ -153,9 +153,8 @@ namespace Elvelix.DataServices {
             }
             catch (Exception ex) {
                 Logs.LogFile(ex, true, Assembly.GetExecutingAssembly());
+                throw;
             }
-            // This is reached only after an exception. It gives the same result as an empty table.
-            return 1;
         }
         
         /// <summary>
@@ -289,15 +288,15 @@ namespace Elvelix.DataServices {
                     // open connection, so it must run after ExecuteNonQuery.
                     Cmd.Connection.Open();
                     Cmd.ExecuteNonQuery();
-                    // IDENT_CURRENT returns the last identity generated for the table by any
-                    // session, not only by this insert.
-                    SqlCommand Cmd2 = new SqlCommand("Select IDENT_CURRENT(\'PartiteMagazzinoDettaglio\')", Conn);
+                    // @@IDENTITY returns the last identity generated in this session, so other
+                    // sessions' inserts do not affect it.
+                    SqlCommand Cmd2 = new SqlCommand("Select @@IDENTITY", Conn);
                     try {
                         SqlDataReader reader = Cmd2.ExecuteReader();
                         try {
                             reader.Read();
                             object nextIdentity = reader.GetValue(0);
-                            // IDENT_CURRENT returns a numeric (decimal) value, so it goes through
+                            // @@IDENTITY returns a numeric (decimal) value, so it goes through
                             // ToString before being parsed as long.
                             partiteMagazzinoDettaglio.IDPartiteMagazzinoDettaglio = long.Parse(nextIdentity.ToString());
                         }
@@ -444,11 +443,10 @@ namespace Elvelix.DataServices {
                                 pmd.RiferimentoMappaInizio = reader[6] as string;
                                 pmd.IDMappaFine = reader[7] as int? ?? 0;
                                 pmd.RiferimentoMappaFine = reader[8] as string;
-                                // A NULL DataInizio or DataFine comes back as DateTime.MinValue
-                                // rather than null. If the object is saved again, that value is no
-                                // longer null and gets written as a real date.
-                                pmd.DataInizio = reader[9] as DateTime? ?? default(System.DateTime);
-                                pmd.DataFine = reader[10] as DateTime? ?? default(System.DateTime);
+                                // A NULL DataInizio or DataFine comes back as null, so saving the
+                                // object again writes NULL.
+                                pmd.DataInizio = reader[9] as DateTime?;
+                                pmd.DataFine = reader[10] as DateTime?;
                                 pmd.IDPartiteMagazzinoTestata = reader[11] as long? ?? 0;
                                 pmd.IDPartiteMagazzinoTestataProvenienza = reader[12] as long? ?? 0;
                                 pmd.CodiceInternoArticolo = reader[13] as string;

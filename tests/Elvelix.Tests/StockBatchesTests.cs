@@ -150,7 +150,7 @@ namespace Elvelix.Tests
             var offline = new SqlServerService("01", "Data Source=127.0.0.1,1;Initial Catalog=evnorel;User ID=sa;Password=sa;Connect Timeout=2;Pooling=false");
             sql.Messages.Take();
             Assert.Null(offline.GetPartiteMagazzinoTestate());
-            Assert.Equal(1, offline.GetNextMatricola());
+            Assert.Throws<SqlException>(() => offline.GetNextMatricola());
             Assert.Equal(2, sql.Messages.Take().Split('|').Length);
             Assert.Throws<SqlException>(() => offline.GetPartiteMagazzinoTestate(1L));
         }
