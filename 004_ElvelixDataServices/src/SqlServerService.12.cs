@@ -241,7 +241,7 @@ namespace Elvelix.DataServices
                                             ELSE 'ASSEGNATO'
                                             END) as IsAssegnato,
                                             ARTANAG.codice as CodiceArticolo, ARTANAG.descrizione as DescrizioneArticolo
-                                            , (select top 1 IDPartiteMagazzinoTestate from PartiteMagazzinoTestate where CodiceMappa= MappaMagazzino.CodiceMappa)
+                                            , PartiteMagazzinoTestate.IDPartiteMagazzinoTestate
                                             FROM MappaMagazzino
                                             LEFT JOIN PartiteMagazzinoTestate on MappaMagazzino.IDMappa = PartiteMagazzinoTestate.IDMappa
                                             LEFT JOIN ARTANAG on PartiteMagazzinoTestate.CodiceInternoArticolo = ARTANAG.codiceint
@@ -300,10 +300,10 @@ namespace Elvelix.DataServices
                                 item.MappaMagazzino.PuntoStop = (reader[17] as int?) ?? 0;
                                 item.PartiteMagazzinoTestate.CodiceInternoArticolo = reader[18] as string;
                                 item.PartiteMagazzinoTestate.RiferimentoMappa = reader[19] as string;
-                                // Column 23 is the unnamed scalar subquery at the end of the
+                                // Column 23 is the header id at the end of the
                                 // select list; it is read out of order because it was appended
-                                // after the description columns. It yields the first matching
-                                // header by map code, and when no header shares the code it is
+                                // after the description columns. It yields the joined
+                                // header's id, and when no header is joined it is
                                 // NULL and maps to 0.
                                 item.PartiteMagazzinoTestate.IDPartiteMagazzinoTestate = (reader[23] as Int64?) ?? 0l;
 
