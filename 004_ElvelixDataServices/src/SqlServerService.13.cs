@@ -290,7 +290,7 @@ namespace Elvelix.DataServices
                     // The two codes are concatenated as integers, while the company code goes in
                     // as a parameter, with null sent as an empty string.
                     string cmdText = @" Usp_ListaTaglio " + codiceNota + "," + codiceImpegno + ",@codiceAzienda";
-                    System.Windows.MessageBox.Show(cmdText);
+
                     using (SqlCommand command = new SqlCommand(cmdText, connection))
                     {
                         command.Parameters.AddWithValue("@codiceAzienda", CodiceAzienda ?? string.Empty);
@@ -440,13 +440,13 @@ namespace Elvelix.DataServices
                     // must stay inside the using block, after ExecuteNonQuery. The value is stored
                     // into lotto.IDLotto, so the caller gets the new key through the object it
                     // passed in.
-                    using (SqlCommand selectIDCommand = new SqlCommand("Select IDENT_CURRENT('tracciabilita')", conn))
+                    using (SqlCommand selectIDCommand = new SqlCommand("Select @@IDENTITY", conn))
                     {
                         using (SqlDataReader dataReader = selectIDCommand.ExecuteReader())
                         {
                             dataReader.Read();
                             object dataReaderObject = dataReader.GetValue(0);
-                            // IDENT_CURRENT returns a numeric value, not an int, so it is turned
+                            // @@IDENTITY returns a numeric value, not an int, so it is turned
                             // into text and parsed. A value outside the Int32 range throws here,
                             // and the exception is caught and logged below.
                             lotto.IDLotto = Int32.Parse(dataReaderObject.ToString());

@@ -96,7 +96,7 @@ namespace Elvelix.Tests
 
             sql.Messages.Take();
             Assert.Equal(2, service.GetTotaleTagli(nota.CodiceOrdine, impegno.CodiceOrdine));
-            Assert.Contains("Usp_ListaTaglio " + nota.CodiceOrdine + "," + impegno.CodiceOrdine, sql.Messages.Take());
+            Assert.Equal("", sql.Messages.Take());
         }
 
         [Fact]
@@ -107,7 +107,7 @@ namespace Elvelix.Tests
             Assert.Null(spento.GetNoteTestate(1));
             Assert.Null(spento.GetNoteMovimenti(1));
             Assert.Equal(0, spento.GetTotaleTagli(1, 1));
-            Assert.Equal(3, sql.Messages.Take().Split('|').Count(t => t.Length > 0 && !t.StartsWith(" Usp_ListaTaglio")));
+            Assert.Equal(3, sql.Messages.Take().Split('|').Length);
         }
     }
 }
