@@ -135,8 +135,8 @@ namespace Elvelix.Tests
             var p = new PausePartiteDettaglio { IDPartiteMagazzinoDettaglio = 8106, CausalePausa = "PRANZO", InizioPausa = new DateTime(2026, 5, 4, 12, 0, 0), IDOperatore = 71, NomeOperatore = "Anna" };
             service.InsertPausePartiteDettaglio(p);
             var read = service.GetPausePartiteDettaglio().Single(x => x.IDPausePartiteDettaglio == p.IDPausePartiteDettaglio);
-            Assert.Equal((8106L, "PRANZO", new DateTime(2026, 5, 4, 12, 0, 0), default(DateTime), 71, "Anna"),
-                (read.IDPartiteMagazzinoDettaglio, read.CausalePausa, read.InizioPausa.Value, read.FinePausa.Value, read.IDOperatore, read.NomeOperatore));
+            Assert.Equal((8106L, "PRANZO", new DateTime(2026, 5, 4, 12, 0, 0), (DateTime?)null, 71, "Anna"),
+                (read.IDPartiteMagazzinoDettaglio, read.CausalePausa, read.InizioPausa.Value, read.FinePausa, read.IDOperatore, read.NomeOperatore));
 
             p.FinePausa = new DateTime(2026, 5, 4, 12, 45, 0);
             service.UpdatePausePartiteDettaglio(p);
