@@ -17,11 +17,18 @@ namespace Elvelix.DataServices
         /// </summary>
         public void InsertNoteTestate(NoteTestate noteTestate)
         {
+            SqlConnection numeroConn = new SqlConnection(this.ConnectionString);
             try
             {
-                // The number is taken before the insert, on its own connection and with no lock,
-                // so two callers saving at the same time can both read the same highest number and
-                // store equal Numero values.
+                numeroConn.Open();
+                SqlTransaction numeroTran = numeroConn.BeginTransaction();
+                using (SqlCommand lockCmd = new SqlCommand("EXEC sp_getapplock @Resource = 'NOTETESTATE_NUMERO', @LockMode = 'Exclusive'", numeroConn, numeroTran))
+                {
+                    lockCmd.ExecuteNonQuery();
+                }
+                // The number is taken before the insert while an application lock, held on a
+                // separate connection until this method ends, keeps other callers waiting until
+                // this insert has been committed.
                 noteTestate.Numero = this.GetNextNumeroNoteTestate();
                 string strSql = "INSERT INTO NOTETESTATE" +
                                 "                            (codazienda,data,numero,numeroalfa,codclifor,codpag,codspe,acconto,spesetra," +
@@ -151,11 +158,11 @@ namespace Elvelix.DataServices
 
                     cmdsql.Connection.Open();
 
-                    cmdsql.ExecuteNonQuery();
+                    cmdsql.CommandText += "; Select SCOPE_IDENTITY()";
 
-                    // Runs on the same open connection, after the insert has completed, to read
-                    // the new row's key back into CodiceOrdine.
-                    SqlCommand cmd2 = new SqlCommand("Select IDENT_CURRENT('NOTETESTATE')", conn);
+                    // Runs the insert and the key query in one batch on the same open connection,
+                    // to read the new row's key back into CodiceOrdine.
+                    SqlCommand cmd2 = cmdsql;
 
 
                     using (SqlDataReader oDr = cmd2.ExecuteReader())
@@ -166,9 +173,8 @@ namespace Elvelix.DataServices
 
                         var ret = oDr.GetValue(0);
 
-                        // IDENT_CURRENT reads the last identity of NOTETESTATE for any session, so
-                        // if another insert lands between ExecuteNonQuery and this query,
-                        // CodiceOrdine gets that other row's key.
+                        // SCOPE_IDENTITY reads the identity made by this batch's own insert, so
+                        // inserts from other sessions do not change CodiceOrdine.
                         noteTestate.CodiceOrdine = int.Parse(ret.ToString());
                     }
 
@@ -178,6 +184,11 @@ namespace Elvelix.DataServices
             catch (Exception ex)
             {
                 Logs.LogFile(ex, true, Assembly.GetExecutingAssembly(), LogType.None);
+                throw;
+            }
+            finally
+            {
+                numeroConn.Dispose();
             }
         }
 
@@ -314,9 +325,9 @@ namespace Elvelix.DataServices
 
                     cmdsql.Connection.Open();
 
-                    cmdsql.ExecuteNonQuery();
+                    cmdsql.CommandText += "; Select SCOPE_IDENTITY()";
 
-                    SqlCommand cmd2 = new SqlCommand("Select IDENT_CURRENT('NOTEMOVIM')", conn);
+                    SqlCommand cmd2 = cmdsql;
 
 
                     using (SqlDataReader oDr = cmd2.ExecuteReader())
@@ -325,9 +336,8 @@ namespace Elvelix.DataServices
 
                         var ret = oDr.GetValue(0);
 
-                        // IDENT_CURRENT is scoped to the table, not to this connection, so a
-                        // concurrent insert into NOTEMOVIM between the two commands makes
-                        // IDNoteMovimenti point at another row.
+                        // SCOPE_IDENTITY reads the identity made by this batch's own insert, so
+                        // inserts into NOTEMOVIM from other sessions do not change IDNoteMovimenti.
                         noteMovimenti.IDNoteMovimenti = int.Parse(ret.ToString());
                     }
 
@@ -336,6 +346,7 @@ namespace Elvelix.DataServices
             catch (Exception e)
             {
                 Logs.LogFile(e,true, Assembly.GetExecutingAssembly());
+                throw;
             }
         }
 
@@ -360,6 +371,7 @@ namespace Elvelix.DataServices
             catch (Exception e)
             {
                 Logs.LogFile(e, true, Assembly.GetExecutingAssembly());
+                throw;
             }
         }
 
