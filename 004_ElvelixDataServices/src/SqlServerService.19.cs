@@ -20,11 +20,8 @@ namespace Elvelix.DataServices
             try
             {
 
-                // The number is taken on its own connection before the insert. Two concurrent
-                // inserts can read the same maximum and both store the same number. It is fixed on
-                // the object before the query text is built because the value is spliced into the
-                // VALUES list.
-                impegniTestate.Numero = GetNextNumeroImpegnoTestate();
+                // The number is taken after the connection below is open and holds the numbering
+                // lock, and is passed to the VALUES list as the @Numero parameter.
 
                 string query = @"INSERT INTO IMPETESTATE
                             (codazienda,data,numero,numeroalfa,codclifor,codpag,codspe,acconto,spesetra,
@@ -35,7 +32,7 @@ namespace Elvelix.DataServices
                             NumRicevuta,AlfaRicevuta,DataRicevuta,NumBollaTV,AlfaTv,
                             DataTv,TotFat,TotIv,TotR,TotN,Peso,Codicefor,AnnuInevaso,CodCauCon,TipDoc,CauAnn,CodMag,CodGru,
                             IDDocumentoRiferimento)
-                            VALUES(@CodiceAzienda,@DataDocumento," + impegniTestate.Numero + ",@NumeroAlfa,@CodiceClienteFornitore,@CodicePagamento,@CodiceSpedizione," + impegniTestate.Acconto.ToString().Replace(",", ".") + "," +
+                            VALUES(@CodiceAzienda,@DataDocumento,@Numero,@NumeroAlfa,@CodiceClienteFornitore,@CodicePagamento,@CodiceSpedizione," + impegniTestate.Acconto.ToString().Replace(",", ".") + "," +
                 impegniTestate.SpeseTrasporto.ToString().Replace(",", ".") + "," + impegniTestate.SpeseAccessorie.ToString().Replace(",", ".") + "," + impegniTestate.SpeseIncasso.ToString().Replace(",", ".") + "," + impegniTestate.SpeseArt15.ToString().Replace(",", ".") +
                 "," + impegniTestate.Sconto1.ToString().Replace(",", ".") + "," + impegniTestate.Sconto2.ToString().Replace(",", ".") + "," + impegniTestate.Sconto3.ToString().Replace(",", ".") +
                 "," + impegniTestate.Sconto4.ToString().Replace(",", ".") + "," + impegniTestate.Sconto5.ToString().Replace(",", ".") +
@@ -48,7 +45,7 @@ namespace Elvelix.DataServices
                 impegniTestate.TotaleN.ToString().Replace(",", ".") + "," +
                 impegniTestate.Peso.ToString().Replace(",", ".") +
                 ",@CodiceFornitore,@AnnullaInevaso,@CodiceCausaleCon,@TipoDocumento,@CausaleAnn,@CodiceMagazzino,@CodiceGruppo," +
-                                impegniTestate.IDDocumentoRiferimento + ")";
+                                impegniTestate.IDDocumentoRiferimento + ");SELECT SCOPE_IDENTITY()";
 
 
                 using (SqlConnection connectionSQL = new SqlConnection(ConnectionString))
@@ -138,14 +135,21 @@ namespace Elvelix.DataServices
 
                     command.Connection.Open();
 
+                    // An application lock owned by the transaction makes concurrent inserts take
+                    // their number one at a time; it is released when the transaction ends.
+                    var transaction = connectionSQL.BeginTransaction();
+                    command.Transaction = transaction;
+                    using (var commandLock = new SqlCommand("EXEC sp_getapplock @Resource = 'IMPETESTATE_Numero', @LockMode = 'Exclusive', @LockOwner = 'Transaction'", connectionSQL, transaction))
+                        commandLock.ExecuteNonQuery();
 
-                    command.ExecuteNonQuery();
+                    // Read only while the lock is held, so it follows the last committed number.
+                    impegniTestate.Numero = GetNextNumeroImpegnoTestate();
+                    command.Parameters.AddWithValue("@Numero", impegniTestate.Numero);
 
 
 
-                    // Runs on the same open connection right after the insert so the identity can
-                    // be read without reopening.
-                    using (var commandIdentitiy = new SqlCommand("Select IDENT_CURRENT('IMPETESTATE')", connectionSQL))
+                    // The insert and the identity query run as one batch on the same connection.
+                    using (var commandIdentitiy = command)
                     {
                         using (var reader = commandIdentitiy.ExecuteReader())
                         {
@@ -157,13 +161,14 @@ namespace Elvelix.DataServices
                             var value = reader.GetValue(0);
 
 
-                            // IDENT_CURRENT reports the last identity issued for IMPETESTATE in
-                            // any session. If another insert lands between the INSERT above and
-                            // this query, the header gets the other row's id. The value comes back
+                            // SCOPE_IDENTITY reports the identity issued by the INSERT of this
+                            // batch. The value comes back
                             // as a decimal, so it is parsed from text rather than cast.
                             impegniTestate.CodiceOrdine = Int32.Parse(value.ToString());
                         }
                     }
+
+                    transaction.Commit();
 
 
                 }
