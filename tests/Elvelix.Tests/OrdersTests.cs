@@ -58,6 +58,8 @@ namespace Elvelix.Tests
             Assert.Equal(0, quanti(0, ordine.Numero, true));
             Assert.Equal(1, quanti(0, ordine.Numero + 1, true));
             Assert.Empty(service.GetOrdiniTestate(new DateTime(2031, 4, 3), 0, 0, "OT02", true, ""));
+            sql.Exec("UPDATE ORDINITESTATE SET codazienda = 'XX' WHERE codiceordine = @p0", ordine.CodiceOrdine);
+            Assert.Empty(service.GetOrdiniTestate(new DateTime(2031, 4, 1), 0, 0, "OT02", true, ""));
         }
 
         [Fact]
