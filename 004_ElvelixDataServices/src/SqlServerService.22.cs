@@ -107,10 +107,10 @@ namespace Elvelix.DataServices
                             {
                                 OrdiniMovimenti tmp = new OrdiniMovimenti();
                                 tmp.IDOrdineMovimento = reader[0] as int? ?? default(int);
-                                // Ordinals follow the select list, where column 1 (data) is read
-                                // but never assigned, so Data stays at its default on lines from
-                                // this method. Adding or moving a column in the query shifts every
+                                // Ordinals follow the select list, where column 1 is data.
+                                // Adding or moving a column in the query shifts every
                                 // index that follows it.
+                                tmp.Data = reader[1] as DateTime? ?? default(DateTime);
                                 tmp.Numero = reader[2] as int? ?? default(int);
                                 tmp.NumeroAlfa = reader[3] as string;
                                 tmp.Magazzino = reader[4] as string;

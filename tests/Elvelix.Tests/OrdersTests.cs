@@ -72,7 +72,7 @@ namespace Elvelix.Tests
 
             var righe = service.GetOrdiniMovimento(ordine.CodiceOrdine);
             Assert.Equal(new[] { "OT03A", "OT03B" }, righe.Select(r => r.CodiceInternoArticolo));
-            Assert.Equal((10.0, 5.0, (double)ordine.CodiceOrdine, "OT"), (righe[0].QuantitaTotale, righe[0].PezziXCartoni, righe[0].CodiceInternoOrdine, righe[0].CodiceAzienda));
+            Assert.Equal((10.0, 5.0, (double)ordine.CodiceOrdine, "OT", new DateTime(2031, 4, 1)), (righe[0].QuantitaTotale, righe[0].PezziXCartoni, righe[0].CodiceInternoOrdine, righe[0].CodiceAzienda, righe[0].Data));
 
             Assert.Equal(2, service.GetOrdiniMovimentoVerificaQuantitaArrivata(ordine.CodiceOrdine).Count);
             righe[0].QuantitaConsegnata = 8; righe[0].QuantitaNonConsegnata = 2; righe[0].Descrizione = "verificato";
