@@ -316,7 +316,7 @@ namespace Elvelix.DataServices
                     cmd.ExecuteNonQuery();
                     
                     //get last inserted id
-                    using (SqlCommand cmdid = new SqlCommand("Select IDENT_CURRENT('OrdineMultiploTestate')", con))
+                    using (SqlCommand cmdid = new SqlCommand("Select @@IDENTITY", con))
                     {
                         using (SqlDataReader reader = cmdid.ExecuteReader())
                         {
