@@ -412,17 +412,16 @@ namespace Elvelix.DataServices
                     // This second query runs on the same open connection after the insert. The new
                     // id is copied back onto the object passed in, so the caller reads
                     // IDOrdineMultiploMovimenti from its own instance; nothing is returned.
-                    SqlCommand cmd2 = new SqlCommand("Select IDENT_CURRENT('OrdineMultiploMovimenti')", cn);
+                    SqlCommand cmd2 = new SqlCommand("Select @@IDENTITY", cn);
 
                     using (SqlDataReader readerId = cmd2.ExecuteReader())
                     {
                         readerId.Read();
                         object lastId = readerId.GetValue(0);
-                        // IDENT_CURRENT returns the last identity generated for the table by any
-                        // session, so if another workstation inserts a row between the INSERT and
-                        // this query, the id written back belongs to that other row. long.Parse of
-                        // its string form throws if the table has never produced an identity, and
-                        // the exception goes to the log like every other failure here.
+                        // @@IDENTITY returns the last identity generated in this session, so rows
+                        // inserted by other workstations do not affect it. long.Parse of its string
+                        // form throws if no identity was produced, and the exception goes to the
+                        // log like every other failure here.
                         ordineMultiploMovimenti.IDOrdineMultiploMovimenti = long.Parse(lastId.ToString());
                     };
 
