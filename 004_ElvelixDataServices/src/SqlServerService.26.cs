@@ -84,7 +84,8 @@ namespace Elvelix.DataServices
                         (object)ordineMultiploMovimenti.CodiceInternoArticolo ?? string.Empty);
                     command.Parameters.AddWithValue("@codiceArticolo",
                         (object)ordineMultiploMovimenti.CodiceArticolo ?? string.Empty);
-                    command.Parameters.AddWithValue("@descrizione", ordineMultiploMovimenti.Descrizione);
+                    command.Parameters.AddWithValue("@descrizione",
+                        (object)ordineMultiploMovimenti.Descrizione ?? string.Empty);
                     command.Parameters.AddWithValue("@unitaMisura",
                         (object)ordineMultiploMovimenti.UnitaMisura ?? string.Empty);
                     command.Parameters.AddWithValue("@codiceIva",

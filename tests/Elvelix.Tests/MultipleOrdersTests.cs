@@ -79,6 +79,9 @@ namespace Elvelix.Tests
             service.DeleteOrdineMultiploMovimenti(righe[1]);
             var rimasta = service.GetOrdineMultiploMovimenti(ordine.IDOrdineMultiploTestate).Single();
             Assert.Equal((30m, "cambiata"), (rimasta.PezziTotale, rimasta.Descrizione));
+            rimasta.Descrizione = null;
+            service.UpdateOrdineMultiploMovimenti(rimasta);
+            Assert.Equal("", service.GetOrdineMultiploMovimenti(ordine.IDOrdineMultiploTestate).Single().Descrizione);
         }
 
         [Fact]
