@@ -145,7 +145,7 @@ namespace Elvelix.DataServices
                     // The new key is read back on the same connection and copied into
                     // launcher.IDLauncher, so the caller's object carries the database id after a
                     // successful insert.
-                    SqlCommand cmdIdent = new SqlCommand("Select IDENT_CURRENT('Launcher')", cnn);
+                    SqlCommand cmdIdent = new SqlCommand("Select @@IDENTITY", cnn);
 
                     using (SqlDataReader reader = cmdIdent.ExecuteReader())
                     {
@@ -153,7 +153,7 @@ namespace Elvelix.DataServices
 
                         var idLauncher = reader.GetValue(0);
 
-                        // IDENT_CURRENT returns a numeric value, not an int. It is therefore
+                        // @@IDENTITY returns a numeric value, not an int. It is therefore
                         // converted through its text form. For example, a value of 42 becomes "42"
                         // and then the int 42.
                         launcher.IDLauncher = int.Parse(idLauncher.ToString());
