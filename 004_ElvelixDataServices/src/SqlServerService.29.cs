@@ -48,9 +48,11 @@ namespace Elvelix.DataServices
                         }
                     }
                     // When no store is selected, or the collection is empty, the string is still
-                    // empty here, so Remove(-1, 1) throws ArgumentOutOfRangeException and the
-                    // catch below turns the whole call into a null result.
-                    magazzini = magazzini.Remove(magazzini.Length - 1, 1);
+                    // empty here and is sent to the procedure as it is.
+                    if (magazzini.Length > 0)
+                    {
+                        magazzini = magazzini.Remove(magazzini.Length - 1, 1);
+                    }
                 }
 
                 List<StatisticheVendita> vendite = new List<StatisticheVendita>();
@@ -257,7 +259,7 @@ namespace Elvelix.DataServices
             catch(Exception error)
             {
                 // Every failure is logged here, whether it comes from the connection, the
-                // procedure, a cast or the store string.
+                // procedure or a cast.
                 Logs.LogFile(error, true, Assembly.GetExecutingAssembly());
             }
             // Null always means a failure was logged. Callers must tell it apart from an empty

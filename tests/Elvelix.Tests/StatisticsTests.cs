@@ -80,10 +80,7 @@ namespace Elvelix.Tests
             var magazzini = new ObservableCollection<Magazzino> { new Magazzino { Descrizione = "SEDE", IsSelected = true }, new Magazzino { Descrizione = "FILIALE" }, new Magazzino { Descrizione = "ALTRO", IsSelected = true } };
             Assert.Equal(new[] { "S-1" }, Vendite("Articoli", magazzini: magazzini).Select(v => v.CodiceArticolo));
             Assert.Equal(new[] { "S-2" }, Vendite("Articoli", fornitore: "STG").Select(v => v.CodiceArticolo));
-
-            sql.Messages.Take();
-            Assert.Null(Vendite("Articoli", magazzini: new ObservableCollection<Magazzino> { new Magazzino { Descrizione = "SEDE" } }));
-            Assert.NotEmpty(sql.Messages.Take());
+            Assert.Empty(Vendite("Articoli", magazzini: new ObservableCollection<Magazzino> { new Magazzino { Descrizione = "SEDE" } }));
         }
 
         [Fact]
