@@ -93,11 +93,14 @@ namespace Elvelix.DataServices
                                 // matches the '1' + codana form that GetMarchioLinea joins on. For
                                 // example, "1000123" becomes "000123", which is then passed to
                                 // GetAnagrafica.
-                                codCli = codCli.Substring(1, codCli.Length - 1);
-                                // Runs one extra lookup per row while this reader is still open.
-                                // The method uses its own connection, so both can be open at the
-                                // same time.
-                                fml.Fornitore = GetAnagrafica(codCli);
+                                if (!string.IsNullOrEmpty(codCli))
+                                {
+                                    codCli = codCli.Substring(1, codCli.Length - 1);
+                                    // Runs one extra lookup per row while this reader is still open.
+                                    // The method uses its own connection, so both can be open at the
+                                    // same time.
+                                    fml.Fornitore = GetAnagrafica(codCli);
+                                }
 
                                 fornitoreMarchioLinea.Add(fml);
                             }
@@ -590,11 +593,11 @@ namespace Elvelix.DataServices
                                 anagrafica.Codice = reader[0] as string;
                                 // Text values are trimmed before they are returned. A failure
                                 // while reading these columns is caught below and gives null.
-                                anagrafica.RagioneSociale = (reader[1] as string).Trim();
-                                anagrafica.Indirizzo = (reader[2] as string).Trim();
-                                anagrafica.Comune = (reader[3] as string).Trim();
-                                anagrafica.Provincia = (reader[4] as string).Trim();
-                                anagrafica.Cap = (reader[5] as string).Trim();
+                                anagrafica.RagioneSociale = (reader[1] as string)?.Trim();
+                                anagrafica.Indirizzo = (reader[2] as string)?.Trim();
+                                anagrafica.Comune = (reader[3] as string)?.Trim();
+                                anagrafica.Provincia = (reader[4] as string)?.Trim();
+                                anagrafica.Cap = (reader[5] as string)?.Trim();
 
                                 return anagrafica;
 

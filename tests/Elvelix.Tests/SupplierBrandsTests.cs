@@ -47,7 +47,7 @@ namespace Elvelix.Tests
         }
 
         [Fact]
-        public void AContractWithoutSupplierIsLoggedAndGivesNull()
+        public void AContractWithoutSupplierIsListedWithoutSupplier()
         {
             var marchio = new Marchio { Descrizione = "SB Senza" };
             service.InsertMarchio(marchio);
@@ -55,8 +55,8 @@ namespace Elvelix.Tests
             service.InsertLineeMarchio(linea);
             sql.Exec($"INSERT INTO forlinee (StatoRecord, idlinea, idmarchio) VALUES ('1', {linea.IDLineeMarchio}, {marchio.IDMarchio})");
             sql.Messages.Take();
-            Assert.Null(service.GetFornitoreMarchioLinea(marchio.IDMarchio, linea.IDLineeMarchio));
-            Assert.NotEqual("", sql.Messages.Take());
+            Assert.Null(Assert.Single(service.GetFornitoreMarchioLinea(marchio.IDMarchio, linea.IDLineeMarchio)).Fornitore);
+            Assert.Equal("", sql.Messages.Take());
         }
     }
 }
