@@ -157,7 +157,7 @@ namespace Elvelix.DataServices
                     cmd.Connection.Open();
                     cmd.ExecuteNonQuery();
 
-                    using (SqlCommand cmd2 = new SqlCommand("Select IDENT_CURRENT('LayoutsUtente')", conn))
+                    using (SqlCommand cmd2 = new SqlCommand("Select @@IDENTITY", conn))
                     using (SqlDataReader reader = cmd2.ExecuteReader())
                     {
                         reader.Read();
