@@ -159,15 +159,15 @@ namespace Elvelix.DataServices
                     insertCommand.Connection.Open();
                     insertCommand.ExecuteNonQuery();
 
-                    // IDENT_CURRENT reports the last identity value generated for the named table.
+                    // @@IDENTITY reports the last identity value generated on this connection.
                     // It must run after ExecuteNonQuery, otherwise it returns the previous id.
-                    using (SqlCommand executeScalar = new SqlCommand("Select IDENT_CURRENT('tabtipodoc')", sqlConnection))
+                    using (SqlCommand executeScalar = new SqlCommand("Select @@IDENTITY", sqlConnection))
                     {
                         using (SqlDataReader reader = executeScalar.ExecuteReader())
                         {
                             reader.Read();
                             object res = reader.GetValue(0);
-                            // IDENT_CURRENT returns a decimal. Going through ToString and
+                            // @@IDENTITY returns a decimal. Going through ToString and
                             // int.Parse turns it into an int, and it throws if the value is
                             // outside int range or NULL; that exception is then logged by the
                             // catch below.
@@ -395,7 +395,7 @@ namespace Elvelix.DataServices
 
                     // Must run on the same connection after the insert, so the identity reflects
                     // the row just added.
-                    using (SqlCommand executeScalar = new SqlCommand("Select IDENT_CURRENT('tabmarchi')", sqlConnection))
+                    using (SqlCommand executeScalar = new SqlCommand("Select @@IDENTITY", sqlConnection))
                     {
                         using (SqlDataReader reader = executeScalar.ExecuteReader())
                         {
@@ -548,7 +548,7 @@ namespace Elvelix.DataServices
 
                     // Reads the identity of tablinee on the same connection right after the
                     // insert.
-                    using (SqlCommand executeScalar = new SqlCommand("Select IDENT_CURRENT('tablinee')", sqlConnection))
+                    using (SqlCommand executeScalar = new SqlCommand("Select @@IDENTITY", sqlConnection))
                     {
                         using (SqlDataReader reader = executeScalar.ExecuteReader())
                         {
