@@ -1300,7 +1300,7 @@ END
 GO
 
 -- Every price list row valid for the article and the customer at a date (GetListiniArticolo):
--- price list description, codiceintart, price list code, prezzoeuro, sconto1..5 as int, progressivo.
+-- price list description, codiceintart, price list code, prezzoeuro, sconto1..5, progressivo.
 CREATE PROCEDURE dbo.Usp_ListiniClienteArticolo
     @codiceInternoArticolo nvarchar(50),
     @codiceCliente nvarchar(50),
@@ -1309,8 +1309,7 @@ AS
 BEGIN
     SET NOCOUNT ON;
     SELECT TABLISTINI.descrizione, ARTLIST.codiceintart, ARTLIST.codlist, ARTLIST.prezzoeuro,
-           CAST(ARTLIST.sconto1 AS int), CAST(ARTLIST.sconto2 AS int), CAST(ARTLIST.sconto3 AS int),
-           CAST(ARTLIST.sconto4 AS int), CAST(ARTLIST.sconto5 AS int),
+           ARTLIST.sconto1, ARTLIST.sconto2, ARTLIST.sconto3, ARTLIST.sconto4, ARTLIST.sconto5,
            ARTLIST.progressivo
     FROM ARTLIST
     LEFT JOIN TABLISTINI ON TABLISTINI.codice = ARTLIST.codlist

@@ -495,11 +495,11 @@ namespace Elvelix.DataServices
                                 articoloListino.CodiceArticoloInterno = dataReader[1] as string;
                                 articoloListino.Listino = dataReader[2] as string;
                                 articoloListino.Prezzo = (dataReader[3] as double?) ?? 0;
-                                articoloListino.Sconto1 = (dataReader[4] as int?) ?? 0;
-                                articoloListino.Sconto2 = (dataReader[5] as int?) ?? 0;
-                                articoloListino.Sconto3 = (dataReader[6] as int?) ?? 0;
-                                articoloListino.Sconto4 = (dataReader[7] as int?) ?? 0;
-                                articoloListino.Sconto5 = (dataReader[8] as int?) ?? 0;
+                                articoloListino.Sconto1 = (dataReader[4] as double?) ?? 0;
+                                articoloListino.Sconto2 = (dataReader[5] as double?) ?? 0;
+                                articoloListino.Sconto3 = (dataReader[6] as double?) ?? 0;
+                                articoloListino.Sconto4 = (dataReader[7] as double?) ?? 0;
+                                articoloListino.Sconto5 = (dataReader[8] as double?) ?? 0;
                                 articoloListino.IDArticoloListino = (dataReader[9] as int?) ?? 0;
 
                                 listiniArticolo.Add(articoloListino);
