@@ -121,7 +121,7 @@ namespace Elvelix.DataServices
 
                         // Read on the same connection, still open from the insert, so the new key
                         // can be copied into IDMappa before the connection is disposed.
-                        using (SqlCommand cid = new SqlCommand("Select IDENT_CURRENT('MappaMagazzino')", conn))
+                        using (SqlCommand cid = new SqlCommand("Select @@IDENTITY", conn))
                         {
                             using (SqlDataReader reader = cid.ExecuteReader())
                             {
@@ -138,6 +138,7 @@ namespace Elvelix.DataServices
             catch (Exception ex)
             {
                 Logs.LogFile(ex, true, Assembly.GetExecutingAssembly());
+                throw;
             }
         }
 
