@@ -138,7 +138,7 @@ namespace Elvelix.DataServices
             // DATA_MODIFICA matches the stored row right after the insert.
             DateTime dataModifica = DateTime.Now;
             legameReport.DATA_MODIFICA = dataModifica;
-            string query = "INSERT INTO RPT_LEGAMI_REPORT (NOME_REPORT, NOME_RTP, FILE_RTP, PRINT_DEFAULT, DEFAULT_1, DEFAULT_2, DEFAULT_3, DEFAULT_4, STATO_VALIDITA, DATA_MODIFICA, WORKSTATION, destinationPath) VALUES (@nomeReport,@nomeRtp,@fileRtp,@printDefault,@default1,@default2,@default3,@default4,@statoValidita,@data,@workstation,@destinationPath)";
+            string query = "INSERT INTO RPT_LEGAMI_REPORT (NOME_REPORT, NOME_RTP, FILE_RTP, PRINT_DEFAULT, DEFAULT_1, DEFAULT_2, DEFAULT_3, DEFAULT_4, STATO_VALIDITA, DATA_MODIFICA, WORKSTATION, destinationPath) VALUES (@nomeReport,@nomeRtp,@fileRtp,@printDefault,@default1,@default2,@default3,@default4,@statoValidita,@data,@workstation,@destinationPath); SELECT SCOPE_IDENTITY()";
             using (SqlConnection cnn = new SqlConnection(ConnectionString))
             {
                 SqlCommand cmd = new SqlCommand(query, cnn);
@@ -157,11 +157,9 @@ namespace Elvelix.DataServices
                 cmd.Parameters.AddWithValue("@workstation", legameReport.WORKSTATION ?? string.Empty);
                 cmd.Parameters.AddWithValue("@destinationPath", legameReport.DestinationPath ?? string.Empty);
                 cmd.Connection.Open();
-                cmd.ExecuteNonQuery();
-                // After the insert, the identity of RPT_LEGAMI_REPORT is read back on the same
-                // open connection and parsed from its text form into legameReport.ID_REPORT. This
+                // After the insert, the identity of the new RPT_LEGAMI_REPORT row is returned by
+                // the same command and parsed from its text form into legameReport.ID_REPORT. This
                 // gives the caller's object its new key.
-                cmd = new SqlCommand("Select IDENT_CURRENT('RPT_LEGAMI_REPORT')", cnn);
                 using (SqlDataReader reader = cmd.ExecuteReader())
                 {
                     reader.Read();
@@ -459,18 +457,16 @@ namespace Elvelix.DataServices
         {
             // The link id goes into the SQL text as an int, and the two strings are passed as
             // parameters. Null strings are stored as "".
-            string query = "INSERT INTO WorkStationStampantePredefinita (StampantePredefinita, WorkStation, ID_RptLegamiReport) VALUES (@stampantePredefinita,@workStation," + workStationStampantePredefinita.ID_RptLegamiReport + ")";
+            string query = "INSERT INTO WorkStationStampantePredefinita (StampantePredefinita, WorkStation, ID_RptLegamiReport) VALUES (@stampantePredefinita,@workStation," + workStationStampantePredefinita.ID_RptLegamiReport + "); SELECT SCOPE_IDENTITY()";
             using (SqlConnection cnn = new SqlConnection(ConnectionString))
             {
                 SqlCommand cmd = new SqlCommand(query, cnn);
                 cmd.Parameters.AddWithValue("@stampantePredefinita", workStationStampantePredefinita.StampantePredefinita ?? string.Empty);
                 cmd.Parameters.AddWithValue("@workStation", workStationStampantePredefinita.WorkStation ?? string.Empty);
                 cmd.Connection.Open();
-                cmd.ExecuteNonQuery();
-                // Like the report insert, this reads back the table's identity on the same
-                // connection and writes it into ID_WorkStationStampantePredefinita on the caller's
+                // Like the report insert, this reads back the new row's identity from the same
+                // command and writes it into ID_WorkStationStampantePredefinita on the caller's
                 // object.
-                cmd = new SqlCommand("Select IDENT_CURRENT('WorkStationStampantePredefinita')", cnn);
                 using (SqlDataReader reader = cmd.ExecuteReader())
                 {
                     reader.Read();
