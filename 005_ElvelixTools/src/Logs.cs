@@ -77,8 +77,8 @@ namespace Elvelix.Tools
                     if (int.Parse(creationTime.ToString("yyyyMMdd")) < int.Parse(DateTime.Now.ToString("yyyyMMdd")))
                     {
                         // The file is deleted and recreated under the same name. Windows can keep
-                        // the earlier creation time for a file recreated that fast, in which case
-                        // the check would keep firing.
+                        // the earlier creation time for a file recreated that fast, so the
+                        // creation time is set again once the new file is written.
                         File.Delete(finalPath + "\\" + fileName);
 
                         using (StreamWriter sw = new StreamWriter(finalPath + "\\" + fileName, true))
@@ -87,6 +87,8 @@ namespace Elvelix.Tools
                             sw.WriteLine("*** Nuovo File Log Creato il " + DateTime.Now.ToString("dd/MM/yyyy") + " alle " + DateTime.Now.ToString("HH:mm") + " ***");
                             sw.WriteLine();
                         }
+
+                        File.SetCreationTime(finalPath + "\\" + fileName, DateTime.Now);
                     }
                 }
 
