@@ -1,5 +1,6 @@
 // Stand-in for Microsoft SQL Server (SQL engine over SQLite): the database (tables and stored procedures of the
-// schema file) and the sessions that run T-SQL batches and procedure calls on it.
+// schema file) and the sessions that run T-SQL batches and procedure calls on it. A transaction scopes
+// sp_getapplock's locks and undoes nothing.
 using System.Text.RegularExpressions;
 using Microsoft.Data.Sqlite;
 
@@ -11,6 +12,7 @@ namespace SqlServerStandIn
         internal readonly object Gate = new();
         internal readonly Dictionary<string, TableDef> Tables = new(StringComparer.OrdinalIgnoreCase);
         internal readonly Dictionary<string, CreateProcSt> Procs = new(StringComparer.OrdinalIgnoreCase);
+        internal readonly Dictionary<string, Session> AppLocks = new(StringComparer.OrdinalIgnoreCase);   // sp_getapplock: resource, holder
 
         public Engine(string schemaFile, string? databaseFile)
         {
@@ -56,8 +58,50 @@ namespace SqlServerStandIn
         readonly Engine en;
         public string Database { get; set; } = "master";
         bool fmtOnly;                                           // SET FMTONLY ON: result shapes only, nothing run
+        object? identity;                                       // @@IDENTITY: the last identity this session inserted
+        static long transactions;
+        static readonly SqlType IdentityType = new(SqlKind.Decimal, 0, 38, 0);
         internal Session(Engine en) { this.en = en; }
-        public void Dispose() { }
+        public void Dispose() => EndTransaction();
+
+        /// <summary>The open transaction's descriptor, 0 when none. Transactions only scope application locks: their
+        /// changes are not undone on rollback.</summary>
+        public long TransactionId { get; private set; }
+        public void BeginTransaction() => TransactionId = Interlocked.Increment(ref transactions);
+
+        /// <summary>Commit or rollback: the application locks this session holds are released.</summary>
+        public void EndTransaction()
+        {
+            TransactionId = 0;
+            lock (en.AppLocks)
+            {
+                foreach (var held in en.AppLocks.Where(l => l.Value == this).Select(l => l.Key).ToList()) en.AppLocks.Remove(held);
+                Monitor.PulseAll(en.AppLocks);
+            }
+        }
+
+        /// <summary>sp_getapplock: an exclusive lock on @Resource, held until the transaction ends; other sessions wait
+        /// for it up to @LockTimeout ms (-1: no limit). Returns 0 when granted at once, 1 after waiting, -1 on timeout.</summary>
+        int GetAppLock(List<(string? Name, object? Value)> args)
+        {
+            string? Arg(string name) => args.Where(a => name.Equals(a.Name, StringComparison.OrdinalIgnoreCase)).Select(a => Convert.ToString(a.Value)).FirstOrDefault();
+            var resource = Arg("@Resource") ?? throw new SqlError("Procedure or function 'sp_getapplock' expects parameter '@Resource', which was not supplied.", 201);
+            int timeout = int.TryParse(Arg("@LockTimeout"), out var t) ? t : -1;
+            var until = DateTime.UtcNow.AddMilliseconds(timeout);
+            bool waited = false;
+            lock (en.AppLocks)
+            {
+                while (en.AppLocks.TryGetValue(resource, out var holder) && holder != this)
+                {
+                    var left = (int)(until - DateTime.UtcNow).TotalMilliseconds;
+                    if (timeout >= 0 && left <= 0) return -1;
+                    Monitor.Wait(en.AppLocks, timeout < 0 ? Timeout.Infinite : left);
+                    waited = true;
+                }
+                en.AppLocks[resource] = this;
+            }
+            return waited ? 1 : 0;
+        }
 
         sealed class Ctx
         {
@@ -72,6 +116,7 @@ namespace SqlServerStandIn
         public IEnumerable<Result> Execute(string batch, IReadOnlyList<Param> parameters)
         {
             var c = new Ctx();
+            c.Vars["@@identity"] = (IdentityType, identity);
             foreach (var p in parameters) c.Vars[p.Name.ToLowerInvariant()] = (p.Type, SqlFunctions.ToDb(p.Value, p.Type));
             var sts = SqlParser.ParseBatch(batch);
             foreach (var st in sts)
@@ -91,8 +136,10 @@ namespace SqlServerStandIn
         IEnumerable<Result> CallProc(string name, List<(string? Name, object? Value)> args, bool noCount)
         {
             var nm = name.Split('.')[^1].Trim('[', ']');
+            if (nm.Equals("sp_getapplock", StringComparison.OrdinalIgnoreCase)) { yield return new ReturnStatus(GetAppLock(args)); yield break; }
             if (!en.Procs.TryGetValue(nm, out var proc)) throw new SqlError($"Could not find stored procedure '{name}'.", 2812);
             var c = new Ctx { NoCount = noCount };
+            c.Vars["@@identity"] = (IdentityType, identity);
             for (int i = 0; i < proc.Params.Count; i++)
             {
                 var pp = proc.Params[i]; var key = pp.Name.ToLowerInvariant();
@@ -253,7 +300,13 @@ namespace SqlServerStandIn
                     break;
                 default: throw new SqlError("Unsupported statement.");
             }
-            return Wrap(() => { using var cmd = Command(sql, tr.Used, c); return cmd.ExecuteNonQuery(); });
+            var count = Wrap(() => { using var cmd = Command(sql, tr.Used, c); return cmd.ExecuteNonQuery(); });
+            if (count > 0 && st is InsertSt ins && tr.Table(ins.Table).Cols.Any(x => x.Identity))
+            {
+                using var last = new SqliteCommand("SELECT last_insert_rowid()", en.Db);
+                c.Vars["@@identity"] = (IdentityType, identity = last.ExecuteScalar());
+            }
+            return count;
         }
 
         static string Store(string value, SqlType t) => SqlTypes.IsDate(t) ? $"ss_dt({value}{(t.Kind == SqlKind.Date ? ", 1" : "")})" : value;

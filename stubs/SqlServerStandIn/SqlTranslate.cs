@@ -131,7 +131,6 @@ namespace SqlServerStandIn
         string Var(string name)
         {
             var n = name.ToLowerInvariant();
-            if (n == "@@identity") return "last_insert_rowid()";
             if (varType(n) == null && !Used.Contains(n)) throw new SqlError($"Must declare the scalar variable \"{name}\".", 137);
             Used.Add(n); return PName(n);
         }
@@ -195,6 +194,7 @@ namespace SqlServerStandIn
                 case "SUBSTRING": return $"substr({A(0)}, {A(1)}, {A(2)})";
                 case "CHARINDEX": return $"instr({A(1)}, {A(0)})";
                 case "COUNT_BIG": return $"count({(f.Distinct ? "DISTINCT " : "")}{A(0)})";
+                case "SCOPE_IDENTITY": return Var("@@identity");
                 case "IDENT_CURRENT":
                     return $"(SELECT CASE WHEN EXISTS (SELECT 1 FROM sqlite_master WHERE type='table' AND name=ss_objname({A(0)}) COLLATE NOCASE) THEN coalesce((SELECT seq FROM sqlite_sequence WHERE name=ss_objname({A(0)}) COLLATE NOCASE), 1) END)";
                 case "CONVERT":
@@ -245,7 +245,7 @@ namespace SqlServerStandIn
                         case "DATEADD": var d = TypeOf(f.Args[2], sc); return SqlTypes.IsDate(d) ? d : new(SqlKind.DateTime);
                         case "LEFT": case "RIGHT": case "SUBSTRING": case "LTRIM": case "RTRIM": case "UPPER": case "LOWER": case "REPLACE":
                             return SqlTypes.IsText(a0) ? a0 : new(SqlKind.VarChar, 8000);
-                        case "IDENT_CURRENT": return new(SqlKind.Decimal, 0, 38, 0);
+                        case "IDENT_CURRENT": case "SCOPE_IDENTITY": return new(SqlKind.Decimal, 0, 38, 0);
                         case "CONVERT": return f.To;
                     }
                     return null;

@@ -1,5 +1,5 @@
 // Stands in for Microsoft SQL Server (TDS front end): one client connection. Reads TDS messages
-// (PRELOGIN, LOGIN7, SQLBatch, RPC, ATTENTION) and answers them through a Session of the engine.
+// (PRELOGIN, LOGIN7, SQLBatch, RPC, ATTENTION, transaction manager) and answers them through a Session of the engine.
 using System.Net.Sockets;
 using System.Text;
 
@@ -29,8 +29,9 @@ namespace SqlServerStandIn
                         case 0x10: Send(0x04, Login(data)); break;
                         case 0x01: Send(0x04, Batch(data)); break;
                         case 0x03: Send(0x04, Rpc(data)); break;
+                        case 0x0E: Send(0x04, Transaction(data)); break;
                         case 0x06: var a = new TdsWriter(); a.Done(0xFD, TdsWriter.DoneAttn, 0, 0); Send(0x04, a); break;
-                        default: var d = new TdsWriter(); d.Done(0xFD, 0, 0, 0); Send(0x04, d); break;   // transaction manager etc.
+                        default: var d = new TdsWriter(); d.Done(0xFD, 0, 0, 0); Send(0x04, d); break;
                     }
                 }
             }
@@ -123,6 +124,19 @@ namespace SqlServerStandIn
             var w = new TdsWriter();
             var err = Write(w, 0xFD, () => session!.Execute(Encoding.Unicode.GetString(d, h, d.Length - h), Array.Empty<Param>()), out _);
             w.Final(0xFD, err ? TdsWriter.DoneError : (ushort)0);
+            return w;
+        }
+
+        /// <summary>Transaction manager request: begin (5), commit (7) or rollback (8) of the session's transaction,
+        /// answered with the ENVCHANGE that carries its descriptor.</summary>
+        TdsWriter Transaction(byte[] d)
+        {
+            var w = new TdsWriter();
+            int request = BitConverter.ToUInt16(d, Headers(d));
+            var id = BitConverter.GetBytes(session!.TransactionId);
+            if (request == 5) { session.BeginTransaction(); w.EnvChange(8, BitConverter.GetBytes(session.TransactionId), Array.Empty<byte>()); }
+            else if (request is 7 or 8) { session.EndTransaction(); w.EnvChange((byte)(request == 7 ? 9 : 10), Array.Empty<byte>(), id); }
+            w.Done(0xFD, 0, 0, 0);
             return w;
         }
 

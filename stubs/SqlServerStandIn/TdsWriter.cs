@@ -43,6 +43,11 @@ namespace SqlServerStandIn
             var p = Begin(0xE3); Byte(type); BVarChar(now); BVarChar(before); EndLength(p);
         }
 
+        public void EnvChange(byte type, byte[] now, byte[] before)
+        {
+            var p = Begin(0xE3); Byte(type); Byte((byte)now.Length); Bytes(now); Byte((byte)before.Length); Bytes(before); EndLength(p);
+        }
+
         public void EnvCollation()
         {
             var p = Begin(0xE3); Byte(7); Byte((byte)Collation.Length); Bytes(Collation); Byte(0); EndLength(p);
