@@ -573,10 +573,10 @@ namespace Elvelix.DataServices
                 cmd.Connection.Open();
                 cmd.ExecuteNonQuery();
 
-                // IDENT_CURRENT returns the last identity value generated for the Magazzino table
-                // in any session or scope, and that value is written back into the passed object
-                // so the caller can use it in later updates or removals.
-                using (SqlCommand cmd2 = new SqlCommand("Select IDENT_CURRENT('Magazzino')", conn))
+                // @@IDENTITY returns the last identity value generated on this connection, and that
+                // value is written back into the passed object so the caller can use it in later
+                // updates or removals.
+                using (SqlCommand cmd2 = new SqlCommand("Select @@IDENTITY", conn))
                 {
                     using (SqlDataReader dr = cmd2.ExecuteReader())
                     {

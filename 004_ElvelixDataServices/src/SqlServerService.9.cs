@@ -73,14 +73,14 @@ namespace Elvelix.DataServices
                         cmd.ExecuteNonQuery();
 
                         //Find ID (PK DB) column data
-                        using (SqlCommand cmdFindPK = new SqlCommand("Select IDENT_CURRENT('PartiteMagazzinoTestate')", con))
+                        using (SqlCommand cmdFindPK = new SqlCommand("Select @@IDENTITY", con))
                         {
                             using (SqlDataReader dataReader = cmdFindPK.ExecuteReader())
                             {
                                 dataReader.Read();
                                 var id = dataReader.GetValue(0);
 
-                                // IDENT_CURRENT returns a numeric value, so it is turned into text
+                                // @@IDENTITY returns a numeric value, so it is turned into text
                                 // and parsed to fit the long key, then written back onto the
                                 // passed object so the caller holds the new key.
                                 partiteMagazzinoTestate.IDPartiteMagazzinoTestate = long.Parse(id.ToString());
