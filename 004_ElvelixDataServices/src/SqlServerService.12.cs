@@ -59,8 +59,8 @@ namespace Elvelix.DataServices
                                 item.RiferimentoMappaInizio = reader[6] as string;
                                 item.IDMappaFine = (reader[7] as int?) ?? 0;
                                 item.RiferimentoMappaFine = reader[8] as string;
-                                item.DataInizio = (reader[9] as DateTime?) ?? new DateTime();
-                                item.DataFine = (reader[10] as DateTime?) ?? new DateTime();
+                                item.DataInizio = reader[9] as DateTime?;
+                                item.DataFine = reader[10] as DateTime?;
                                 item.IDPartiteMagazzinoTestata = (reader[11] as Int64?) ?? 0;
                                 item.IDPartiteMagazzinoTestataProvenienza = (reader[12] as Int64?) ?? 0;
                                 item.CodiceInternoArticolo = reader[13] as string; ;
@@ -175,8 +175,8 @@ namespace Elvelix.DataServices
                                 item.RiferimentoMappaInizio = reader[6] as string;
                                 item.IDMappaFine = (reader[7] as int?) ?? 0;
                                 item.RiferimentoMappaFine = reader[8] as string;
-                                item.DataInizio = (reader[9] as DateTime?) ?? new DateTime();
-                                item.DataFine = (reader[10] as DateTime?) ?? new DateTime();
+                                item.DataInizio = reader[9] as DateTime?;
+                                item.DataFine = reader[10] as DateTime?;
                                 item.IDPartiteMagazzinoTestata = (reader[11] as Int64?) ?? 0;
                                 item.IDPartiteMagazzinoTestataProvenienza = (reader[12] as Int64?) ?? 0;
                                 item.CodiceInternoArticolo = reader[13] as string; ;
