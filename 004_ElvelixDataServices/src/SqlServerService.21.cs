@@ -234,8 +234,14 @@ namespace Elvelix.DataServices
             if (ordiniTestate.Prenotazione)
                 prenotazione = 1;
 
-            // The number is computed on its own connection before the insert runs, so two inserts
-            // running at the same time can read the same maximum and both get it.
+            // An application lock, held on its own connection until this method ends, keeps other
+            // inserts from reading the same highest number before this one is stored.
+            using SqlConnection numeroConn = new SqlConnection(ConnectionString);
+            numeroConn.Open();
+            using (SqlCommand lockCmd = new SqlCommand("EXEC sp_getapplock @Resource = 'ORDINITESTATE_NUMERO', @LockMode = 'Exclusive'", numeroConn, numeroConn.BeginTransaction()))
+            {
+                lockCmd.ExecuteNonQuery();
+            }
             ordiniTestate.Numero = GetNextNumeroOrdineTestate();
             // Text and date values go in as parameters. Numbers are written straight into the SQL,
             // so their form in the command depends on the culture's ToString.
