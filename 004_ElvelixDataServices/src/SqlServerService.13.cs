@@ -378,7 +378,14 @@ namespace Elvelix.DataServices
             {
                 // The row number must be assigned before the command text is built, because it is
                 // concatenated into the VALUES list below. It is written back into the caller's
-                // Lotto even if the insert later fails.
+                // Lotto even if the insert later fails. An application lock, held on its own
+                // connection until the insert is done, keeps other inserts from taking the same number.
+                using SqlConnection numeroConn = new SqlConnection(this.ConnectionString);
+                numeroConn.Open();
+                using (SqlCommand lockCmd = new SqlCommand("EXEC sp_getapplock @Resource = 'TRACCIABILITA_NPRGRIGA', @LockMode = 'Exclusive'", numeroConn, numeroConn.BeginTransaction()))
+                {
+                    lockCmd.ExecuteNonQuery();
+                }
                 lotto.NumeroProgressivoRiga = GetNextNumeroProgressivoRigaLotto(lotto.TipoDocumento);
 
                 // The order code and row number are placed straight into the text. Every other
