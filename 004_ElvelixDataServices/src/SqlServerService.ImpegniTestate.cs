@@ -149,23 +149,20 @@ namespace Elvelix.DataServices
 
 
                     // The insert and the identity query run as one batch on the same connection.
-                    using (var commandIdentitiy = command)
+                    using (var reader = command.ExecuteReader())
                     {
-                        using (var reader = commandIdentitiy.ExecuteReader())
-                        {
 
-                            // The result of Read is not checked. An empty result would make
-                            // GetValue throw, and that would be logged like any other failure.
-                            reader.Read();
+                        // The result of Read is not checked. An empty result would make
+                        // GetValue throw, and that would be logged like any other failure.
+                        reader.Read();
 
-                            var value = reader.GetValue(0);
+                        var value = reader.GetValue(0);
 
 
-                            // SCOPE_IDENTITY reports the identity issued by the INSERT of this
-                            // batch. The value comes back
-                            // as a decimal, so it is parsed from text rather than cast.
-                            impegniTestate.CodiceOrdine = Int32.Parse(value.ToString());
-                        }
+                        // SCOPE_IDENTITY reports the identity issued by the INSERT of this
+                        // batch. The value comes back
+                        // as a decimal, so it is parsed from text rather than cast.
+                        impegniTestate.CodiceOrdine = Int32.Parse(value.ToString());
                     }
 
                     transaction.Commit();

@@ -162,10 +162,9 @@ namespace Elvelix.DataServices
 
                     // Runs the insert and the key query in one batch on the same open connection,
                     // to read the new row's key back into CodiceOrdine.
-                    SqlCommand cmd2 = cmdsql;
 
 
-                    using (SqlDataReader oDr = cmd2.ExecuteReader())
+                    using (SqlDataReader oDr = cmdsql.ExecuteReader())
                     {
                         // Read's result is not checked; GetValue then throws if no row came back,
                         // and the catch below logs it.
@@ -327,10 +326,9 @@ namespace Elvelix.DataServices
 
                     cmdsql.CommandText += "; Select SCOPE_IDENTITY()";
 
-                    SqlCommand cmd2 = cmdsql;
 
 
-                    using (SqlDataReader oDr = cmd2.ExecuteReader())
+                    using (SqlDataReader oDr = cmdsql.ExecuteReader())
                     {
                         oDr.Read();
 
