@@ -160,8 +160,8 @@ namespace Elvelix.DataServices
 
 
                         // SCOPE_IDENTITY reports the identity issued by the INSERT of this
-                        // batch. The value comes back
-                        // as a decimal, so it is parsed from text rather than cast.
+                        // batch. The value comes back as a decimal, so it is parsed from text
+                        // rather than cast.
                         impegniTestate.CodiceOrdine = Int32.Parse(value.ToString());
                     }
 
