@@ -306,8 +306,7 @@ namespace Elvelix.DataServices
             }
             catch (Exception exc)
             {
-                // After a logged failure IDTmpPartiteSospesi is left unchanged, so a caller cannot
-                // rely on it holding a new id.
+                // A failure is logged and raised again; IDTmpPartiteSospesi is left unchanged.
                 Logs.LogFile(exc, true, System.Reflection.Assembly.GetExecutingAssembly(), Tools.LogType.LogSpecificNetwork);
                 throw;
             }
