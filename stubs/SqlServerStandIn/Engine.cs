@@ -81,23 +81,15 @@ namespace SqlServerStandIn
         }
 
         /// <summary>sp_getapplock: an exclusive lock on @Resource, held until the transaction ends; other sessions wait
-        /// for it up to @LockTimeout ms (-1: no limit). Returns 0 when granted at once, 1 after waiting, -1 on timeout.</summary>
+        /// for it. Returns 0 when granted at once, 1 after waiting.</summary>
         int GetAppLock(List<(string? Name, object? Value)> args)
         {
-            string? Arg(string name) => args.Where(a => name.Equals(a.Name, StringComparison.OrdinalIgnoreCase)).Select(a => Convert.ToString(a.Value)).FirstOrDefault();
-            var resource = Arg("@Resource") ?? throw new SqlError("Procedure or function 'sp_getapplock' expects parameter '@Resource', which was not supplied.", 201);
-            int timeout = int.TryParse(Arg("@LockTimeout"), out var t) ? t : -1;
-            var until = DateTime.UtcNow.AddMilliseconds(timeout);
+            var resource = args.Where(a => "@Resource".Equals(a.Name, StringComparison.OrdinalIgnoreCase)).Select(a => Convert.ToString(a.Value)).FirstOrDefault()
+                ?? throw new SqlError("Procedure or function 'sp_getapplock' expects parameter '@Resource', which was not supplied.", 201);
             bool waited = false;
             lock (en.AppLocks)
             {
-                while (en.AppLocks.TryGetValue(resource, out var holder) && holder != this)
-                {
-                    var left = (int)(until - DateTime.UtcNow).TotalMilliseconds;
-                    if (timeout >= 0 && left <= 0) return -1;
-                    Monitor.Wait(en.AppLocks, timeout < 0 ? Timeout.Infinite : left);
-                    waited = true;
-                }
+                for (; en.AppLocks.TryGetValue(resource, out var holder) && holder != this; waited = true) Monitor.Wait(en.AppLocks);
                 en.AppLocks[resource] = this;
             }
             return waited ? 1 : 0;
