@@ -237,9 +237,11 @@ Public Class FrmMenu
         Mirs.Open(sql, oDb, ADODB.CursorTypeEnum.adOpenUnspecified, ADODB.LockTypeEnum.adLockUnspecified)
         ' The encrypted command is read by column position, so the column order of Menu must not
         ' change.
-        pr = Mirs.Fields(10).Value
-        ch = KeyAttivazione.Ril & Format(Mirs.Fields("livello").Value) & Format(Mirs.Fields("idmenu").Value)
-        Lanciaprogramma(Decifrare(pr, ch))
+        pr = GetNotNullValue(Mirs.Fields(10).Value)
+        If pr <> "" Then
+            ch = KeyAttivazione.Ril & Format(Mirs.Fields("livello").Value) & Format(Mirs.Fields("idmenu").Value)
+            Lanciaprogramma(Decifrare(pr, ch))
+        End If
 
         Mirs.Close()
         Mirs = Nothing
@@ -397,7 +399,7 @@ direset:
     Sub GestioneAvvisi()
         Dim Sql As String
 
-        Dim rs As ADODB.Recordset
+        Dim rs As ADODB.Recordset = Nothing
 
         hAvvisi.Clear()
         avvisi.Visible = False
@@ -417,6 +419,7 @@ direset:
                 avvisi.Visible = True
                 hAvvisi.Add("1", "Nuove Associazioneprezzi")
             End If
+            rs.Close()
             'MANUALI CHE DEVONO ESSERE INVIATE IN CASSA...
             If UCase(TipoCassa) <> "EPSON" Then
                 Sql = "SELECT top 1 * from manucasse where (flagdhs <> 'S' or flagdhs is null) and data <=getdate()"
@@ -431,6 +434,7 @@ direset:
 
 
                 End If
+                rs.Close()
             End If
             Sql = " select top 1 * from MANUCASSE INNER JOIN ARTANAG ON ARTANAG.codiceint  = MANUCASSE.codiceintart "
             Sql = Sql & " INNER JOIN TABREPA ON ARTANAG.codreparto = TABREPA.codice  "
@@ -449,6 +453,10 @@ direset:
 
 
         Catch ex As Exception
+        Finally
+            If Not rs Is Nothing Then
+                If rs.State = ADODB.ObjectStateEnum.adStateOpen Then rs.Close()
+            End If
         End Try
     End Sub
 

@@ -50,6 +50,12 @@ Public Class Recordset
         m_Open = False
     End Sub
 
+    Public ReadOnly Property State As ObjectStateEnum
+        Get
+            Return If(m_Open, ObjectStateEnum.adStateOpen, ObjectStateEnum.adStateClosed)
+        End Get
+    End Property
+
     Public ReadOnly Property EOF As Boolean
         Get
             Check()

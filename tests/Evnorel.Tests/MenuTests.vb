@@ -120,11 +120,16 @@ Public Class MenuTests
         AddUser(910, 3, "i9lancio")
         AddMenu(910, 0, "I9 Vendite", 910, 3, "\i9prog ~") ' "~" is encrypted above Chr(127)
         AddMenu(911, 0, "I9 Vecchio", 910, 3, "c:\directorylavoro\i9prog /AZ:" & "0001".PadRight(18) & "/PS:" & "XXXX".PadRight(20) & "x,1")
+        AddMenu(912, 0, "I9 Cartella", 910, 3)
+        db.Sql("UPDATE Menu SET programmaesterno = NULL WHERE IDMenu = 912")
         Using f = Menu("i9lancio", "I9B")
             Dim argomenti = " /AZ:I9B /PS:I9SO /UT:00030910"
             f.tvTreeView.SelectedNode = f.tvTreeView.Nodes("910")
             Evento(f, "tvTreeView_NodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(f.tvTreeView.SelectedNode, MouseButtons.Left, 2, 0, 0))
             Assert.Equal({Cartella & "/i9prog ~" & argomenti}, Avviati(1))
+            ' A folder entry has no command: its double-click starts nothing.
+            f.tvTreeView.SelectedNode = f.tvTreeView.Nodes("912")
+            Evento(f, "tvTreeView_NodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(f.tvTreeView.SelectedNode, MouseButtons.Left, 2, 0, 0))
             f.tvTreeView.SelectedNode = f.tvTreeView.Nodes("911")
             Evento(f, "tvTreeView_KeyUp", New KeyEventArgs(Keys.Return))
             Assert.Equal({Cartella & "/directorylavoro/i9prog" & argomenti}, Avviati(1))
