@@ -36,6 +36,8 @@ Public Class frmAvvisi
                     Shell(DirectoryLavoro + "\evnorelold /az:" + Azienda.Fields(0).Value + " /pr:frontalini", AppWinStyle.NormalFocus)
             End Select
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            Exit Sub
         End Try
         Me.Close()
     End Sub
