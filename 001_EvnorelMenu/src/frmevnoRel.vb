@@ -14,6 +14,7 @@ Public Class frmevnoRel
         If myApp.Length > 1 Then
             MsgBox("Attenzione! il programma risulta già aperto da questa postazione.")
             Application.Exit()
+            Exit Sub
         End If
 
         ' configuro l'interfaccia
@@ -88,6 +89,7 @@ Public Class frmevnoRel
                     vSetup = v
                 End If
             End While
+            sr.Close()
 
 
         End If
@@ -132,6 +134,7 @@ Public Class frmevnoRel
                                 vRemSetup = vRem
                             End If
                         End While
+                        sr.Close()
 
                     End If
                 Catch ex As Exception
@@ -188,6 +191,10 @@ Public Class frmevnoRel
 
             Catch ex As Exception
 
+            Finally
+                If con.IsConnected Then
+                    con.Close()
+                End If
             End Try
 
         End If

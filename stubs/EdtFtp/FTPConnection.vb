@@ -27,6 +27,16 @@ Namespace EnterpriseDT.Net.Ftp
             client.Connect()
         End Sub
 
+        Public ReadOnly Property IsConnected As Boolean
+            Get
+                Return client.IsConnected
+            End Get
+        End Property
+
+        Public Sub Close()
+            client.Disconnect()
+        End Sub
+
         Public Sub ChangeWorkingDirectory(ByVal directory As String)
             client.SetWorkingDirectory(directory)
         End Sub
