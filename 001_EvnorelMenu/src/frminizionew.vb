@@ -66,6 +66,7 @@ Public Class frminizionew
                 End If
             End If
             LeggieControllaKey()
+            ABC = Command()
             HelpRitorno = estrai("/pr:", ABC)
             Connessione = estrai("/cn:", ABC)
             If Dir(DirectoryLavoro + "\cassefiscali") <> "" Then
@@ -103,10 +104,10 @@ Public Class frminizionew
             Do
                 If (aziendautente <> "") Then
                     AdoAnaz.Open("select * from anazienda where codice=" & Apici(aziendautente), oDb, ADODB.CursorTypeEnum.adOpenUnspecified,
-                                 ADODB.LockTypeEnum.adLockUnspecified)
+                                 ADODB.LockTypeEnum.adLockOptimistic)
                 Else
                     AdoAnaz.Open("select * from anazienda", oDb, ADODB.CursorTypeEnum.adOpenUnspecified,
-                                 ADODB.LockTypeEnum.adLockUnspecified)
+                                 ADODB.LockTypeEnum.adLockOptimistic)
                 End If
 
                 If AdoAnaz.RecordCount = 0 Then
