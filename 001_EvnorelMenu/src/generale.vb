@@ -84,8 +84,8 @@ Module generale
         a = CompattaData(a)
         s = ""
         If Len(a) = 6 Then
-            ' A six-digit date always takes century 20 here, so 150399 gives 20990315.
-            s = "20"
+            ' Two-digit years above 80 take century 19 and the rest take 20, so 150399 gives 19990315.
+            If Mid(a, 5, 2) > "80" Then s = "19" Else s = "20"
             s = s & Mid(a, 5, 2)
         Else
             s = s & Mid(a, 5, 4)
