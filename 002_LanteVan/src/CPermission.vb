@@ -73,6 +73,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
             oRs.MoveNext()
         Loop
 
+        oRs.Close()
         oRs = Nothing
 
     End Sub
@@ -152,6 +153,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
         End If
 
+        oRs.Close()
         oRs = Nothing
 
         VerifyUser = VerifyUser
