@@ -254,9 +254,9 @@ Errore:
     Function EseguiQuerySQL(ByRef sql As String) As Boolean
         Dim cnarchivi As New ADODB.Connection
         'apertura degli archivi
+        On Error GoTo ErrGen
         cnarchivi.Open("Data Source=Evnorel;UID=sa;PWD=;")
         PrimaVoltaGenCnArchivi = 1
-        On Error GoTo ErrGen
         'cancella eventuali caratteri di spazio a destra
         sql = RTrim(sql)
         'il tempo massimo di esecuzione e' di 250 secondi
@@ -266,7 +266,7 @@ Errore:
 
 ErrGenTraduci:
         ' Reached on both the success and the error path, so the connection is closed either way.
-        cnarchivi.Close()
+        If cnarchivi.State <> ADODB.ObjectStateEnum.adStateClosed Then cnarchivi.Close()
         Exit Function
 
 ErrGen:

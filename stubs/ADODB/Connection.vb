@@ -15,6 +15,12 @@ Public Class Connection
         Odbc.Open()
     End Sub
 
+    Public ReadOnly Property State As ObjectStateEnum
+        Get
+            Return If(Odbc IsNot Nothing AndAlso Odbc.State = System.Data.ConnectionState.Open, ObjectStateEnum.adStateOpen, ObjectStateEnum.adStateClosed)
+        End Get
+    End Property
+
     Public Sub Close()
         Odbc.Close()
         Odbc = Nothing
