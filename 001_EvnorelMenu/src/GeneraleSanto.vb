@@ -85,15 +85,14 @@ Module GeneraleSanto
     End Function
 
     ''' <summary>
-    ''' Returns True on failure, with the error text in HelpRitorno. An error raised by Open comes
-    ''' before the handler and is not caught here.
+    ''' Returns True on failure, with the error text in HelpRitorno.
     ''' </summary>
     Public Function EseguiQuerySqlNoTrans(ByRef sql As String) As Boolean
         Dim sql_conn As New Connection
         '---------------------------------
 
-        sql_conn.Open("Data Source=Evnorel;UID=sa;PWD=;")
         On Error GoTo ErrRitorno_1
+        sql_conn.Open("Data Source=Evnorel;UID=sa;PWD=;")
 
         ' Because sql is ByRef, the caller's string is trimmed too.
         sql = RTrim(sql)
@@ -101,7 +100,7 @@ Module GeneraleSanto
         sql_conn.Execute(sql)
         EseguiQuerySqlNoTrans = False
 ChiudeTutto:
-        sql_conn.Close()
+        If sql_conn.State <> ObjectStateEnum.adStateClosed Then sql_conn.Close()
         Exit Function
 ErrRitorno_1:
         EseguiQuerySqlNoTrans = True
@@ -183,16 +182,16 @@ ErrRitorno_1:
         Dim sql_conn As New Connection
         '-------------------------------------------
 
+        On Error GoTo ErrRitorno_1
         sql_conn.Open("Data Source=" & Odbc & ";UID=sa;PWD=;")
 
-        On Error GoTo ErrRitorno_1
 
         sql = RTrim(sql)
 
         sql_conn.Execute(sql)
         EseguiQuerySQLLibera = False
 ChiudeTutto:
-        sql_conn.Close()
+        If sql_conn.State <> ObjectStateEnum.adStateClosed Then sql_conn.Close()
 
         Exit Function
 ErrRitorno_1:

@@ -193,12 +193,10 @@ L:      CtrParIva = False : Err.Clear() : Exit Function
     Public Function EseguiQuerySQL(ByRef sql As String) As Boolean
         Dim Cnn As Connection
         Cnn = New Connection
-        ' The connection opens before the error handler is set, so a failed open reaches the
-        ' caller instead of returning True.
+        On Error GoTo erro
         Cnn.Open(Connessione)
 
         PrimaVoltaGenCnArchivi = 1
-        On Error GoTo erro
         ' Trailing spaces are also removed from the caller's variable, since sql is ByRef.
         sql = RTrim(sql)
         ' ADO counts this timeout in seconds.
@@ -211,7 +209,7 @@ L:      CtrParIva = False : Err.Clear() : Exit Function
 erro:   EseguiQuerySQL = True
         HelpRitorno = Err.Description
         Err.Clear()
-chisto: Cnn.Close()
+chisto: If Cnn.State <> ObjectStateEnum.adStateClosed Then Cnn.Close()
     End Function
 
     Public Function Euro(ByVal a As Object, ByRef L As Object, ByRef T As Object) As String
