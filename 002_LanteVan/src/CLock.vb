@@ -133,6 +133,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
             End If
 
+            oRs.Close()
         Loop
 
         RecordLocked = bLocked
