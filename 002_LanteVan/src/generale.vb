@@ -87,14 +87,14 @@ Module generale
 fine:
     End Function
     ''' <summary>
-    ''' Returns yyyymmdd. A six-digit input always takes century 20, unlike CtrData.
+    ''' Returns yyyymmdd. A six-digit input takes century 19 for years above "80", as CtrData does.
     ''' </summary>
     Public Function AAMMGG(ByRef a As String) As String
         Dim b As String = ""
         'toglie i caratteri separatori
         a = CompattaData(a)
         If Len(a) = 6 Then
-            b = "20"
+            If Mid(a, 5, 2) > "80" Then b = "19" Else b = "20"
             b = b & Mid(a, 5, 2)
         Else
             b = b & Mid(a, 5, 4)
