@@ -7,7 +7,7 @@ using Xunit;
 
 namespace Elvelix.Tests
 {
-    /// <summary>Job 31: stock batches (headers and details), serial numbers, lots, stock per lot, pauses.</summary>
+    /// <summary>Stock batches (headers and details), serial numbers, lots, stock per lot, pauses.</summary>
     [Collection("sql")]
     public class StockBatchesTests
     {

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace Elvelix.Tests
 {
-    /// <summary>Job 30: warehouse map, boxes and corridors, picking sequences, fictitious picking.</summary>
+    /// <summary>Warehouse map, boxes and corridors, picking sequences, fictitious picking.</summary>
     [Collection("sql")]
     public class WarehouseMapTests
     {

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace Elvelix.Tests
 {
-    /// <summary>Job 32: weighing list (TmpListaPeso) and batches on hold (TmpPartiteSospesi).</summary>
+    /// <summary>Weighing list (TmpListaPeso) and batches on hold (TmpPartiteSospesi).</summary>
     [Collection("sql")]
     public class WeighingTests
     {

@@ -35,7 +35,7 @@ Public Class LoginTests
         Return testo
     End Function
 
-    ' Job 4: a known user with no password yet is asked for one; the way opens to frminizionew (which stops at the
+    ' A known user with no password yet is asked for one; the way opens to frminizionew (which stops at the
     ' licence check); the user is locked, the access recorded and the name remembered for the next start.
     <Fact>
     Public Sub ProseguiLetsAKnownUserIn()
@@ -53,7 +53,7 @@ Public Class LoginTests
         Assert.Equal(-2, p.VerifyUser("Ottavio", "altra"))
     End Sub
 
-    ' Job 4's refusals: unknown user, wrong password (the box emptied), user already active. Nobody is let in.
+    ' Login refusals: unknown user, wrong password (the box emptied), user already active. Nobody is let in.
     <Fact>
     Public Sub ProseguiRefusesWithItsMessages()
         AddUser(801, "Ugo", "Giusta")
@@ -73,7 +73,7 @@ Public Class LoginTests
         Assert.Equal(0, IDUser)
     End Sub
 
-    ' Job 5: "Cambia password" gives frmPassword; the new password works at the next login, the old one no more.
+    ' "Cambia password" gives frmPassword; the new password works at the next login, the old one no more.
     <Fact>
     Public Sub CambiaPasswordStoresTheNewOne()
         AddUser(802, "Paola", "Vecchia")
@@ -85,7 +85,7 @@ Public Class LoginTests
         Assert.StartsWith("802 8 2 paola", RunPath(WorkingFolder(), "login", "paola", "nuova"))
     End Sub
 
-    ' Job 3: TimeLive reads DATLIC of the first company: at 10 days or fewer it warns, at 0 it ends the program.
+    ' TimeLive reads DATLIC of the first company: at 10 days or fewer it warns, at 0 it ends the program.
     <Fact>
     Public Sub TimeLiveWarnsAndEnds()
         db.Sql("INSERT INTO ANAZIENDA (codice, ragsociale) VALUES ('I8TL', 'Otto Srl')")

@@ -1,6 +1,6 @@
 Imports EvnorelMenu
 
-''' <summary>FrmMenu's jobs (7–14), shown as frminizionew leaves it behind the licence check: licence fields,
+''' <summary>FrmMenu's jobs, shown as frminizionew leaves it behind the licence check: licence fields,
 ''' working folder, connection, logged-in user and company set. The programs the menu starts are scripts in
 ''' the working folder that write their command line to "log". Toolbar buttons are checked by Available: on
 ''' a narrow screen the last ones sit in the toolbar's overflow.</summary>

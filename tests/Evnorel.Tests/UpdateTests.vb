@@ -1,7 +1,7 @@
 Imports System.Net
 Imports System.Net.Sockets
 
-''' <summary>Job 2, the update check at start (frmevnoRel.GetUpdates, run by the Load when app.config's canUpdate is 1),
+''' <summary>The update check at start (frmevnoRel.GetUpdates, run by the Load when app.config's canUpdate is 1),
 ''' against an FTP server of this machine (Debian's python3-pyftpdlib) and a stand-in updater that records its command
 ''' line in the working folder. The start runs in a process of its own and stops at the licence check.</summary>
 <Collection("odbc")>
