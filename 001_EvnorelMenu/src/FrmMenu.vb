@@ -67,7 +67,7 @@ Public Class FrmMenu
         Dim Pr As String
         Dim ch As String
         Dim Idmenu As Double
-        Dim Contapunsanti As Double
+        Dim Livello As Double
 
         Top = tvTreeView.Top
         lef = tvTreeView.Left + tvTreeView.Width + 10
@@ -124,19 +124,19 @@ Public Class FrmMenu
                 cmd.Text = GetNotNullValue(RsMenu.Fields("DescrizioneRidotta").Value)
                 cmd.BackColor = cmdcampione.BackColor
                 cmd.TextImageRelation = cmdcampione.TextImageRelation
-                Dim anysite As Object
-                anysite = RsMenu.Fields("programmaesterno").Value
-                Pr = GetNotNullValue(anysite)
-                Contapunsanti = RsMenu.Fields("livello").Value
+                Dim campo As Object
+                campo = RsMenu.Fields("programmaesterno").Value
+                Pr = GetNotNullValue(campo)
+                Livello = RsMenu.Fields("livello").Value
                 Idmenu = RsMenu.Fields("idmenu").Value
                 ' The key is built exactly as in AvviaProgramma, so a button and the tree node for
                 ' the same menu decode to the same command. Livello 2 and IDMenu 15 give Ril &
                 ' "215".
-                ch = KeyAttivazione.Ril & Format(Contapunsanti) & Format(Idmenu)
+                ch = KeyAttivazione.Ril & Format(Livello) & Format(Idmenu)
                 cmd.Tag = Decifrare(Pr, ch)
 
-                anysite = RsMenu.Fields("ChiaveIcona").Value
-                If Len(GetNotNullValue(anysite)) > 0 Then
+                campo = RsMenu.Fields("ChiaveIcona").Value
+                If Len(GetNotNullValue(campo)) > 0 Then
                     ' An icon key DammiIndice does not know maps to image 0.
                     On Error Resume Next
 
