@@ -92,7 +92,7 @@ Module GeneraleSanto
         '---------------------------------
 
         On Error GoTo ErrRitorno_1
-        sql_conn.Open("Data Source=Evnorel;UID=sa;PWD=;")
+        sql_conn.Open(Connessione)
 
         ' Because sql is ByRef, the caller's string is trimmed too.
         sql = RTrim(sql)
@@ -142,13 +142,14 @@ ErrRitorno_1:
             If PosA = 0 Then
                 Exit Do
             End If
+            ' Skips past the inserted text so the same quote is not found again.
             If LCase(Azienda.Fields(18).Value) = "sql" Then
                 a = Left(a, PosA - 1) & "['']" & Mid(a, PosA + 1)
+                Np = PosA + 4
             Else
                 a = Left(a, PosA - 1) & "'" & Mid(a, PosA)
+                Np = PosA + 2
             End If
-            ' Skips past the inserted text so the same quote is not found again.
-            Np = PosA + 4
         Loop
         AggiungiApiceLike = a
         a = Appoggio

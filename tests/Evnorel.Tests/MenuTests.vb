@@ -339,4 +339,14 @@ Public Class MenuTests
         Assert.Equal({Cartella & "/browser.exe www.softwarehouse.example"}, Avviati(1))
     End Sub
 
+    ''' <summary>AggiungiApiceLike doubles each quote of a search text for a company whose database is not "sql",
+    ''' two quotes side by side included.</summary>
+    <Fact>
+    Public Sub AggiungiApiceLikeDoublesEveryQuoteOutsideSql()
+        db.Sql("INSERT INTO ANAZIENDA (codice, ragsociale, [Database]) VALUES ('I9M', 'I9 Mu', 'ACCESS')")
+        Azienda = New ADODB.Recordset
+        Azienda.Open("select * from anazienda where codice='I9M'", oDb, ADODB.CursorTypeEnum.adOpenUnspecified, ADODB.LockTypeEnum.adLockUnspecified)
+        Assert.Equal("l''''olio d''oro", AggiungiApiceLike("l''olio d'oro"))
+    End Sub
+
 End Class
