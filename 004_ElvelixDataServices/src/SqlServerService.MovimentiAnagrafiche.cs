@@ -53,8 +53,8 @@ namespace Elvelix.DataServices
         }
 
         /// <summary>
-        /// Returns full movements for one order, date and number whose alphanumeric number is empty
-        /// or NULL and whose source table matches. It returns null on failure, after logging, and
+        /// Returns full movements for one order, date, number and alphanumeric number, where a
+        /// null or empty numeroAlfa matches an empty or NULL one, and whose source table matches. It returns null on failure, after logging, and
         /// an empty list when nothing matches.
         /// </summary>
         public List<MovimentiMagazzino> GetMovimentiMagazzino(int codiceInternoOrdine, DateTime data, int numero, string numeroAlfa, string tabellaOrigine)
@@ -77,12 +77,13 @@ namespace Elvelix.DataServices
                         from movmag where codintord=" + codiceInternoOrdine +
                               " and CONVERT(VARCHAR(10), data, 112)='" + data.ToString("yyyyMMdd") +
                               "' and numero=" + numero +
-                              " and (numeroalfa='' or (numeroalfa is null)) and Taborigine =@TabellaOrigine";
+                              " and (numeroalfa=@NumeroAlfa or (@NumeroAlfa='' and numeroalfa is null)) and Taborigine =@TabellaOrigine";
                     using (SqlCommand cmd = new SqlCommand(sql, con))
                     {
                         // A null source table becomes an empty string, so it matches only rows
                         // whose Taborigine is the empty string, not rows where it is NULL.
                         cmd.Parameters.AddWithValue("@TabellaOrigine", tabellaOrigine ?? string.Empty);
+                        cmd.Parameters.AddWithValue("@NumeroAlfa", numeroAlfa ?? string.Empty);
                         using (SqlDataReader reader = cmd.ExecuteReader())
                         {
                             while (reader.Read())

@@ -39,6 +39,7 @@ namespace Elvelix.Tests
                     letto.Sconto1, letto.QuantitaSconto, letto.Provviggione, letto.CodiceAzienda, letto.CodiceInternoOrdine, letto.IDMovimento, letto.Libero6, letto.CodiceCausale, letto.TabellaOrigine });
             Assert.Contains(service.GetMovimentiMagazzino(), m => m.ID == movimento.ID && m.Data == giorno);
             Assert.Empty(service.GetMovimentiMagazzino(7101, giorno, 71, null, "ORDINI"));
+            Assert.Equal("B", Assert.Single(service.GetMovimentiMagazzino(7101, giorno.Date, 71, "B", "NOTE")).NumeroAlfa);
 
             service.DeleteMovimentiMagazzino(movimento);
             Assert.Empty(service.GetMovimentiMagazzino(7101, giorno, 71, null, "NOTE"));
