@@ -406,11 +406,11 @@ namespace Elvelix.DataServices
                     string sql = @"SELECT Tabella,Descrizione,Codice, CodiceInternoArticolo ,Operazione,Data,
                                             OldCodice, OldPrezzo, NewPrezzo, CodiceBarre
                                             from ArticoliLogs
-                                            where data between @dataInizio and @dataFine";
+                                            where data >= @dataInizio and data < @dataFine";
                     using (System.Data.SqlClient.SqlCommand cmd = new System.Data.SqlClient.SqlCommand(sql, conn))
                     {
                         // A date in year 1800 or earlier, including default(DateTime), is sent as
-                        // NULL. BETWEEN with a NULL bound matches nothing, so such a range returns
+                        // NULL. A comparison with a NULL bound matches nothing, so such a range returns
                         // an empty list rather than an unbounded one.
                         if (inizio.Year > 1800)
                             cmd.Parameters.AddWithValue("@dataInizio", inizio.ToString("yyyyMMdd"));

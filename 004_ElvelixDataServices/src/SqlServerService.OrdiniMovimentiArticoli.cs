@@ -186,8 +186,8 @@ namespace Elvelix.DataServices
                 string dataFiltroInizio = inizio.ToString("yyyyMMdd");
                 // The upper bound is the day after fine, formatted as yyyyMMdd, so it means
                 // midnight at the start of that day. For example, fine = 2024-03-10 gives
-                // '20240311', which includes every time on 10 March. Because BETWEEN is inclusive,
-                // rows stamped exactly at midnight on the following day are also returned.
+                // '20240311', which includes every time on 10 March and excludes 11 March from
+                // midnight on.
                 string dataFiltroFine = fine.AddDays(1).ToString("yyyyMMdd");
                 var ordini = new List<OrdineMultiploTestate>();
 
@@ -206,7 +206,7 @@ namespace Elvelix.DataServices
                                             coalesce((select ragsoc from ANACLIFOR where codana=IDCliente),'') as ragioneSocialeCliente,
                                             IsLocked,LockedBy
                                     from OrdineMultiploTestate
-                                    where StatoRecord='1' and (DataDocumento between '" + dataFiltroInizio + "' and '" + dataFiltroFine + "') and TipoDocumento=@tipoDoc and CodiceAzienda=@codAzienda";
+                                    where StatoRecord='1' and (DataDocumento >= '" + dataFiltroInizio + "' and DataDocumento < '" + dataFiltroFine + "') and TipoDocumento=@tipoDoc and CodiceAzienda=@codAzienda";
 
                     using (var cmd = new SqlCommand(querySql, connection))
                     {

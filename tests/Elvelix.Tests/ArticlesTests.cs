@@ -136,7 +136,7 @@ namespace Elvelix.Tests
         {
             sql.Exec(@"INSERT INTO ArticoliLogs (data, Tabella, Descrizione, Codice, CodiceInternoArticolo, Operazione, OldPrezzo, NewPrezzo, CodiceBarre) VALUES
                 ('20230302 18:00', 'ARTLIST', 'AR Prezzo', 'AR-1', 'ARI1', 'U', 10, 11, '800'), ('20230303 09:00', 'ARTANAG', 'AR Nuovo', 'AR-2', 'ARI2', 'I', NULL, NULL, NULL),
-                ('20230301', 'ARTANAG', 'AR Vecchio', 'AR-3', 'ARI3', 'D', NULL, NULL, NULL)");
+                ('20230301', 'ARTANAG', 'AR Vecchio', 'AR-3', 'ARI3', 'D', NULL, NULL, NULL), ('20230304', 'ARTANAG', 'AR Dopo', 'AR-4', 'ARI4', 'D', NULL, NULL, NULL)");
             var logs = service.GetArticoliLogs(new DateTime(2023, 3, 2), new DateTime(2023, 3, 2));
             var log = Assert.Single(logs);
             Assert.Equal("ARTLIST AR Prezzo AR-1 ARI1 U 10 11 800 20230302", $"{log.Tabella} {log.Descrizione} {log.Codice} {log.CodiceInternoArticolo} {log.Operazione} {log.OldPrezzo} {log.NewPrezzo} {log.CodiceBarre} {log.Data:yyyyMMdd}");

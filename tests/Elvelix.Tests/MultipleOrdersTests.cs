@@ -30,6 +30,7 @@ namespace Elvelix.Tests
             var ordine = Ordine("MOA", "MO01");
             Assert.Equal(1, ordine.Numero);
             Assert.Equal(2, service.GetNextNumeroDocumento("MOA"));
+            sql.Exec("INSERT INTO OrdineMultiploTestate (StatoRecord, TipoDocumento, CodiceAzienda, DataDocumento) VALUES ('1', 'MOA', 'MO', @p0)", DateTime.Today.AddDays(1));
 
             var letto = service.GetOrdineMultiploTestate(ordine.IDOrdineMultiploTestate);
             Assert.Equal(("1", "MO01", "Bianchi", 122.5m, "prima", DateTime.Today, "MOA"), (letto.StatoRecord, letto.IDCliente, letto.Cliente, letto.TotaleDocumento, letto.Note, letto.DataDocumento.Value, letto.TipoDocumento));
