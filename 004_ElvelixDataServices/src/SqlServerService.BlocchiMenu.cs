@@ -263,7 +263,7 @@ namespace Elvelix.DataServices
         /// </summary>
         public List<MenuCompletoProgramma> GetMenuProgramma(DataModel.DataBaseModel.Operatore utente)
         {
-            bool gestioneMenuUtenti = false;
+            bool gestioneMenuUtenti = true;
             string commText = @"SELECT  Menu.IDMenu, Chiave, ChiaveIcona, DescrizioneRidotta, programmaesterno, livello, idgruppo, idmenupadre, menu
                             FROM Menu WHERE IDMenu > 0";
             double livelloUtente = 0;
@@ -293,7 +293,7 @@ namespace Elvelix.DataServices
                 }
 
                 // When the group owns at least one menu row, the query is narrowed to that group's
-                // rows. If it owns none, no IDGruppo or IDUtente filter is added for this group.
+                // rows. If it owns none, only rows owned by no group and no user are kept.
                 if (ExistMenu(utente.IDGruppo, 0))
                 {
                     commText = commText + " AND IDGruppo =" + utente.IDGruppo;
@@ -410,7 +410,7 @@ namespace Elvelix.DataServices
                                 item.MenuProgramma.DescrizioneRidotta = reader[3] as string;
                                 item.MenuProgramma.ProgrammaEsterno = reader[4] as String;
                                 item.MenuProgramma.Livello = reader[5] as double? == null ? 0 : (double)reader[5];
-                                if (item.MenuProgramma.IDGruppo != null) item.MenuProgramma.IDGruppo = (reader[6] as String).Trim();
+                                if (reader[6] is string) item.MenuProgramma.IDGruppo = (reader[6] as String).Trim();
                                 item.MenuProgramma.IDMenuPadre = reader[7] as int? == null ? 0 : (int)reader[7];
                                 item.MenuProgramma.Descrizione = reader[8] as String;
 
@@ -564,7 +564,7 @@ namespace Elvelix.DataServices
                 {
                     SqlCommand command = new SqlCommand(sql, connection);
 
-                    command.Parameters.AddWithValue("@ProgrammaEsterno", menuProgramma.ProgrammaEsterno);
+                    command.Parameters.AddWithValue("@ProgrammaEsterno", (object)menuProgramma.ProgrammaEsterno ?? DBNull.Value);
                     command.Connection.Open();
                     command.ExecuteNonQuery();
                 }

@@ -42,6 +42,7 @@ namespace Elvelix.Tests
             Assert.Equal("70", gruppo[0].MenuProgramma.IDGruppo);
 
             Assert.Equal(new[] { 7006 }, service.GetMenuProgramma(new Operatore { IDOperatore = 71 }).Select(m => m.MenuProgramma.IDMenu));
+            Assert.Equal(new[] { 7005, 7004 }, service.GetMenuProgramma(new Operatore { IDOperatore = 72 }).Select(m => m.MenuProgramma.IDMenu).Where(id => id / 100 == 70));
         }
 
         [Fact]
@@ -72,6 +73,9 @@ namespace Elvelix.Tests
             service.UpdateMenuProgramma(comune);
             Assert.Equal("nuovo.exe", service.GetMenuByControllo("MT_CTRL").Single(m => m.IDMenu == 7004).ProgrammaEsterno);
             Assert.Equal("ven.exe", service.GetMenuByControllo("MT_CTRL").Single(m => m.IDMenu == 7001).ProgrammaEsterno);
+            comune.ProgrammaEsterno = null;
+            service.UpdateMenuProgramma(comune);
+            Assert.Null(service.GetMenuByControllo("MT_CTRL").Single(m => m.IDMenu == 7004).ProgrammaEsterno);
         }
 
         [Fact]
