@@ -12,8 +12,7 @@ namespace Elvelix.DataServices
     {
         /// <summary>
         /// Inserts a header with the next yearly number. On success it writes the new identity back
-        /// into CodiceOrdine. Any failure is only logged, so callers cannot tell a failed insert
-        /// from a successful one, except that Numero may have changed while CodiceOrdine did not.
+        /// into CodiceOrdine. Any failure is logged and rethrown to the caller.
         /// </summary>
         public void InsertImpegnoTestate(ImpegniTestate impegniTestate)
         {
@@ -173,7 +172,7 @@ namespace Elvelix.DataServices
             catch (Exception ex)
             {
                 Logs.LogFile(ex, true, Assembly.GetExecutingAssembly(), LogType.Error);
-
+                throw;
             }
         }
 

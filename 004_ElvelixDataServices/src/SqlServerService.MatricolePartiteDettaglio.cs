@@ -222,8 +222,8 @@ namespace Elvelix.DataServices {
         
         /// <summary>
         /// Inserts a detail movement and writes the new identity back into the object's
-        /// IDPartiteMagazzinoDettaglio. If the insert fails, the error is only logged and the ID is
-        /// left unchanged.
+        /// IDPartiteMagazzinoDettaglio. If the insert fails, the error is logged and rethrown, and
+        /// the ID is left unchanged.
         /// </summary>
         public void InsertPartiteMagazzinoDettaglio(PartiteMagazzinoDettaglio partiteMagazzinoDettaglio) {
             try {
@@ -320,6 +320,7 @@ namespace Elvelix.DataServices {
             }
             catch (Exception ex) {
                 Logs.LogFile(ex, true, Assembly.GetExecutingAssembly());
+                throw;
             }
         }
         

@@ -287,8 +287,8 @@ namespace Elvelix.DataServices
 
         /// <summary>
         /// Writes the delivered and undelivered quantities and descrizione of one line, matched by
-        /// CodiceInternoOrdine and IDOrdineMovimento. Failures are logged only, so the caller
-        /// cannot know whether the write happened.
+        /// CodiceInternoOrdine and IDOrdineMovimento. Failures are logged and rethrown to the
+        /// caller.
         /// </summary>
         public void UpdateOrdiniMovimentiQuantitaConsegnata(OrdiniMovimenti ordiniMovimenti) {
             
@@ -328,6 +328,7 @@ namespace Elvelix.DataServices
             catch (Exception exc)
             {
                 Logs.LogFile(exc, true, Assembly.GetExecutingAssembly());
+                throw;
             }
         }
 

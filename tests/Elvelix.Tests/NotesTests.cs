@@ -108,6 +108,7 @@ namespace Elvelix.Tests
             Assert.Null(spento.GetNoteMovimenti(1));
             Assert.Equal(0, spento.GetTotaleTagli(1, 1));
             Assert.Equal(3, sql.Messages.Take().Split('|').Length);
+            Assert.ThrowsAny<System.Data.SqlClient.SqlException>(() => spento.InsertImpegnoTestate(new ImpegniTestate()));
         }
     }
 }

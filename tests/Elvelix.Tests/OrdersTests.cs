@@ -96,6 +96,7 @@ namespace Elvelix.Tests
             Assert.Null(spento.GetOrdiniMovimento(1));
             Assert.NotEmpty(sql.Messages.Take());
             Assert.ThrowsAny<SqlException>(() => spento.InsertOrdiniTestate(new OrdiniTestate()));
+            Assert.ThrowsAny<SqlException>(() => spento.UpdateOrdiniMovimentiQuantitaConsegnata(new OrdiniMovimenti()));
         }
     }
 }

@@ -115,6 +115,14 @@ namespace Elvelix.Tests
         }
 
         [Fact]
+        public void AFailingDetailInsertReachesTheCaller()
+        {
+            var spento = new SqlServerService("01", "Data Source=127.0.0.1,1;Connect Timeout=2;User ID=sa;Password=sa;Pooling=false");
+            Assert.ThrowsAny<SqlException>(() => spento.InsertPartiteMagazzinoDettaglio(new PartiteMagazzinoDettaglio()));
+            sql.Messages.Take();
+        }
+
+        [Fact]
         public void StockPerLotIsFoundByItsDocumentDayAndUpdated()
         {
             sql.Exec("INSERT INTO tracesistenza (lotto, codiceintart, doc, tipo, forn, qt, dtdoc, Mag, dtscad, idtracciabilitacarico) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9)",
