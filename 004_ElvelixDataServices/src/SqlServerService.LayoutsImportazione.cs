@@ -410,8 +410,8 @@ namespace Elvelix.DataServices
                     using (System.Data.SqlClient.SqlCommand cmd = new System.Data.SqlClient.SqlCommand(sql, conn))
                     {
                         // A date in year 1800 or earlier, including default(DateTime), is sent as
-                        // NULL. A comparison with a NULL bound matches nothing, so such a range returns
-                        // an empty list rather than an unbounded one.
+                        // NULL. A comparison with a NULL bound matches nothing, so such a range
+                        // returns an empty list rather than an unbounded one.
                         if (inizio.Year > 1800)
                             cmd.Parameters.AddWithValue("@dataInizio", inizio.ToString("yyyyMMdd"));
                         else

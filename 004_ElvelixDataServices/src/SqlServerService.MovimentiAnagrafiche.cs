@@ -53,9 +53,9 @@ namespace Elvelix.DataServices
         }
 
         /// <summary>
-        /// Returns full movements for one order, date, number and alphanumeric number, where a
-        /// null or empty numeroAlfa matches an empty or NULL one, and whose source table matches. It returns null on failure, after logging, and
-        /// an empty list when nothing matches.
+        /// Returns full movements for one order, date, number, alphanumeric number and source
+        /// table; a null or empty numeroAlfa matches an empty or NULL one. It returns null on
+        /// failure, after logging, and an empty list when nothing matches.
         /// </summary>
         public List<MovimentiMagazzino> GetMovimentiMagazzino(int codiceInternoOrdine, DateTime data, int numero, string numeroAlfa, string tabellaOrigine)
         {
